@@ -1,0 +1,19 @@
+Namespace NORMENIA
+Public Class WifiTransfer
+    Public Const BROADCAST_ADDRESS = "192.168.173.255"
+    Public Const BROADCAST_PORT_RECEIVE = 62307
+    Public Const BROADCAST_PORT_SEND = 62308
+    Public Const BROADCAST_RESPONSE_PORT = 62309
+    Public Const BROADCAST_RESPONSE = "NORMENIA"
+    Public Const BROADCAST_MESSAGE = "NORMENIA"
+    Public Const CONNECTION_PORT = 62310
+    Public Const CONNECTION_PORT_SMF_MOBILE_PRO = 62314
+    Public Const FILE_SIZE_LENGTH = 8
+    Public Const FILE_NAME_LENGTH As Int32 = 256
+    Public Const FILE_CONTENT_BUFFER_SIZE = 4096
+    Public Const BROADCAST_PORT_MESSAGE = 62311
+    Public Const BROADCAST_PORT_MESSAGE_FTP = 62313
+    Public Const MESSAGE_PORT = 62312
+
+End Class
+End Namespace
