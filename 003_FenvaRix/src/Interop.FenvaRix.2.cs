@@ -42,8 +42,6 @@ namespace FenvaRix {
         }
 
         public void Dispose() {
-            Finalize();
-            // Cleanup has already run, so the finalizer must not repeat it.
             System.GC.SuppressFinalize(this);
         }
     }

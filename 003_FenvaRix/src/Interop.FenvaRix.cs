@@ -25,7 +25,7 @@ namespace FenvaRix
     /// event interface, so neither can be renamed freely.
     /// </summary>
     [ComImport, ClassInterface(ClassInterfaceType.None), TypeLibType((short)32), Guid("9C3131FB-8B72-11D5-BB8B-CC4DE7D0DE76"), ComSourceInterfaces("FenvaRix.__RenvaliaCRWrapper\0\0")]
-    public class RenvaliaCRWrapperClass : _RenvaliaCRWrapper, RenvaliaCRWrapper, __RenvaliaCRWrapper_Event
+    public partial class RenvaliaCRWrapperClass : _RenvaliaCRWrapper, RenvaliaCRWrapper, __RenvaliaCRWrapper_Event
     {
         // Methods
         [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6003004d)]
@@ -57,7 +57,7 @@ namespace FenvaRix
     /// alone breaks late-bound dispatch to the native component.
     /// </summary>
     [ComImport, Guid("9C3131FA-8B72-11D5-BB8B-CC4DE7D0DE76"), TypeLibType((short)4304)]
-    public interface _RenvaliaCRWrapper
+    public partial interface _RenvaliaCRWrapper
     {
         [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6003004d)]
         bool OpenFile([In, Out, MarshalAs(UnmanagedType.BStr)] ref string FileName);

@@ -148,7 +148,6 @@ namespace MapWinGIS
 
 		public void Dispose()
 		{
-			this.Finalize();
 			global::System.GC.SuppressFinalize(this);
 		}
 	}

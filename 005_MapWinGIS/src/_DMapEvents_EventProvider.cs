@@ -1941,13 +1941,9 @@ namespace MapWinGIS {
         }
         
         /// <summary>
-        /// Runs the finalization cleanup on demand, then keeps the runtime from queuing it a second
-        /// time.
+        /// Keeps the runtime from queuing finalization; the class has no finalizer of its own.
         /// </summary>
         public void Dispose() {
-            Finalize();
-            // This is called after Finalize returns, so the finalizer is suppressed only once the
-            // explicit cleanup has run.
             System.GC.SuppressFinalize(this);
         }
     }
