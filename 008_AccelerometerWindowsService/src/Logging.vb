@@ -294,14 +294,14 @@ Public Class Logging
                 End Using
             End Using
             ' A file without the table has nothing to upgrade.
-            If Not (From dataRow As DataRow In dt.Rows.OfType(Of DataRow)() Select dataRow("name").ToString()).Contains("accelerometer") Then Return
+            If Not (From dataRow As DataRow In dt.Rows.OfType(Of DataRow)() Select n = dataRow("name").ToString()).Contains("accelerometer") Then Return
             Dim dtTableInfo As New DataTable()
             Using cmd As New SQLiteCommand("PRAGMA table_info(""accelerometer"");", sqLiteCon)
                 Using da As New SQLiteDataAdapter(cmd)
                     da.Fill(dtTableInfo)
                 End Using
             End Using
-            Dim columnNames As List(Of String) = (From dataRow As DataRow In dtTableInfo.Rows.OfType(Of DataRow)() Select dataRow("name").ToString()).ToList()
+            Dim columnNames As List(Of String) = (From dataRow As DataRow In dtTableInfo.Rows.OfType(Of DataRow)() Select n = dataRow("name").ToString()).ToList()
             ' These columns were added as groups, so one name stands for its whole group. Rows
             ' already present get NULL in the new columns.
             If Not columnNames.Contains("latitude") Then

@@ -299,7 +299,7 @@ Friend Class LicenseValidator
     Private Sub CheckLicenseFile()
 
         Try
-            Dim licFile As String = IO.Path.Combine(VB6.Support.GetPath(), "License.txt")
+            Dim licFile As String = IO.Path.Combine(Application.StartupPath, "License.txt")
             If Not IO.File.Exists(licFile) Then
                 Me.licensed = False
                 Me.errorCode = 1
@@ -338,7 +338,7 @@ Friend Class LicenseValidator
 
     Public Function TryActivate(ByVal activationCode As String) As Boolean
         Try
-            Dim licFile As String = IO.Path.Combine(VB6.Support.GetPath(), "License.txt")
+            Dim licFile As String = IO.Path.Combine(Application.StartupPath, "License.txt")
             If activationCode <> Me.activationKey Then
                 If Not IO.File.Exists(licFile) Then
                     Me.errorCode = 1
