@@ -56,43 +56,7 @@ Partial Public Class FrmConfigGPS
         ' the archive and language fields. Everything loaded after that point runs with it False.
         _isDirty = True
 
-        Dim tabNomPort() As String = System.IO.Ports.SerialPort.GetPortNames()
-
-        cboPorts.Items.Clear()
-        cboPortsBluetoothSensor.Items.Clear()
-        Dim sPort As String
-        For Each sPort In tabNomPort
-            ' Strips the port prefix (string 29759) so only the number is left. The match is made
-            ' on the upper-cased name, so the prefix is stripped only if that string is itself
-            ' upper case.
-            sPort = Replace(sPort.ToUpper, ResourceStrings.GetString(29759), "")
-            ' A number above 40 is cut to its first character, and Val reads only leading digits,
-            ' so "47" becomes 4. Two ports can then share one entry, since nothing here removes
-            ' duplicates.
-            If Val(sPort) > 40 Then
-                sPort = sPort.Substring(0, 1)
-            End If
-            ' Val returns 0 for text with no leading digits, so such a port is listed as port 0.
-            Dim I As Integer = cboPorts.Items.Add(Val(sPort).ToString)
-            Dim I2 As Integer = cboPortsBluetoothSensor.Items.Add(ResourceStrings.GetString(29759) & Val(sPort).ToString)
-        Next
-        ' Sorting is by text, not by value, so the ports come out as 1, 10, 2 rather than 1, 2,
-        ' 10. The sensor list is not sorted and keeps the order GetPortNames gave.
-        cboPorts.Sorted = True
-
-        ' The prefix is put back only after sorting, and the radio list is filled from the sorted
-        ' GPS list, so both lists show the same order.
-        For i = 0 To cboPorts.Items.Count - 1
-            cboPorts.Items(i) = ResourceStrings.GetString(29759) & cboPorts.Items(i).ToString
-            Dim radioIndex As Integer = CboPortRadio.Items.Add(cboPorts.Items(i).ToString)
-        Next
-        ' Entry 29766 is dropped from the radio and sensor lists and offered only on the GPS list.
-        CboPortRadio.Items.Remove(ResourceStrings.GetString(29766))
-        cboPortsBluetoothSensor.Items.Remove(ResourceStrings.GetString(29766))
-
-        cboPorts.Items.Insert(0, ResourceStrings.GetString(29766))
-        ' A saved port may lack the prefix, and normalising it lets it match the prefixed entries.
-        cboPorts.SelectedItem = NormalizePortName(Settings.port)
+        RefreshSerialPorts()
 
         ChkStartIntGPS.Checked = Settings.StartIntGPS
         ChkUseMSD.Checked = Settings.UseMicroSD
@@ -247,6 +211,53 @@ Partial Public Class FrmConfigGPS
 
         cboBaudRates.SelectedItem = Settings.baudrate
         chkUseMachineList.Checked = Settings.UseListMachine
+
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Fills the GPS, radio and sensor port lists from the serial ports present now, and selects
+    ''' the saved GPS port. Called on load and again after the port list dialog. Always True.
+    ''' </summary>
+    Private Function RefreshSerialPorts() As Boolean
+        Dim tabNomPort() As String = System.IO.Ports.SerialPort.GetPortNames()
+
+        cboPorts.Items.Clear()
+        CboPortRadio.Items.Clear()
+        cboPortsBluetoothSensor.Items.Clear()
+        Dim sPort As String
+        For Each sPort In tabNomPort
+            ' Strips the port prefix (string 29759) so only the number is left. The match is made
+            ' on the upper-cased name, so the prefix is stripped only if that string is itself
+            ' upper case.
+            sPort = Replace(sPort.ToUpper, ResourceStrings.GetString(29759), "")
+            ' A number above 40 is cut to its first character, and Val reads only leading digits,
+            ' so "47" becomes 4. Two ports can then share one entry, since nothing here removes
+            ' duplicates.
+            If Val(sPort) > 40 Then
+                sPort = sPort.Substring(0, 1)
+            End If
+            ' Val returns 0 for text with no leading digits, so such a port is listed as port 0.
+            Dim I As Integer = cboPorts.Items.Add(Val(sPort).ToString)
+            Dim I2 As Integer = cboPortsBluetoothSensor.Items.Add(ResourceStrings.GetString(29759) & Val(sPort).ToString)
+        Next
+        ' Sorting is by text, not by value, so the ports come out as 1, 10, 2 rather than 1, 2,
+        ' 10. The sensor list is not sorted and keeps the order GetPortNames gave.
+        cboPorts.Sorted = True
+
+        ' The prefix is put back only after sorting, and the radio list is filled from the sorted
+        ' GPS list, so both lists show the same order.
+        For i = 0 To cboPorts.Items.Count - 1
+            cboPorts.Items(i) = ResourceStrings.GetString(29759) & cboPorts.Items(i).ToString
+            Dim radioIndex As Integer = CboPortRadio.Items.Add(cboPorts.Items(i).ToString)
+        Next
+        ' Entry 29766 is dropped from the radio and sensor lists and offered only on the GPS list.
+        CboPortRadio.Items.Remove(ResourceStrings.GetString(29766))
+        cboPortsBluetoothSensor.Items.Remove(ResourceStrings.GetString(29766))
+
+        cboPorts.Items.Insert(0, ResourceStrings.GetString(29766))
+        ' A saved port may lack the prefix, and normalising it lets it match the prefixed entries.
+        cboPorts.SelectedItem = NormalizePortName(Settings.port)
 
         Return True
     End Function

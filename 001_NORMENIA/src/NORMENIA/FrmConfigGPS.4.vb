@@ -444,7 +444,7 @@ Partial Public Class FrmConfigGPS
 
         ' Setting Checked here raises this handler again. The second pass finds it unchecked, so
         ' it does not loop.
-        If ChkArchive.Checked = True AndAlso Support.SystemHelpers.IsSupported() = False Then
+        If ChkArchive.Checked = True AndAlso Support.SystemHelper.IsSupported() = False Then
             ChkArchive.Checked = False
         End If
 

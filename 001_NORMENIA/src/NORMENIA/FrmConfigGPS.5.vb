@@ -114,7 +114,7 @@ Partial Public Class FrmConfigGPS
     ''' The current radio port is captured only when cboPorts has a selection. Otherwise porrad
     ''' stays empty and the radio combo text is emptied after the refresh.
     ''' </summary>
-    Private Sub ChooseRadioPort(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButSeePorRad.Click
+    Private Sub ChooseRadioPort(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SeePortRadButton.Click
         Dim porrad As String = ""
         If cboPorts.SelectedIndex > -1 Then
             If CboPortRadio.SelectedItem IsNot Nothing Then porrad = CboPortRadio.SelectedItem.ToString()

@@ -532,7 +532,7 @@ Public Class FrmCopyDatatoProject
             'Obtain the feature table
 
             ' transform IReadOnlyCollection<SourceDataColumn> to List
-            Dim ListIReadOnlyCollection As Generic.List(Of String) = MobileCache.FeatureSources(tableName).Columns.Select(Function(col) col.ColumnName).ToList
+            Dim ListIReadOnlyCollection As List(Of String) = MobileCache.FeatureSources(tableName).Columns.Select(Function(col) col.ColumnName).ToList
 
             Dim myDatatable = MobileCache.FeatureSources(tableName).GetDataTable(New QueryFilter, ListIReadOnlyCollection.ToArray)
 

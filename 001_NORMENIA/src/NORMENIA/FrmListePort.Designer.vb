@@ -33,7 +33,7 @@ Partial Class FrmListePort
         '
         'ButClose
         '
-        Me.ButClose.Image = My.Resources.Resources.Accect
+        Me.ButClose.Image = Global.Support.Resources2.Accect
         resources.ApplyResources(Me.ButClose, "ButClose")
         Me.ButClose.Name = "ButClose"
         Me.ButClose.UseVisualStyleBackColor = True
@@ -50,14 +50,14 @@ Partial Class FrmListePort
         'ButFM
         '
         resources.ApplyResources(Me.ButFM, "ButFM")
-        Me.ButFM.Image = My.Resources.Resources.Deviceman
+        Me.ButFM.Image = Global.Support.Resources2.Deviceman
         Me.ButFM.Name = "ButFM"
         Me.ButFM.UseVisualStyleBackColor = True
         '
         'ButRemane
         '
         resources.ApplyResources(Me.ButRemane, "ButRemane")
-        Me.ButRemane.Image = My.Resources.Resources.EditingStopEditing32
+        Me.ButRemane.Image = Global.Support.Resources2.EditingStopEditing32
         Me.ButRemane.Name = "ButRemane"
         Me.ButRemane.UseVisualStyleBackColor = True
         '

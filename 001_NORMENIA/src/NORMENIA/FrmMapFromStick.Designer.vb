@@ -46,14 +46,14 @@ Partial Class FrmMapFromStick
         'ButAnnuler
         '
         resources.ApplyResources(Me.ButAnnuler, "ButAnnuler")
-        Me.ButAnnuler.Image = Global.My.Resources.Resources.Delete_icon_32x
+        Me.ButAnnuler.Image = Global.Support.Resources2.Delete_icon_32x
         Me.ButAnnuler.Name = "ButAnnuler"
         Me.ButAnnuler.UseVisualStyleBackColor = True
         '
         'ButAddToProjet
         '
         resources.ApplyResources(Me.ButAddToProjet, "ButAddToProjet")
-        Me.ButAddToProjet.Image = Global.My.Resources.Resources.Archive
+        Me.ButAddToProjet.Image = Global.Support.Resources2.Archive
         Me.ButAddToProjet.Name = "ButAddToProjet"
         Me.ButAddToProjet.UseVisualStyleBackColor = True
         '
@@ -71,7 +71,7 @@ Partial Class FrmMapFromStick
         'ButSearch
         '
         resources.ApplyResources(Me.ButSearch, "ButSearch")
-        Me.ButSearch.Image = Global.My.Resources.Resources.Cle_USB_2
+        Me.ButSearch.Image = Global.Support.Resources2.Cle_USB_2
         Me.ButSearch.Name = "ButSearch"
         Me.ButSearch.UseVisualStyleBackColor = True
         '

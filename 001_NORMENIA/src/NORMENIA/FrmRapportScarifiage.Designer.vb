@@ -72,7 +72,7 @@ Partial Class FrmRapportScarifiage
         '
         'btnEditBufferSize
         '
-        Me.btnEditBufferSize.Image = Global.My.Resources.Resources.SaveConf
+        Me.btnEditBufferSize.Image = Global.Support.Resources2.SaveConf
         Me.btnEditBufferSize.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.btnEditBufferSize.Location = New System.Drawing.Point(322, 200)
         Me.btnEditBufferSize.Name = "btnEditBufferSize"
@@ -141,7 +141,7 @@ Partial Class FrmRapportScarifiage
         'btnAnnuler
         '
         Me.btnAnnuler.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnAnnuler.Image = Global.My.Resources.Resources._exit
+        Me.btnAnnuler.Image = Global.Support.Resources2._exit
         Me.btnAnnuler.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.btnAnnuler.Location = New System.Drawing.Point(408, 381)
         Me.btnAnnuler.Name = "btnAnnuler"

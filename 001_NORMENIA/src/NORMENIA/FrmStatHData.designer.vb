@@ -163,7 +163,7 @@ Partial Class FrmStatHData
         'ButExp_Excel
         '
         Me.ButExp_Excel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ButExp_Excel.Image = My.Resources.Resources.Excel3
+        Me.ButExp_Excel.Image = Global.Support.Resources2.Excel3
         Me.ButExp_Excel.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.ButExp_Excel.Location = New System.Drawing.Point(561, 349)
         Me.ButExp_Excel.Name = "ButExp_Excel"
@@ -174,7 +174,7 @@ Partial Class FrmStatHData
         'ButExport
         '
         Me.ButExport.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ButExport.Image = My.Resources.Resources.Export
+        Me.ButExport.Image = Global.Support.Resources2.Export
         Me.ButExport.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.ButExport.Location = New System.Drawing.Point(486, 349)
         Me.ButExport.Name = "ButExport"
@@ -185,7 +185,7 @@ Partial Class FrmStatHData
         'ButdelData
         '
         Me.ButdelData.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.ButdelData.Image = My.Resources.Resources.RemoveData
+        Me.ButdelData.Image = Global.Support.Resources2.RemoveData
         Me.ButdelData.Location = New System.Drawing.Point(16, 349)
         Me.ButdelData.Name = "ButdelData"
         Me.ButdelData.Size = New System.Drawing.Size(69, 56)
@@ -194,7 +194,7 @@ Partial Class FrmStatHData
         '
         'ButReset
         '
-        Me.ButReset.Image = My.Resources.Resources.Crono
+        Me.ButReset.Image = Global.Support.Resources2.Crono
         Me.ButReset.Location = New System.Drawing.Point(12, 59)
         Me.ButReset.Name = "ButReset"
         Me.ButReset.Size = New System.Drawing.Size(59, 56)
@@ -204,7 +204,7 @@ Partial Class FrmStatHData
         'ButQuit
         '
         Me.ButQuit.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ButQuit.Image = My.Resources.Resources.Delete_icon_32x
+        Me.ButQuit.Image = Global.Support.Resources2.Delete_icon_32x
         Me.ButQuit.Location = New System.Drawing.Point(636, 349)
         Me.ButQuit.Name = "ButQuit"
         Me.ButQuit.Size = New System.Drawing.Size(69, 56)
@@ -214,7 +214,7 @@ Partial Class FrmStatHData
         'ButSelect
         '
         Me.ButSelect.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ButSelect.Image = My.Resources.Resources.Accect
+        Me.ButSelect.Image = Global.Support.Resources2.Accect
         Me.ButSelect.Location = New System.Drawing.Point(411, 349)
         Me.ButSelect.Name = "ButSelect"
         Me.ButSelect.Size = New System.Drawing.Size(69, 56)
@@ -225,7 +225,7 @@ Partial Class FrmStatHData
         'ButRefresh
         '
         Me.ButRefresh.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.ButRefresh.Image = My.Resources.Resources.Circulation
+        Me.ButRefresh.Image = Global.Support.Resources2.Circulation
         Me.ButRefresh.Location = New System.Drawing.Point(107, 349)
         Me.ButRefresh.Name = "ButRefresh"
         Me.ButRefresh.Size = New System.Drawing.Size(69, 56)

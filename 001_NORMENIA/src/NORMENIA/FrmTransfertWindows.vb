@@ -1,6 +1,6 @@
 Namespace NORMENIA
 Public Class FrmTransfertWindows
-    Private WithEvents _wifiTransferSendWindows As New WifiTransferSendWindows
+    Private WithEvents _wifiTransferSendWindows As New WifiTransferAutoSend
 
 
     Private Sub _WifiTransferSendWindows_OnError(ByVal message As String) Handles _wifiTransferSendWindows.OnError

@@ -35,28 +35,28 @@ Partial Class FrmUSBStick
         'ButRefresh
         '
         resources.ApplyResources(Me.ButRefresh, "ButRefresh")
-        Me.ButRefresh.Image = Global.My.Resources.Resources.Circulation
+        Me.ButRefresh.Image = Global.Support.Resources2.Circulation
         Me.ButRefresh.Name = "ButRefresh"
         Me.ButRefresh.UseVisualStyleBackColor = True
         '
         'ButSelect
         '
         resources.ApplyResources(Me.ButSelect, "ButSelect")
-        Me.ButSelect.Image = Global.My.Resources.Resources.Accect
+        Me.ButSelect.Image = Global.Support.Resources2.Accect
         Me.ButSelect.Name = "ButSelect"
         Me.ButSelect.UseVisualStyleBackColor = True
         '
         'ButQuit
         '
         resources.ApplyResources(Me.ButQuit, "ButQuit")
-        Me.ButQuit.Image = Global.My.Resources.Resources.Delete_icon_32x
+        Me.ButQuit.Image = Global.Support.Resources2.Delete_icon_32x
         Me.ButQuit.Name = "ButQuit"
         Me.ButQuit.UseVisualStyleBackColor = True
         '
         'ButSave
         '
         resources.ApplyResources(Me.ButSave, "ButSave")
-        Me.ButSave.Image = Global.My.Resources.Resources.Export
+        Me.ButSave.Image = Global.Support.Resources2.Export
         Me.ButSave.Name = "ButSave"
         Me.ButSave.UseVisualStyleBackColor = True
         '

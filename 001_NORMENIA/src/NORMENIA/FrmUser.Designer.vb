@@ -74,7 +74,7 @@ Partial Class FrmUser
         '
         'ButSave
         '
-        Me.ButSave.Image = Global.My.Resources.Resources.SaveConf
+        Me.ButSave.Image = Global.Support.Resources2.SaveConf
         resources.ApplyResources(Me.ButSave, "ButSave")
         Me.ButSave.Name = "ButSave"
         Me.ButSave.UseVisualStyleBackColor = True
@@ -93,14 +93,14 @@ Partial Class FrmUser
         '
         'ButIn
         '
-        Me.ButIn.Image = Global.My.Resources.Resources.arrowCamleft
+        Me.ButIn.Image = Global.Support.Resources2.arrowCamleft
         resources.ApplyResources(Me.ButIn, "ButIn")
         Me.ButIn.Name = "ButIn"
         Me.ButIn.UseVisualStyleBackColor = True
         '
         'ButOut
         '
-        Me.ButOut.Image = Global.My.Resources.Resources.ArrowCamR
+        Me.ButOut.Image = Global.Support.Resources2.ArrowCamR
         resources.ApplyResources(Me.ButOut, "ButOut")
         Me.ButOut.Name = "ButOut"
         Me.ButOut.UseVisualStyleBackColor = True
@@ -131,7 +131,7 @@ Partial Class FrmUser
         '
         'btnAnnuler
         '
-        Me.btnAnnuler.Image = Global.My.Resources.Resources.Delete_icon_32x
+        Me.btnAnnuler.Image = Global.Support.Resources2.Delete_icon_32x
         resources.ApplyResources(Me.btnAnnuler, "btnAnnuler")
         Me.btnAnnuler.Name = "btnAnnuler"
         Me.btnAnnuler.UseVisualStyleBackColor = True

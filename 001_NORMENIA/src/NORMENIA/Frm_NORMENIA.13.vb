@@ -20,7 +20,7 @@ Namespace NORMENIA
 Partial Public Class Frm_NORMENIA
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents _gsfMobileMap As GsfMobileMap
+    Public WithEvents _gsfMobileMap As ValvobexMobileMap
 
 
     ''' <summary>
@@ -432,13 +432,13 @@ Partial Public Class Frm_NORMENIA
     Private Sub RunProximitySetup(ByVal sender As Object, ByVal e As EventArgs) Handles GestionDesAlertesToolStripMenuItem.Click
 
 
-        If Not SystemHelpers.IsSupported() Then Exit Sub
+        If Not SystemHelper.IsSupported() Then Exit Sub
 
         If Map1.MapLayers.Count <= 0 Then Exit Sub
 
 
         ' Only visible layers are offered, listed by caption.
-        Dim layerNames = New List(Of String)(_gsfMobileMap.GetListOfLayers().Where(Function(l) l.IsVisible).Select(Function(l) l.Caption))
+        Dim layerNames = New List(Of String)(_valvobexMobileMap.GetListOfLayers().Where(Function(l) l.IsVisible).Select(Function(l) l.Caption))
 
         Using FProxim As FrmProximity = New FrmProximity(layerNames)
             FProxim.ShowDialog()
@@ -454,13 +454,13 @@ Partial Public Class Frm_NORMENIA
         ' ProximityList and InclusionList hold layer names separated by "|". Each name's lookup
         ' result is added as it is.
         For Each f As String In Settings.ProximityList.Split(CChar("|"))
-            ProxiSources.Add(Me._gsfMobileMap.GetFeatureSourceByName(f))
+            ProxiSources.Add(Me._valvobexMobileMap.GetFeatureSourceByName(f))
         Next
         ProximityDetector.ListOfFeatureSources = ProxiSources
 
         Dim InclusionSources = New List(Of FeatureSource)()
         For Each f As String In Settings.InclusionList.Split(CChar("|"))
-            InclusionSources.Add(Me._gsfMobileMap.GetFeatureSourceByName(f))
+            InclusionSources.Add(Me._valvobexMobileMap.GetFeatureSourceByName(f))
         Next
         InclusionDetector.ListOfFeatureSources = InclusionSources
 

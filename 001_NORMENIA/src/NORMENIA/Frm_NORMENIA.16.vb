@@ -20,7 +20,7 @@ Partial Public Class Frm_NORMENIA
 
             ' The path is the project folder, then "Fichier", then the Wi-Fi import folder and the
             ' file name.
-            Dim Wifi_Fichier_Joint_All As String = AppHost.Settings.PathProjet & "\Fichier\" & System.IO.Path.Combine(AppHost.Settings.ImportWifi, "Wpts_Joint_ALL.txt")
+            Dim Wifi_Fichier_Joint_All As String = SettingsModule.Settings.PathProjet & "\Fichier\" & System.IO.Path.Combine(SettingsModule.Settings.ImportWifi, "Wpts_Joint_ALL.txt")
             Dim My_Line As Polyline = New Polyline
             Dim My_Last_Point_Coord_InMachineOK As New Coordinate
             Dim My_Last_Time As Int64
@@ -73,13 +73,13 @@ Partial Public Class Frm_NORMENIA
                 ' The machine filter applies only when it is enabled and the list is non-empty.
                 ' Names are upper-cased here and compared with the upper-cased field 0, so
                 ' matching ignores case.
-                If AppHost.Settings.UseListMachine = True Then
+                If SettingsModule.Settings.UseListMachine = True Then
                     Is_List_Machine = True
-                    If AppHost.Settings.ListeDeMAchine = "" Then
+                    If SettingsModule.Settings.ListeDeMAchine = "" Then
                         Is_List_Machine = False
                     Else
                         List_Machine_Name.Clear()
-                        Dim TotoTest() = Split(AppHost.Settings.ListeDeMAchine, "|")
+                        Dim TotoTest() = Split(SettingsModule.Settings.ListeDeMAchine, "|")
                         For Each Machine_Name In TotoTest
                             If Machine_Name <> "" Then
                                 List_Machine_Name.Add(Machine_Name.ToUpper)
@@ -143,12 +143,12 @@ Partial Public Class Frm_NORMENIA
                                             ' Settings above 250 fall back to 50, and a Bluetooth
                                             ' sensor forces 350 whatever the setting. Example: 300
                                             ' becomes 50, 100 stays 100.
-                                            Dim tempp_sstestt As Double = AppHost.Settings.DistanceEntre2P
+                                            Dim tempp_sstestt As Double = SettingsModule.Settings.DistanceEntre2P
                                             If tempp_sstestt > 250 Then
                                                 tempp_sstestt = 50
                                             End If
 
-                                            If AppHost.Settings.UseBluetoothSensor = True Then
+                                            If SettingsModule.Settings.UseBluetoothSensor = True Then
                                                 tempp_sstestt = 350
                                             End If
 
@@ -380,7 +380,7 @@ Partial Public Class Frm_NORMENIA
     Private Sub ImportWaypointLine(ByVal wptsLine As String)
 
 
-        If AppHost.Settings.SendWpts = False Then
+        If SettingsModule.Settings.SendWpts = False Then
             Exit Sub
         End If
 
@@ -427,7 +427,7 @@ Partial Public Class Frm_NORMENIA
     ''' counts as success. Returns False only for an exception outside the per-point handling.
     ''' </summary>
     Private Function ImportWaypoints() As Boolean
-        If AppHost.Settings.SendWpts = False Then
+        If SettingsModule.Settings.SendWpts = False Then
             Return True
         End If
 
@@ -439,7 +439,7 @@ Partial Public Class Frm_NORMENIA
 
             Dim List_Machine_Feat_ID As New ArrayList
 
-            Dim Wifi_Fichier_Joint_All As String = AppHost.Settings.PathProjet & "\Fichier\" & System.IO.Path.Combine(AppHost.Settings.ImportWifi, "ACTIVE_WPTS.TXT")
+            Dim Wifi_Fichier_Joint_All As String = SettingsModule.Settings.PathProjet & "\Fichier\" & System.IO.Path.Combine(SettingsModule.Settings.ImportWifi, "ACTIVE_WPTS.TXT")
             Dim wpts_days As New Point
             Dim wpts_days_ori() As String
 
@@ -466,13 +466,13 @@ Partial Public Class Frm_NORMENIA
                     End If
                 Loop Until r_point_wifi Is Nothing
             End Using
-            If AppHost.Settings.UseListMachine = True Then
+            If SettingsModule.Settings.UseListMachine = True Then
                 Is_List_Machine = True
-                If AppHost.Settings.ListeDeMAchine = "" Then
+                If SettingsModule.Settings.ListeDeMAchine = "" Then
                     Is_List_Machine = False
                 Else
                     List_Machine_Name.Clear()
-                    Dim TotoTest() = Split(AppHost.Settings.ListeDeMAchine, "|")
+                    Dim TotoTest() = Split(SettingsModule.Settings.ListeDeMAchine, "|")
                     For Each Machine_Name In TotoTest
                         If Machine_Name <> "" Then
                             List_Machine_Name.Add(Machine_Name.ToUpper)

@@ -82,7 +82,7 @@ Partial Public Class Frm_NORMENIA
         End If
     End Sub
 
-    Private Shared Sub ShowDesktop(ByVal bVisible As Byte)
+    Private Shared Sub ChangeBrigthness(ByVal bVisible As Byte)
         Try
             Dim mgmtScope As New ManagementScope(ResourceStrings.GetString(75857))
             Dim slctQuery As New SelectQuery(ResourceStrings.GetString(75874))
@@ -103,11 +103,11 @@ Partial Public Class Frm_NORMENIA
     End Sub
 
     Private Sub ButBuffer_EnabledChanged(sender As Object, e As System.EventArgs) Handles But_Area.DisplayStyleChanged
-        ' The sender is late-bound here. The background image is copied from ChkCreWpts while
+        ' The sender is late-bound here. The background image is copied from CreateWaypointsCheckBox while
         ' enabled and cleared otherwise.
         If sender.Enabled Then
             Application.DoEvents()
-            sender.BackgroundImage = ChkCreWpts.BackgroundImage
+            sender.BackgroundImage = CreateWaypointsCheckBox.BackgroundImage
         Else
             sender.BackgroundImage = Nothing
         End If
@@ -208,7 +208,7 @@ Partial Public Class Frm_NORMENIA
                 ' AddHandler adds another delegate on every call. If this method ran twice, each
                 ' event would be handled twice.
                 AddHandler SerialTransfer.OnLocationReceived, AddressOf Me.TargetOnLocationReceived
-                AddHandler SerialTransfer.OnLocationWGS84Received, AddressOf Me.OnPointCaptured
+                AddHandler SerialTransfer.OnLocationWGS84Received, AddressOf Me.TargetOnLocationWGS84Received
                 AddHandler SerialTransfer.OnLocationSent, AddressOf Me.LocationSent
                 AddHandler SerialTransfer.OnMessageReceived, AddressOf Me.TargetOnMessageReceived
                 AddHandler SerialTransfer.OnHDataReceived, AddressOf Me.HDataReceived

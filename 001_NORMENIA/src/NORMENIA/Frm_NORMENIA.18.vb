@@ -261,7 +261,7 @@ Partial Public Class Frm_NORMENIA
     ''' </summary>
     Private Sub ToggleIdentifyMode(ByVal sender As Object, ByVal e As EventArgs) Handles chkIdentify.CheckedChanged
         ' Before a map is loaded, the checkbox can change state without touching the map action.
-        If _gsfMobileMap Is Nothing Then
+        If _valvobexMobileMap Is Nothing Then
             Return
         End If
         If chkIdentify.Checked = True Then

@@ -52,11 +52,6 @@ Partial Public Class Frm_NORMENIA
     Private _outlinePen As New System.Drawing.Pen(System.Drawing.Color.FromArgb(200, 0, 0))
     Private _badgeFont = New System.Drawing.Font(Support.ResourceStrings.GetString(49894), 10)
 
-    <System.Runtime.InteropServices.DllImport("user32.dll", EntryPoint:="FindWindow")> _
-    Private Shared Function FindWindow( _
-    ByVal lpClassName As String, _
-    ByVal lpWindowName As String) As Integer
-    End Function
 
 #End Region
 

@@ -99,7 +99,7 @@ Partial Public Class Frm_NORMENIA
                 ' measurement. The other tool buttons are unchecked so only one map action is
                 ' active.
                 Map1.MapAction = New MeasureMapAction
-                Dim gsfMobGps As MobileGPS = _gsfMobileMap.MobileGPS
+                Dim gsfMobGps As MobileGPS = _valvobexMobileMap.MobileGPS
                 gsfMobGps.AutoPan = False
                 ButPan.Checked = False
                 But_Area.Checked = False
@@ -115,7 +115,7 @@ Partial Public Class Frm_NORMENIA
 
 
         ' A failed licence check stops project creation before any dialog is shown.
-        If GSFLicense.LicenseManager.NewVerifGsfLicence(True, True) = False Then
+        If VALVOBEXLicense.LicenseManager.NewVerifValvobexLicence(True, True) = False Then
             Exit Sub
         End If
 
@@ -180,8 +180,8 @@ Partial Public Class Frm_NORMENIA
         End If
         ' The buffer is redrawn with the configured size unless the dialog was cancelled.
         If Not (FrgcF.ShowDialog = DialogResult.Cancel) Then
-            If Not (_gsfMobileMap Is Nothing) Then
-                _gsfMobileMap.MobileGPS.ShowBuffer(SettingsModule.Settings.defaultBufferSize)
+            If Not (_valvobexMobileMap Is Nothing) Then
+                _valvobexMobileMap.MobileGPS.ShowBuffer(SettingsModule.Settings.defaultBufferSize)
             End If
 
         End If
@@ -210,9 +210,9 @@ Partial Public Class Frm_NORMENIA
         btnFrequence.Text = "F:" & SettingsModule.Settings.Frequence.ToString
         ButPlay.Visible = Not SettingsModule.Settings.CollectData
         ButStop.Visible = Not SettingsModule.Settings.CollectData
-        If Not _gsfMobileMap Is Nothing Then
-            If Not _gsfMobileMap.MobileGPS Is Nothing Then
-                _gsfMobileMap.MobileGPS.UpdateTrail()
+        If Not _valvobexMobileMap Is Nothing Then
+            If Not _valvobexMobileMap.MobileGPS Is Nothing Then
+                _valvobexMobileMap.MobileGPS.UpdateTrail()
             End If
         End If
         ButBrigthness.Visible = SettingsModule.Settings.SeeBrigthBut
@@ -358,9 +358,9 @@ Partial Public Class Frm_NORMENIA
     Private Sub ActivateGpsTracking()
         ' The timer is started even when the map is missing or GPS is already active.
         timerGPS.Start()
-        If _gsfMobileMap Is Nothing Then Exit Sub
+        If _valvobexMobileMap Is Nothing Then Exit Sub
 
-        Dim mobGps As MobileGPS = _gsfMobileMap.MobileGPS
+        Dim mobGps As MobileGPS = _valvobexMobileMap.MobileGPS
 
         If mobGps.IsActive Then
             Exit Sub
@@ -378,7 +378,7 @@ Partial Public Class Frm_NORMENIA
                 ' When the buffer is shown by default, trails are hidden.
                 If SettingsModule.Settings.bufferOnByDefault Then
                     mobGps.ShowBuffer(SettingsModule.Settings.defaultBufferSize)
-                    _gsfMobileMap.MobileGPS.ShowTrails = False
+                    _valvobexMobileMap.MobileGPS.ShowTrails = False
                 Else
                     mobGps.HideBuffer()
                 End If
@@ -578,8 +578,8 @@ Partial Public Class Frm_NORMENIA
     End Sub
 
     Private Sub CheckMobileGpsActive(sender As System.Object, e As System.EventArgs) Handles timerDebugCourse.Tick
-        If _gsfMobileMap Is Nothing Then Exit Sub
-        Dim mgps As MobileGPS = _gsfMobileMap.MobileGPS
+        If _valvobexMobileMap Is Nothing Then Exit Sub
+        Dim mgps As MobileGPS = _valvobexMobileMap.MobileGPS
         If mgps Is Nothing Then Exit Sub
         If mgps.IsActive = False Then Exit Sub
     End Sub

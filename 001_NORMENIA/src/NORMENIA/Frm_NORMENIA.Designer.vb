@@ -584,7 +584,7 @@ Partial Class Frm_NORMENIA
         '
         'CopieDeDonnéesToolStripMenuItem
         '
-        Me.CopieDeDonnéesToolStripMenuItem.Image = Global.Support.Resources2.CopyGSf
+        Me.CopieDeDonnéesToolStripMenuItem.Image = Global.Support.Resources2.CopyValvoBex
         Me.CopieDeDonnéesToolStripMenuItem.Name = "CopieDeDonnéesToolStripMenuItem"
         resources.ApplyResources(Me.CopieDeDonnéesToolStripMenuItem, "CopieDeDonnéesToolStripMenuItem")
         '

@@ -76,14 +76,14 @@ Public Class MeasureAreaMapAction
         ' Nothing is drawn before the first tap.
         If _coordinates Is Nothing OrElse _coordinates.Count = 0 Then Exit Sub
 
-        Dim PosMap As Point = e.MapSurface.Map.ToClient(_coordinates.Item(0))
+        Dim PosMap As System.Drawing.Point = e.MapSurface.Map.ToClient(_coordinates.Item(0))
         PosMap.Offset(CInt(-Support.Resources2.Wp_GPS.Width / 4 - 3), CInt(-Support.Resources2.Wp_GPS.Height / 2 - 5))
 
         ' Draw the marker at half size at the first tapped point, then reset the transform so the
         ' label and outline use plain client coordinates.
         e.Graphics.TranslateTransform(PosMap.X, PosMap.Y)
         e.Graphics.ScaleTransform(0.5, 0.5)
-        e.Graphics.DrawImage(Support.Resources2.Wp_GPS, New Point(0, 0))
+        e.Graphics.DrawImage(Support.Resources2.Wp_GPS, New System.Drawing.Point(0, 0))
         e.Graphics.ResetTransform()
 
 

@@ -19,6 +19,24 @@ Public Class MobileLayer
     End Property
 
     ''' <summary>
+    ''' The name shown for the layer; GetFeatureSourceByName finds the layer again by it.
+    ''' </summary>
+    Public ReadOnly Property Caption() As String
+        Get
+            Return _currentLayer.Name
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The map's cache layer draws every feature source of the cache, so each layer is visible.
+    ''' </summary>
+    Public ReadOnly Property IsVisible() As Boolean
+        Get
+            Return True
+        End Get
+    End Property
+
+    ''' <summary>
     ''' Implicitly converted to a string, as is NumberOfFields.
     ''' </summary>
     Public ReadOnly Property GeometryType() As String

@@ -292,7 +292,7 @@ Public Class RasterLayer
                             ' Rotation is about the centre of the client-sized bitmap. The segment
                             ' is placed at the rotated extent's client offset so both centres line
                             ' up.
-                            matrix.RotateAt(CType(mapSurface.Map.RotationAngle, Single), New Point(CInt(rotatedBitmap.Width / 2), CInt(rotatedBitmap.Height / 2)))
+                            matrix.RotateAt(CType(mapSurface.Map.RotationAngle, Single), New System.Drawing.Point(CInt(rotatedBitmap.Width / 2), CInt(rotatedBitmap.Height / 2)))
                             rotatedGraphics.Transform = matrix
                             rotatedGraphics.DrawImage(segmentBitmap, extentRectangle.X, extentRectangle.Y, segmentBitmap.Width, segmentBitmap.Height)
                         End Using
@@ -406,7 +406,7 @@ Public Class RasterLayer
 
         Using partialBitmap As New Bitmap(width, height, bitmapFormat)
 
-            Dim partialData As System.Drawing.Imaging.BitmapData = partialBitmap.LockBits(New Rectangle(Point.Empty, partialBitmap.Size), System.Drawing.Imaging.ImageLockMode.WriteOnly, bitmapFormat)
+            Dim partialData As System.Drawing.Imaging.BitmapData = partialBitmap.LockBits(New Rectangle(System.Drawing.Point.Empty, partialBitmap.Size), System.Drawing.Imaging.ImageLockMode.WriteOnly, bitmapFormat)
             ' The buffer is Height * Stride bytes of the locked bitmap. It must be unlocked before
             ' DrawImage reads it.
             imageSource.CopyPixels(partialSourceRectangle, partialData.Scan0, partialData.Height * partialData.Stride, partialData.Stride)
@@ -441,7 +441,7 @@ Public Class RasterLayer
         ' The position is measured from the unrotated map extent's upper-left corner.
         Dim clientX As Int32 = mapSurface.Map.ToClient(mapCenter.X - Me.Map.Extent.XMin)
         Dim clientY As Int32 = mapSurface.Map.ToClient(Me.Map.Extent.YMax - mapCenter.Y)
-        Dim extentLocationPoint As New Point(clientX, clientY)
+        Dim extentLocationPoint As New System.Drawing.Point(clientX, clientY)
         ' Centre to upper-left: a 200 x 100 tile centred at (500, 300) starts at (400, 250).
         extentLocationPoint.Offset(CInt(-clientWidth / 2), CInt(-clientHeight / 2))
         Dim extentRectangle As New Rectangle(extentLocationPoint, New System.Drawing.Size(clientWidth, clientHeight))
@@ -515,7 +515,7 @@ Public Class RasterLayer
 
         Using partialBitmap As New Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
 
-            Dim partialData As System.Drawing.Imaging.BitmapData = partialBitmap.LockBits(New Rectangle(Point.Empty, partialBitmap.Size), System.Drawing.Imaging.ImageLockMode.WriteOnly, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+            Dim partialData As System.Drawing.Imaging.BitmapData = partialBitmap.LockBits(New Rectangle(System.Drawing.Point.Empty, partialBitmap.Size), System.Drawing.Imaging.ImageLockMode.WriteOnly, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
             imageSource.CopyPixels(partialSourceRectangle, partialData.Scan0, partialData.Height * partialData.Stride, partialData.Stride)
             partialBitmap.UnlockBits(partialData)
 

@@ -90,7 +90,7 @@ Public Class WifiMessageAutoReceive
                 Throw New Exception
             End If
             Try
-                Using socket As New Sockets.Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+                Using socket As New Sockets.Socket(Sockets.AddressFamily.InterNetwork, Sockets.SocketType.Stream, Sockets.ProtocolType.Tcp)
                     socket.Connect(address, WifiTransfer.BROADCAST_RESPONSE_PORT)
 
                     Dim buf As Byte() = System.Text.Encoding.UTF8.GetBytes(WifiTransfer.BROADCAST_MESSAGE)
@@ -104,7 +104,7 @@ Public Class WifiMessageAutoReceive
     End Sub
 
     Private Shared Function GetSocketForQuickMessages() As Socket
-        Using socket As New Sockets.Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+        Using socket As New Sockets.Socket(Sockets.AddressFamily.InterNetwork, Sockets.SocketType.Stream, Sockets.ProtocolType.Tcp)
             socket.Blocking = True
             socket.Bind(New IPEndPoint(IPAddress.Any, WifiTransfer.MESSAGE_PORT))
             socket.Listen(100)

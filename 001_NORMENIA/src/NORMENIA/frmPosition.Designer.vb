@@ -37,7 +37,7 @@ Partial Class FrmPosition
         'ButQuit
         '
         resources.ApplyResources(Me.ButQuit, "ButQuit")
-        Me.ButQuit.Image = Global.My.Resources.Resources.Accect
+        Me.ButQuit.Image = Global.Support.Resources2.Accect
         Me.ButQuit.Name = "ButQuit"
         Me.ButQuit.UseVisualStyleBackColor = True
         '

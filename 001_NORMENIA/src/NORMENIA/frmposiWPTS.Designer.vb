@@ -34,14 +34,14 @@ Partial Class FrmposiWPTS
         'ButPosiGPS
         '
         resources.ApplyResources(Me.ButPosiGPS, "ButPosiGPS")
-        Me.ButPosiGPS.Image = Global.My.Resources.Resources.satellite
+        Me.ButPosiGPS.Image = Global.Support.Resources2.satellite
         Me.ButPosiGPS.Name = "ButPosiGPS"
         Me.ButPosiGPS.UseVisualStyleBackColor = True
         '
         'ButDeterm
         '
         resources.ApplyResources(Me.ButDeterm, "ButDeterm")
-        Me.ButDeterm.Image = Global.My.Resources.Resources.Garmin
+        Me.ButDeterm.Image = Global.Support.Resources2.Garmin
         Me.ButDeterm.Name = "ButDeterm"
         Me.ButDeterm.UseVisualStyleBackColor = True
         '
@@ -53,7 +53,7 @@ Partial Class FrmposiWPTS
         'ButCancel
         '
         resources.ApplyResources(Me.ButCancel, "ButCancel")
-        Me.ButCancel.Image = Global.My.Resources.Resources.OK
+        Me.ButCancel.Image = Global.Support.Resources2.OK
         Me.ButCancel.Name = "ButCancel"
         Me.ButCancel.UseVisualStyleBackColor = True
         '

@@ -38,11 +38,11 @@ Partial Module ApplicationUpdater
             If ((SettingsModule.Settings.UseLogMax Or forceLogMax)) Then
                 If (IO.File.Exists(SettingsModule.Settings.LogMateDbAse) = True) Then
                     ' Versions of 18 or below take the direct export path. Newer versions go
-                    ' through DoSolveLogMateIsue.
+                    ' through ImportLogMateData.
                     If (CheckLogVersion() = True) Then
                         Dim exported As Boolean = ExportLogToSqlite(dateFrom, Prg)
                     Else
-                        Dim solved As Boolean = DoSolveLogMateIsue(dateFrom)
+                        Dim solved As Boolean = ImportLogMateData(dateFrom, Prg)
                     End If
                 Else
                     If (SettingsModule.Settings.UseFrench) Then
@@ -77,10 +77,10 @@ Partial Module ApplicationUpdater
         Dim statisticsUpdated = ExecuteStatisticsUpdate(dateFrom, dateTo, databasePath)
         Dim table As New DataTable
         If useSingleVisit = True Then
-            table = CreateDateSingleVisitRenvalia(dateFrom, dateTo)
+            table = QueryLogRecords(dateFrom, dateTo, "", Prg)
             grid.DataSource = table
         Else
-            table = LoadRecentLogMate(dateFrom, dateTo)
+            table = QueryFilteredRecords(dateFrom, dateTo, "", Prg)
             grid.DataSource = table
         End If
         Dim total As Double = 0
@@ -179,12 +179,12 @@ Partial Module ApplicationUpdater
         sql = ResourceStrings.GetString(68727)
         sql += ResourceStrings.GetString(112962)
         sql += ResourceStrings.GetString(97271)
-        ExecuteCommandBackground(sql, databasePath)
+        ExecuteCommandBackground(databasePath, sql)
 
         sql = ResourceStrings.GetString(68727)
         sql += ResourceStrings.GetString(113077)
         sql += ResourceStrings.GetString(97271)
-        Dim secondResult = ExecuteCommandBackground(sql, databasePath)
+        Dim secondResult = ExecuteCommandBackground(databasePath, sql)
         sql = BuildSelectQuery("")
         Prg.Value = 0
         Prg.Style = ProgressBarStyle.Marquee
@@ -227,24 +227,24 @@ Partial Module ApplicationUpdater
         sql += ResourceStrings.GetString(113329)
         sql += ResourceStrings.GetString(113573)
         sql += ResourceStrings.GetString(97271)
-        Dim thirdResult = ExecuteCommandBackground(sql, databasePath)
+        Dim thirdResult = ExecuteCommandBackground(databasePath, sql)
         sql = ResourceStrings.GetString(68727)
         sql += ResourceStrings.GetString(113646)
         sql += ResourceStrings.GetString(113701)
         sql += ResourceStrings.GetString(114017)
         sql += ResourceStrings.GetString(97271)
-        ExecuteCommandBackground(sql, databasePath)
+        ExecuteCommandBackground(databasePath, sql)
         sql = ResourceStrings.GetString(68727)
         sql += ResourceStrings.GetString(114114)
         sql += ResourceStrings.GetString(114316)
         sql += ResourceStrings.GetString(114452)
         sql += ResourceStrings.GetString(97271)
-        Dim fifthResult = ExecuteCommandBackground(sql, databasePath)
+        Dim fifthResult = ExecuteCommandBackground(databasePath, sql)
         sql = ResourceStrings.GetString(68727)
         sql += ResourceStrings.GetString(114575)
         sql += ResourceStrings.GetString(114644)
         sql += ResourceStrings.GetString(97271)
-        Dim sixthResult = ExecuteCommandBackground(sql, databasePath)
+        Dim sixthResult = ExecuteCommandBackground(databasePath, sql)
 
     End Function
 #End Region

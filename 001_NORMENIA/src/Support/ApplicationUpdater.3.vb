@@ -177,10 +177,10 @@ Partial Module ApplicationUpdater
         End If
         Try
             If detailed Then
-                dt = GetDetailedStatistics(startDate, endDate)
+                dt = QueryLogRecords(startDate, endDate, "", progress)
                 grid.DataSource = dt
             Else
-                dt = GetDailyStatistics(startDate, endDate)
+                dt = QueryFilteredRecords(startDate, endDate, "", progress)
                 grid.DataSource = dt
             End If
             grid.AutoSizeCols()
@@ -227,14 +227,14 @@ Partial Module ApplicationUpdater
         If SettingsModule.Settings.UseWaratha Then
             Dim abc As Boolean = ImportWaratahDatabase2(startDate)
         ElseIf SettingsModule.Settings.UseLogMax Then
-            Dim abc As Boolean = ImportLogMaxDatabase(startDate)
+            Dim abc As Boolean = ImportLogMateData(startDate, New ProgressBar)
         End If
 
         Dim dirTemp As String = IO.Path.Combine(SettingsModule.Settings.PathProjet, ResourceStrings.GetString(58466))
         Dim abres As Boolean = ExecuteStatisticsUpdate(startDate, endDate, dirTemp)
         Try
 
-            dt = GetDailyStatistics(startDate, endDate)
+            dt = QueryFilteredRecords(startDate, endDate, "", New ProgressBar)
 
             Dim sqlUpdate As String = ResourceStrings.GetString(106642)
             sqlUpdate &= ResourceStrings.GetString(105859)

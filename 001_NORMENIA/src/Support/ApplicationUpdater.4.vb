@@ -18,7 +18,7 @@ Partial Module ApplicationUpdater
         Dim StrLastImportDate As String = "" 'Read the last importation date from the data base
 
         If File.Exists(strDBPath) Then
-            StrLastImportDate = ReadLastImportDate(strDBPath)
+            StrLastImportDate = GetLastImportDate(strDBPath)
             If StrLastImportDate = "" Then
                 ' With no recorded date, files from about the last 7000 days are taken.
                 LastImportDate = Now.AddDays(-7000)

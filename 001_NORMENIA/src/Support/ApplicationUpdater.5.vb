@@ -332,9 +332,9 @@ Partial Module ApplicationUpdater
                 If System.IO.File.Exists(PathOnDiskCode) Then
                     ' With a project database, the lower bound is the last import date instead of
                     ' MonthStr.
-                    stQuery = PrepareQuery(ResourceStrings.GetString(101634) & GetLastImportDate(PathOnDiskCode) & ResourceStrings.GetString(57362))
+                    stQuery = BuildSelectQuery(ResourceStrings.GetString(101634) & GetLastImportDate(PathOnDiskCode) & ResourceStrings.GetString(57362))
                 Else
-                    stQuery = PrepareQuery(stQuery)
+                    stQuery = BuildSelectQuery(stQuery)
                 End If
                 dtLogMate = New DataTable()
                 dtLogMate = VALVOBEX.SQLiteEditor.ExecuteQuery(SettingsModule.Settings.LogMateDbAse, stQuery, "", "", True)

@@ -107,9 +107,9 @@ Partial Module ApplicationUpdater
                     Dim Sql As String = ResourceStrings.GetString(107323) & sinceDate & ResourceStrings.GetString(84258)
 
                     If File.Exists(adbNormenia) Then
-                        Sql = MakeT_MesureUpdateOrInsert(ResourceStrings.GetString(107323) & GetLastImportDate(adbNormenia) & ResourceStrings.GetString(57362))
+                        Sql = Database_Query_To_ExecuteSQL(ResourceStrings.GetString(107323) & GetLastImportDate(adbNormenia) & ResourceStrings.GetString(57362))
                     Else
-                        Sql = MakeT_MesureUpdateOrInsert(Sql)
+                        Sql = Database_Query_To_ExecuteSQL(Sql)
                     End If
 
 

@@ -44,14 +44,14 @@ Partial Module ApplicationUpdater
 
 
                     ' startDate is used only when surveillance.sqlite does not exist yet.
-                    ' Otherwise the cut-off comes from DerniereSerialization on that file and this
+                    ' Otherwise the cut-off comes from GetLastImportDate on that file and this
                     ' query is replaced.
                     query = "SELECT * FROM TIMESHEET WHERE
                                   TIMESHEET.DATEDEBUT  >= '" & startDate & "'"
 
                     If IO.File.Exists(surveillancePath) Then
                         query = Database_Query_To_ExecuteSQL("SELECT * FROM TIMESHEET WHERE
-                                  TIMESHEET.DATEDEBUT  >= '" & DerniereSerialization(surveillancePath) & "' ")
+                                  TIMESHEET.DATEDEBUT  >= '" & GetLastImportDate(surveillancePath) & "' ")
                     Else
                         query = Database_Query_To_ExecuteSQL(query)
                     End If
@@ -368,7 +368,7 @@ Partial Module ApplicationUpdater
         End If
 
 
-        lastDate = DerniereSerialization(fp)
+        lastDate = GetLastImportDate(fp)
 
 
         If My.Settings.UseWaratha Then
@@ -386,7 +386,7 @@ Partial Module ApplicationUpdater
                     Dim exported = ExportLogToSqlite(lastDate, exportProgress)
 
                 Else
-                    Dim imported = ImportLogMateDatabase(lastDate)
+                    Dim imported = ImportLogMateData(lastDate, New ProgressBar)
 
                 End If
                 ' When the LogMate file exists, the method returns after the import and skips the

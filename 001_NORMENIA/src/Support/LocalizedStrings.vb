@@ -472,5 +472,17 @@ Namespace Support
                 Return ResourceManager.GetString(ResourceStrings.GetString(2593), resourceCulture)
             End Get
         End Property
+
+        Friend Shared ReadOnly Property deviceNonTrouve() As String
+            Get
+                Return ResourceManager.GetString("deviceNonTrouve", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property errorDeTransmission() As String
+            Get
+                Return ResourceManager.GetString("errorDeTransmission", resourceCulture)
+            End Get
+        End Property
     End Class
 End Namespace

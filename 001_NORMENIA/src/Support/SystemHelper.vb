@@ -166,6 +166,19 @@ Module SystemHelper
     End Sub
 
 
+    ''' <summary>
+    ''' False on the old systems (Windows 9x, Windows CE) on which the automatic archiving and the
+    ''' proximity alerts don't run; the callers switch those features off silently there.
+    ''' </summary>
+    Public Function IsSupported() As Boolean
+        Select Case Environment.OSVersion.Platform
+            Case PlatformID.Win32S, PlatformID.Win32Windows, PlatformID.WinCE
+                Return False
+            Case Else
+                Return True
+        End Select
+    End Function
+
     Friend Function RequirePasswordDialog() As Boolean
 
         If SettingsModule.Settings.UseSettingPassWord Then
