@@ -23,9 +23,13 @@ Namespace My.Resources
             End Get
         End Property
 
+        ''' <summary>
+        ''' The culture of the look-ups: the thread's UI culture until one is set (uscSatView's designer
+        ''' reads it to build its fonts).
+        ''' </summary>
         Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
-                Return resourceCulture
+                Return If(resourceCulture, Global.System.Globalization.CultureInfo.CurrentUICulture)
             End Get
             Set(ByVal value As Global.System.Globalization.CultureInfo)
                 resourceCulture = value
