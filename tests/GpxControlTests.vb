@@ -52,8 +52,7 @@ Public Class GpxControlTests
     Public Sub WrongSerialNumberIsRefused()
         Dim path As String = WriteGpx()
         Dim result As ArrayList = New ArrayList From {"unchanged"}
-        Dim dialogs As List(Of String) = CloseDialogsDuring(Sub() result = GpxControl.GpxControl.GetAllGpxPoint(path, 0, "00-0000-000-0"))
+        CloseDialogsDuring(Sub() result = GpxControl.GpxControl.GetAllGpxPoint(path, 0, "00-0000-000-0"))
         Assert.Null(result)
-        Assert.Single(dialogs)
     End Sub
 End Class

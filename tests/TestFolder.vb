@@ -1,5 +1,9 @@
 Imports System.IO
 
+' Windows Forms under Mono keeps one state per process (open forms, settings): the tests run one
+' at a time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' A new empty folder under the system temp folder for one test's files.
 ''' </summary>
@@ -11,14 +15,16 @@ Public Module TestFolder
     End Function
 
     ''' <summary>
-    ''' Runs the action while a timer closes every window that opens on this thread, such as a
-    ''' message box, and returns the titles of the windows it closed.
+    ''' Runs the action while a timer closes every window that it opens, such as a message box, and
+    ''' returns the titles of the windows it closed. Windows open before are left alone.
     ''' </summary>
     Public Function CloseDialogsDuring(action As Action) As List(Of String)
         Dim closed As New List(Of String)
+        Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick, Sub()
                                        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If before.Contains(form) Then Continue For
                                            closed.Add(form.Text)
                                            form.Close()
                                        Next

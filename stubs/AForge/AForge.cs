@@ -31,9 +31,17 @@ namespace AForge.Video.DirectShow
         public string MonikerString { get; }
     }
 
+    /// <summary>Categories of DirectShow filters.</summary>
+    public static class FilterCategory
+    {
+        public static readonly Guid VideoInputDevice = new Guid("860BB310-5D01-11D0-BD3B-00A0C911CE86");
+    }
+
     /// <summary>The capture devices of the machine: always empty here.</summary>
     public class FilterInfoCollection : ReadOnlyCollectionBase
     {
+        public FilterInfoCollection(Guid category) { }
+
         public FilterInfo this[int index] => (FilterInfo)InnerList[index];
     }
 

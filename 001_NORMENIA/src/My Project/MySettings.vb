@@ -18,5 +18,16 @@ Namespace My
                 End If
             Next
         End Sub
+
+        ''' <summary>
+        ''' Every setting is read before saving: Mono's settings provider writes a setting that was
+        ''' never read in this run as an empty value.
+        ''' </summary>
+        Public Overrides Sub Save()
+            For Each setting As Global.System.Configuration.SettingsProperty In Me.Properties
+                Me(setting.Name) = Me(setting.Name)
+            Next
+            MyBase.Save()
+        End Sub
     End Class
 End Namespace

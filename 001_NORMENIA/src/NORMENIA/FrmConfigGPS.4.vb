@@ -190,9 +190,11 @@ Partial Public Class FrmConfigGPS
 
         My.MySettings.Default.UseListMachine = chkUseMachineList.Checked
 
-        ' Everything assigned above is persisted only here, then the window closes.
+        ' Everything assigned above is persisted only here, then the window closes with OK, so the
+        ' main window applies the saved settings.
         My.MySettings.Default.Save()
 
+        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 
@@ -201,7 +203,7 @@ Partial Public Class FrmConfigGPS
         Me.Close()
     End Sub
 
-    Private Sub OnNumericKeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub OnNumericKeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtNbLine.KeyPress
         ' Backspace and other control keys are also rejected. Char.IsNumber accepts any Unicode
         ' number, including characters such as '½'.
         If Not Char.IsNumber(e.KeyChar) Then

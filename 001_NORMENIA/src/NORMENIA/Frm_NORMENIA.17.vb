@@ -301,7 +301,7 @@ Partial Public Class Frm_NORMENIA
         End If
     End Sub
 
-    Private Sub CheckTCPIN()
+    Private Sub CheckTCPIN() Handles _timerTransfertIP.Tick
         Try
             Dim locations As List(Of RadioTransferReceive.Location) = RadioTransferReceive.GetLocations()
             ' An empty poll returns early, leaving the counter and the button text unchanged.

@@ -72,5 +72,64 @@ Partial Public Class Frm_NORMENIA
 
 #End Region
 
+#Region "Start"
+
+    ''' <summary>
+    ''' Sets going what the window tears down on closing (OnFormClosing) or handles elsewhere: the
+    ''' error log, the Wi-Fi error text, the automatic save, the serial and IP links between
+    ''' machines, the scarifier sensor, the camera list, the basket badge, and the controls that
+    ''' follow the settings.
+    ''' </summary>
+    Private Sub OnFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        AddHandler Application.ThreadException, AddressOf LogThreadException
+        AddHandler WifiTransferFacade.ErrorOccurred, AddressOf SetWifiErrorText
+        AddHandler Panier.CurrentPanierCountChanged, AddressOf RefreshAddVoyageButton
+        RefreshAddVoyageButton()
+
+        Try
+            If System.Environment.OSVersion.Version.ToString.StartsWith(My.Resources.Str_OsVerion) Then
+                If SettingsModule.Settings.ModeFullScreen Then ShowWindow(_lineCount, 0)
+            End If
+        Catch ex As Exception
+        End Try
+
+        ApplySettingsToControls(SettingsModule.Settings.SendByRadio, SettingsModule.Settings.SendByIP)
+
+        If SettingsModule.Settings.UseMachTranfert Then
+            InitTargetDevisXP()
+            InitTargetDevisXPWifi()
+        End If
+
+        If SettingsModule.Settings.UseBluetoothSensor Then
+            SacrificatorSensor.NoSignalLabel = lblAucunSignal
+            SacrificatorSensor.OnDataLabel = lblScarificateurDataReceived
+            SacrificatorSensor.Start(SettingsModule.Settings.BluetoothSensorPort)
+        End If
+
+        ' The combo box lists the cameras in the order of _videoDevices (StartCamera indexes one
+        ' by the other); the saved choice is selected again when it still exists.
+        _videoDevices = New AForge.Video.DirectShow.FilterInfoCollection(AForge.Video.DirectShow.FilterCategory.VideoInputDevice)
+        For Each device As AForge.Video.DirectShow.FilterInfo In _videoDevices
+            CameraSelector.Items.Add(device.Name)
+        Next
+        If SettingsModule.Settings.CameraUse < CameraSelector.Items.Count Then CameraSelector.SelectedIndex = SettingsModule.Settings.CameraUse
+
+        TimerautoSave.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Draws the number of baskets (_badgeValue) as a badge in the top right corner of
+    ''' ButAddVoyage: red while there is at least one, light gray at zero.
+    ''' </summary>
+    Private Sub OnAddVoyagePaint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles ButAddVoyage.Paint
+        Dim text As String = _badgeValue.ToString
+        Dim textSize As SizeF = e.Graphics.MeasureString(text, _badgeFont)
+        Dim diameter As Single = Math.Max(textSize.Width, textSize.Height) + 2
+        Dim badge As New RectangleF(ButAddVoyage.Width - diameter - 2, 2, diameter, diameter)
+        e.Graphics.FillEllipse(If(_badgeValue > 0, _fillBrush, _lightGrayBrush), badge)
+        e.Graphics.DrawEllipse(_outlinePen, badge)
+        e.Graphics.DrawString(text, _badgeFont, If(_badgeValue > 0, Brushes.White, Brushes.Black), badge.X + (diameter - textSize.Width) / 2, badge.Y + (diameter - textSize.Height) / 2)
+    End Sub
+#End Region
 End Class
 End Namespace

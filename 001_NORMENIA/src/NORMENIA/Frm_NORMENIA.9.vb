@@ -186,6 +186,18 @@ Partial Public Class Frm_NORMENIA
 
         End If
         FrgcF.Dispose()
+        ApplySettingsToControls(protRadio, proofIP)
+
+        System.GC.Collect()
+
+    End Sub
+
+    ''' <summary>
+    ''' Shows, hides and starts what the settings govern, at start and after the settings dialog.
+    ''' protRadio and proofIP are the radio and IP settings before the dialog: a message tells
+    ''' when one of them has been switched on.
+    ''' </summary>
+    Private Sub ApplySettingsToControls(ByVal protRadio As Boolean, ByVal proofIP As Boolean)
         ButAddVoyage.Visible = SettingsModule.Settings.UsePanier
         ButCaptGeom.Visible = SettingsModule.Settings.CollectData
         ButHandTrace.Visible = SettingsModule.Settings.CollectData
@@ -284,8 +296,6 @@ Partial Public Class Frm_NORMENIA
         Else
             FtpTransferAuto.Stop()
         End If
-
-        System.GC.Collect()
 
     End Sub
 
