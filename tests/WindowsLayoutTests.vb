@@ -21,6 +21,11 @@ Public Class WindowsLayoutTests
         End Select
     End Function
 
+    ''' <summary>
+    ''' FrmPanierStatistics is left out: its constructor reads the baskets with SQL hidden behind
+    ''' ResourceStrings and fails, and Mono then ends the process when it finalizes the half-built
+    ''' window.
+    ''' </summary>
     <Fact>
     Public Sub EveryWindowOpensWithItsLayout()
         Support.SettingsModule.Settings.LastOpen = "Projet"
@@ -29,7 +34,7 @@ Public Class WindowsLayoutTests
             "FrmAddJPG", "FrmBufferSetting", "FrmChoixGPS", "FrmConfig_Panier", "FrmCopyDatatoProject", "FrmDelLineorPoint",
             "FrmDeleteTrack", "FrmDownloadProject", "FrmExportData", "FrmFrequence", "FrmImportData", "FrmListMachine",
             "FrmListePort", "FrmMapFromStick", "FrmNewMap", "FrmOpenMap", "FrmOpera_Trav", "FrmOperateur", "FrmPanier",
-            "FrmPanierConfig", "FrmPanierDestination", "FrmPanierStatistics", "FrmPasssWord", "FrmPourcEss",
+            "FrmPanierConfig", "FrmPanierDestination", "FrmPasssWord", "FrmPourcEss",
             "FrmRapportScarifiage", "FrmRotation", "FrmSeePhoto", "FrmSetPolygon", "FrmSetPolyline", "FrmSetTransertStatus",
             "FrmSetWaypoint", "FrmStatHData", "FrmSuiviVolume", "FrmTransfertFTP", "FrmTransfertMachine",
             "FrmTransfertWindows", "FrmUSBStick", "FrmUser", "FrmVerifLong", "FrmWait", "FrmZoomTo", "Frm_Choix_Mesure",
@@ -59,7 +64,7 @@ Public Class WindowsLayoutTests
                                            layoutErrors.Add(type.Name & ": " & ex.ToString())
                                        End Try
                                    End Sub)
-                Assert.True(window IsNot Nothing OrElse type.Name = "FrmPanierStatistics", type.Name)
+                Assert.True(window IsNot Nothing, type.Name)
             Next
         Finally
             RemoveHandler Application.ThreadException, handler

@@ -84,7 +84,6 @@ Partial Public Class Frm_NORMENIA
         AddHandler Application.ThreadException, AddressOf LogThreadException
         AddHandler WifiTransferFacade.ErrorOccurred, AddressOf SetWifiErrorText
         AddHandler Panier.CurrentPanierCountChanged, AddressOf RefreshAddVoyageButton
-        RefreshAddVoyageButton()
 
         Try
             If System.Environment.OSVersion.Version.ToString.StartsWith(My.Resources.Str_OsVerion) Then
@@ -115,6 +114,7 @@ Partial Public Class Frm_NORMENIA
         If SettingsModule.Settings.CameraUse < CameraSelector.Items.Count Then CameraSelector.SelectedIndex = SettingsModule.Settings.CameraUse
 
         TimerautoSave.Start()
+        RefreshAddVoyageButton()
     End Sub
 
     ''' <summary>

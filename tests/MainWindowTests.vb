@@ -1,0 +1,81 @@
+Imports System.IO
+Imports ESRI.ArcGIS.Mobile.FeatureCaching
+Imports NORMENIA
+Imports Xunit
+
+''' <summary>
+''' The main window, started as the program starts it, and a project opened behind the licence
+''' check.
+''' </summary>
+Public Class MainWindowTests
+
+    ''' <summary>
+    ''' Opens the project folder the way Frm_NORMENIA.OpenProject does once its licence check has
+    ''' passed: the cache of the folder, on the map, wrapped in the project's map.
+    ''' </summary>
+    Private Shared Sub OpenProjectBehindLicenceCheck(main As Frm_NORMENIA, projectFolder As String)
+        main.Map1.MapLayers.Clear()
+        main.MobileCache1.StoragePath = projectFolder
+        main.MobileCache1.Open()
+        main.Map1.MapLayers.Add(main.MobileCache1)
+        main._valvobexMobileMap = New ValvobexMobileMap(main.MobileCache1, main.Map1, main, main.Timer1)
+    End Sub
+
+    <Fact>
+    Public Sub MainWindowStartsWithToolbarAndMapAndCloses()
+        Support.SettingsModule.Settings.UsePanier = True
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            Application.DoEvents()
+
+            Assert.True(main.ToolStrip1.Visible, "toolbar")
+            Assert.Contains(main.But_Open, main.ToolStrip1.Items.Cast(Of ToolStripItem))
+            Assert.Contains(main.MnuAction, main.ToolStrip1.Items.Cast(Of ToolStripItem))
+            Assert.True(main.Map1.Visible, "map")
+            Assert.True(main.Map1.Width > 0 AndAlso main.Map1.Height > 0)
+            ' What the start sets going: the automatic save, and the controls that follow the
+            ' settings (the basket button follows UsePanier).
+            Assert.True(main.TimerautoSave.Enabled, "automatic save")
+            Assert.True(main.ButAddVoyage.Visible, "basket")
+        Finally
+            main.Close()
+        End Try
+        Assert.True(main.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub ProjectFromTheTemplateShowsItsLayersOnTheMap()
+        Dim projects As String = NewFolder()
+        Support.SettingsModule.Settings.PathProjet = projects
+        Dim template As String = Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
+        Dim project As String = Path.Combine(projects, "Parcelle")
+        Directory.CreateDirectory(project)
+        For Each file As String In Directory.GetFiles(template)
+            IO.File.Copy(file, Path.Combine(project, Path.GetFileName(file)))
+        Next
+
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            OpenProjectBehindLicenceCheck(main, project)
+
+            Assert.True(main.MobileCache1.IsOpen)
+            Assert.Equal(1, main.Map1.MapLayers.Count)
+            Dim layers As List(Of String) = main._valvobexMobileMap.GetListOfLayers().Select(Function(l) l.Name).ToList()
+            Assert.Contains("wpts", layers)
+            Assert.Contains("Traces", layers)
+            Assert.Contains("Gps Trail", layers)
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LicenceCheckRefusesWithoutAKey()
+        Dim accepted As Boolean = True
+        Dim dialogs As List(Of String) = CloseDialogsDuring(Sub() accepted = NORMENIA.VALVOBEXLicense.LicenseManager.NewVerifValvobexLicence(True, True))
+        Assert.False(accepted)
+        Assert.NotEmpty(dialogs)
+    End Sub
+End Class
