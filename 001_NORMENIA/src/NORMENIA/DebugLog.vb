@@ -1,73 +1,22 @@
-Imports System.IO
-Imports System.Threading
-Imports Support
-
 Namespace NORMENIA
 ''' <summary>
 ''' Writes the positions received from the other machines (serial radio or IP link) into
 ''' PathProjet\Fichier\&lt;ImportWifi&gt;\Wpts_Joint_ALL.txt, the file that ImportWifiTrack reads
-''' (first line a header, then one position per line). AddLine only queues the line; a background
-''' thread appends the queue every second, so the receiving thread is not held up.
+''' (first line a header, then one position per line).
 ''' </summary>
 Public Class DebugLog
 
-    Private Shared ReadOnly _lines As New List(Of String)
-    Private Shared _isRunning As Boolean
+    Private Shared ReadOnly _writer As New QueuedLineWriter("Wpts_Joint_ALL.txt", "Wpts_Joint_ALL")
 
     Public Shared Sub AddLine(ByVal line As String)
-        SyncLock _lines
-            _lines.Add(line)
-            If Not _isRunning Then
-                _isRunning = True
-                Dim writer As New Thread(AddressOf WriteLoop)
-                writer.IsBackground = True
-                writer.Start()
-            End If
-        End SyncLock
+        _writer.AddLine(line)
     End Sub
 
     ''' <summary>
     ''' Writes what is still queued and stops the background thread.
     ''' </summary>
     Public Shared Sub Stop2()
-        SyncLock _lines
-            _isRunning = False
-        End SyncLock
-        WriteLines()
-    End Sub
-
-    Private Shared Sub WriteLoop()
-        While _isRunning
-            Thread.Sleep(1000)
-            WriteLines()
-        End While
-    End Sub
-
-    Private Shared Sub WriteLines()
-        SyncLock _lines
-            If _lines.Count = 0 Then Exit Sub
-            Try
-                ' Same path as ImportWifiTrack builds it.
-                Dim fileName As String = SettingsModule.Settings.PathProjet & "\Fichier\" & System.IO.Path.Combine(SettingsModule.Settings.ImportWifi, "Wpts_Joint_ALL.txt")
-                Dim dirName As String = Path.GetDirectoryName(fileName)
-                If Not Directory.Exists(dirName) Then
-                    Directory.CreateDirectory(dirName)
-                End If
-                Dim isNew As Boolean = Not File.Exists(fileName)
-                ' ReadWrite sharing, as ImportWifiTrack reads it, so neither side blocks the other.
-                Using sw As New StreamWriter(New FileStream(fileName, FileMode.Append, FileAccess.Write, FileShare.ReadWrite))
-                    If isNew Then
-                        sw.WriteLine("Wpts_Joint_ALL " & Now.ToString("yyyy-MM-dd HH:mm:ss"))
-                    End If
-                    For Each line As String In _lines
-                        sw.WriteLine(line)
-                    Next
-                End Using
-                _lines.Clear()
-            Catch ex As Exception
-                ' The lines stay queued and are written on the next pass.
-            End Try
-        End SyncLock
+        _writer.Stop()
     End Sub
 
 End Class
