@@ -139,39 +139,31 @@ Public Class WifiTransferReceive
     End Function
 
     Private Function ReceiveLong(sockWait As Socket) As Long
-        Dim byteCount As Int32 = 0
-        Dim bytes As Byte() = New Byte(WifiTransfer.FILE_SIZE_LENGTH - 1) {}
-        Dim remaining As Int32 = WifiTransfer.FILE_SIZE_LENGTH
-
-        While remaining <> 0
-            byteCount = sockWait.Receive(bytes, WifiTransfer.FILE_SIZE_LENGTH - remaining, remaining, SocketFlags.None)
-            If byteCount = 0 Then
-                Throw New IOException("Connection closed")
-            End If
-            remaining -= byteCount
-        End While
-
         ' WifiTransferSend sends BitConverter.GetBytes(size) as it is (not its reversed copy), so
         ' the bytes are read back in the same order.
-        Return BitConverter.ToInt64(bytes, 0)
-
+        Return BitConverter.ToInt64(ReceiveBytes(sockWait, WifiTransfer.FILE_SIZE_LENGTH), 0)
     End Function
 
     Private Function ReceiveString(sockWait As Socket) As String
-        Dim byteCount As Int32 = 0
-        Dim bytes() As Byte = New Byte(WifiTransfer.FILE_NAME_LENGTH - 1) {}
-        Dim remaining As Int32 = WifiTransfer.FILE_NAME_LENGTH
+        Return Encoding.UTF8.GetString(ReceiveBytes(sockWait, WifiTransfer.FILE_NAME_LENGTH)).TrimEnd(ChrW(0))
+    End Function
+
+    ''' <summary>
+    ''' Receives exactly length bytes; a connection closed before that is an error.
+    ''' </summary>
+    Private Function ReceiveBytes(sockWait As Socket, length As Int32) As Byte()
+        Dim bytes As Byte() = New Byte(length - 1) {}
+        Dim remaining As Int32 = length
 
         While remaining <> 0
-            byteCount = sockWait.Receive(bytes, WifiTransfer.FILE_NAME_LENGTH - remaining, remaining, SocketFlags.None)
+            Dim byteCount As Int32 = sockWait.Receive(bytes, length - remaining, remaining, SocketFlags.None)
             If byteCount = 0 Then
                 Throw New IOException("Connection closed")
             End If
             remaining -= byteCount
         End While
 
-        Return Encoding.UTF8.GetString(bytes).TrimEnd(ChrW(0))
-
+        Return bytes
     End Function
 
     Private Function ReceiveFile(size As Long, filename As String, socket As Socket) As String
