@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports ESRI.ArcGIS.Mobile.FeatureCaching
 Imports NORMENIA
 Imports Xunit
@@ -77,5 +78,66 @@ Public Class MainWindowTests
         Dim dialogs As List(Of String) = CloseDialogsDuring(Sub() accepted = NORMENIA.VALVOBEXLicense.LicenseManager.NewVerifValvobexLicence(True, True))
         Assert.False(accepted)
         Assert.NotEmpty(dialogs)
+    End Sub
+
+    Private Shared Sub CallPrivate(main As Frm_NORMENIA, method As String)
+        GetType(Frm_NORMENIA).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, New Object() {Nothing, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub BasketTimerFailureGoesToTheCrashLogAndTheWindowStaysOpen()
+        Support.SettingsModule.Settings.PathProjet = NewFolder()
+        Support.SettingsModule.Settings.UsePanier = True
+        Dim crashLog As String = Path.Combine(Support.SettingsModule.Settings.PathProjet, "CrashLog.txt")
+        Dim timer As Timer = CType(GetType(Panier).GetProperty("_timer", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Timer)
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            Application.DoEvents()
+            IO.File.Delete(crashLog)
+            ' The basket count's SQL is a hidden string, so each tick of its timer fails.
+            timer.Interval = 50
+            Dim until As Date = Date.Now.AddSeconds(1)
+            While Date.Now < until
+                Application.DoEvents()
+            End While
+            Assert.False(main.IsDisposed)
+            Assert.True(IO.File.Exists(crashLog), "crash log")
+            Assert.Contains("Panier", IO.File.ReadAllText(crashLog))
+        Finally
+            timer.Interval = 60000
+            main.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SettingsWindowOpensFromTheMainWindowsHandler()
+        Support.SettingsModule.Settings.UseSettingPassWord = False
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            Dim opened As List(Of String) = CloseDialogsDuring(Sub() CallPrivate(main, "ApplyMainFormSettings"))
+            Assert.Contains("Paramètres", opened)
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ResetPutsAChangedSettingBackToItsDefault()
+        Dim projects As String = Support.SettingsModule.Settings.PathProjet
+        Support.SettingsModule.Settings.IdMAchine = "VE2"
+        Support.SettingsModule.Settings.Save()
+        Using main As New Frm_NORMENIA
+            ' The tests' application domain has no entry assembly: Application.Restart refuses, and
+            ' the handler shows that error where the program would restart.
+            CloseDialogsDuring(Sub() CallPrivate(main, "ResetSettingsAndRestart"))
+        End Using
+        Support.SettingsModule.Settings.Reload()
+        Try
+            Assert.Equal(CStr(Support.SettingsModule.Settings.Properties("IdMAchine").DefaultValue), Support.SettingsModule.Settings.IdMAchine)
+        Finally
+            Support.SettingsModule.Settings.PathProjet = projects
+        End Try
     End Sub
 End Class

@@ -257,7 +257,19 @@ Partial Public Class Frm_NORMENIA
         Return strRequete
     End Function
 
-    Private Sub OnArchiveTick(ByVal sender As Object, ByVal e As EventArgs) Handles TimerautoSave.Tick
+    ''' <summary>
+    ''' A failure of the archive tick goes to the program's thread-exception handling, as a timer's
+    ''' does on Windows.
+    ''' </summary>
+    Private Sub OnArchiveTimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles TimerautoSave.Tick
+        Try
+            OnArchiveTick(sender, e)
+        Catch ex As Exception
+            Application.OnThreadException(ex)
+        End Try
+    End Sub
+
+    Private Sub OnArchiveTick(ByVal sender As Object, ByVal e As EventArgs)
 
 
         If Settings.UseArchAuto Then

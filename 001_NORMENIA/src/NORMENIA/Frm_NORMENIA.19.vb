@@ -189,12 +189,14 @@ Partial Public Class Frm_NORMENIA
         End If
 
         Try
-            ' PerUserRoamingAndLocal resolves to the per-user local settings file; deleting it and
-            ' restarting makes the settings load from their defaults.
+            ' PerUserRoamingAndLocal names the per-user local settings file on Windows; under Mono
+            ' the settings provider keeps another file, which Reset writes back to the defaults.
+            ' Either way the restarted program loads its settings' defaults.
             Dim config As System.Configuration.Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.PerUserRoamingAndLocal)
             Dim filename As String = config.FilePath
             Try
                 IO.File.Delete(filename)
+                SettingsModule.Settings.Reset()
                 If SettingsModule.Settings.UseFrench Then
                     MsgBox(ResourceStrings.GetString(77168), MsgBoxStyle.Information, ResourceStrings.GetString(77354))
                 Else

@@ -52,13 +52,18 @@ Partial Public Class Frm_NORMENIA
     End Sub
 
     Private Sub UpdatePowerButtonVisibility()
-        ' Offline means running on battery; Online and Unknown both hide the button.
-        Select Case SystemInformation.PowerStatus.PowerLineStatus
-            Case PowerLineStatus.Offline
-                ButPower.Visible = True
-            Case Else
-                ButPower.Visible = False
-        End Select
+        ' Offline means running on battery; Online and Unknown both hide the button, and so does a
+        ' status that can't be read (Mono doesn't implement it).
+        Try
+            Select Case SystemInformation.PowerStatus.PowerLineStatus
+                Case PowerLineStatus.Offline
+                    ButPower.Visible = True
+                Case Else
+                    ButPower.Visible = False
+            End Select
+        Catch ex As NotImplementedException
+            ButPower.Visible = False
+        End Try
     End Sub
 
     Private Sub OnEnumerationProgress(CurrentVal As Int32, MaxVal As Int32)

@@ -30,7 +30,12 @@ Public Class Panier
     ''' </summary>
     Private Shared Sub EnsureCurrentCountUpdated() Handles _timer.Tick
         If CurrentPanierDay <> Date.Now.Date Then
-            UpdateCurrentPaniereCount()
+            ' A failure goes to the program's thread-exception handling, as a timer's does on Windows.
+            Try
+                UpdateCurrentPaniereCount()
+            Catch ex As Exception
+                Application.OnThreadException(ex)
+            End Try
         End If
     End Sub
 
