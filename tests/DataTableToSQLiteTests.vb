@@ -44,4 +44,31 @@ Public Class DataTableToSQLiteTests
         Dim copy As New DataTableToSQLite.DataTableToSQLite(New DataTable, "", IO.Path.Combine(NewFolder(), "x.db"))
         Assert.Throws(Of ArgumentNullException)(Sub() copy.Start())
     End Sub
+
+    <Fact>
+    Public Sub CopiesAColumnWhoseNameHoldsASpace()
+        Dim path As String = IO.Path.Combine(NewFolder(), "arbres.db")
+        Dim table As New DataTable
+        table.Columns.Add("Nom arbre", GetType(String))
+        table.Columns.Add("Hauteur", GetType(Double))
+        table.Rows.Add("Sapin", 21.5)
+
+        Dim copy As New DataTableToSQLite.DataTableToSQLite(table, "ARBRES", path)
+        copy.Start()
+        Dim deadline As Date = Now.AddSeconds(30)
+        Do Until copy.IsFinished() OrElse Now > deadline
+            Application.DoEvents()
+        Loop
+
+        Assert.True(copy.IsFinished())
+        Using connection As New SQLiteConnection("Data Source=" & path)
+            connection.Open()
+            Using reader = New SQLiteCommand("SELECT ""Nom arbre"", Hauteur FROM ARBRES", connection).ExecuteReader()
+                Assert.True(reader.Read())
+                Assert.Equal("Sapin", reader.GetString(0))
+                Assert.Equal(21.5, reader.GetDouble(1))
+                Assert.False(reader.Read())
+            End Using
+        End Using
+    End Sub
 End Class

@@ -118,7 +118,7 @@ Public Class DataTableToSQLite
                     ' Column names and parameter names come from the same list, so each value
                     ' lines up with its column by position.
                     Dim sqliteColumnNames As String = String.Join(", ", (From columnName In columnNames Select QuoteIdentifier(columnName)).ToArray())
-                    Dim sqliteParameterNames As String = String.Join(", ", (From columnName In columnNames Select "@" & columnName).ToArray())
+                    Dim sqliteParameterNames As String = String.Join(", ", (From columnName In columnNames Select "@p" & columnNames.IndexOf(columnName)).ToArray())
                     Dim sqliteInsertCommand As String = String.Format("INSERT INTO {0}({1}) VALUES ({2});", QuoteIdentifier(_tableName), sqliteColumnNames, sqliteParameterNames)
                     ' All inserts share one transaction. If any row fails, the transaction is
                     ' disposed without Commit and none of the rows are kept.
@@ -135,7 +135,7 @@ Public Class DataTableToSQLite
                             sqliteInsertCmd.Parameters.Clear()
 
                             For Each column As DataColumn In _dataTable.Columns
-                                sqliteInsertCmd.Parameters.AddWithValue("@" & column.ColumnName, dataRow(column.ColumnName))
+                                sqliteInsertCmd.Parameters.AddWithValue("@p" & column.Ordinal, dataRow(column.ColumnName))
                             Next
 
                             sqliteInsertCmd.ExecuteNonQuery()
