@@ -114,14 +114,39 @@ Public Class AccelerometerTests
             Click(reloaded, "btnShowData_Click")
             Dim view As Form = Assert.Single(Application.OpenForms.Cast(Of Form)().Except(before))
             Try
-                Dim table As DataTable = Assert.IsType(Of DataTable)(view.Controls.OfType(Of DataGridView)().Single().DataSource)
+                Dim grid As DataGridView = view.Controls.OfType(Of DataGridView)().Single()
+                Dim table As DataTable = Assert.IsType(Of DataTable)(grid.DataSource)
                 Assert.Equal({"newer", "newer"}, table.Rows.Cast(Of DataRow)().Select(Function(row) CStr(row("machine"))))
+                ' The grid itself shows every column and both rows, sized to their cells.
+                Application.DoEvents()
+                Assert.Equal(20, grid.Columns.Count)
+                Assert.Equal({"newer", "newer"}, grid.Rows.Cast(Of DataGridViewRow)().Where(Function(row) Not row.IsNewRow).Select(Function(row) CStr(row.Cells("machine").Value)))
             Finally
                 view.Dispose()
             End Try
         Finally
             manager.Dispose()
             reloaded.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ManagerLoadsBeforeTheServiceHasWrittenToTheEventLog()
+        ' A log folder where no Application log exists yet.
+        Dim logType As String = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE")
+        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & NewFolder())
+        Dim errors As New List(Of Exception)
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(sender, e) errors.Add(e.Exception)
+        AddHandler Application.ThreadException, onError
+        Dim manager As New Form1()
+        Try
+            manager.Show()
+            Assert.Empty(errors)
+            Assert.Empty(Member(Of ListBox)(manager, "ListBox1").Items)
+        Finally
+            manager.Dispose()
+            RemoveHandler Application.ThreadException, onError
+            Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", logType)
         End Try
     End Sub
 

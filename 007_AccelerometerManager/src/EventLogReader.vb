@@ -58,6 +58,8 @@ Namespace Global.System.Diagnostics.Eventing.Reader
         Private ReadOnly _records As New Queue(Of EventRecord)
 
         Public Sub New(eventQuery As EventLogQuery)
+            ' No log yet (nothing has written to it): no records.
+            If Not EventLog.Exists(eventQuery.Path) Then Return
             Using log As New EventLog(eventQuery.Path)
                 For Each entry As EventLogEntry In log.Entries
                     If eventQuery.ProviderName Is Nothing OrElse entry.Source = eventQuery.ProviderName Then

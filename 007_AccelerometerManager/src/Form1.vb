@@ -308,7 +308,6 @@ Public Class Form1
             dtg.DataSource = GetDataTable()
             dtg.ReadOnly = True
             dtg.Dock = DockStyle.Fill
-            dtg.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
 
             frm.Controls.Add(dtg)
 
@@ -319,6 +318,8 @@ Public Class Form1
             frm.Top = (Screen.PrimaryScreen.WorkingArea.Top + Screen.PrimaryScreen.WorkingArea.Height) / 4
             frm.Left = (Screen.PrimaryScreen.WorkingArea.Left + Screen.PrimaryScreen.WorkingArea.Width) / 4
             frm.Show()
+            ' Set once shown: Mono's grid throws when it sizes columns to their cells while it binds.
+            dtg.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
 
         Catch ex As Exception
             MsgBox(ex.Message)
