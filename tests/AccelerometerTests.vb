@@ -79,6 +79,41 @@ Public Class AccelerometerTests
     End Sub
 
     <Fact>
+    Public Sub ServiceReadsAMachineNameChangedBetweenTwoTicks()
+        Dim folder As String = NewFolder()
+        Using key As RegistryKey = ServiceKey()
+            key.SetValue("databasePath", folder)
+            key.SetValue("machine", "VE1")
+            ' The longest interval 007 offers: the timer doesn't fire during the test.
+            key.SetValue("interval", 10000000)
+        End Using
+        ' The service runs in a domain of its own, as in its own process: Mono's registry cache
+        ' there is not this one's.
+        Dim service As AppDomain = AppDomain.CreateDomain("service", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Try
+            service.DoCallBack(AddressOf StartServiceAndTick)
+            Using key As RegistryKey = ServiceKey()
+                key.SetValue("machine", "VE2")
+            End Using
+            service.DoCallBack(AddressOf Tick)
+            service.DoCallBack(AddressOf StopService)
+        Finally
+            AppDomain.Unload(service)
+        End Try
+        Assert.Equal("VE1", Assert.Single(ReadRows(Path.Combine(folder, "VE1.accelerometer")).Rows)("machine"))
+        Assert.Equal("VE2", Assert.Single(ReadRows(Path.Combine(folder, "VE2.accelerometer")).Rows)("machine"))
+    End Sub
+
+    Private Shared Sub StartServiceAndTick()
+        GetType(Service.AccelerometerService).GetMethod("OnStart", Flags).Invoke(New Service.AccelerometerService(), {New String() {}})
+        Tick()
+    End Sub
+
+    Private Shared Sub StopService()
+        GetType(Service.AccelerometerService).GetMethod("OnStop", Flags).Invoke(New Service.AccelerometerService(), Nothing)
+    End Sub
+
+    <Fact>
     Public Sub ManagerSavesItsSettingsAndItsDataViewReadsTheNewestFile()
         Dim folder As String = NewFolder()
         Dim older As String = Path.Combine(folder, "older.accelerometer")

@@ -89,9 +89,12 @@ Public Class Logging
             End If
 
             ' Read again on every tick, so registry changes to the folder or machine name take
-            ' effect without a restart.
-            _outputFolder = CType(My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE", True).CreateSubKey("VALVOBEX").CreateSubKey("ACCELEROMETER").GetValue("databasePath"), String)
-            _machine = CType(My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE", True).CreateSubKey("VALVOBEX").CreateSubKey("ACCELEROMETER").GetValue("machine"), String)
+            ' effect without a restart. The keys are closed once read: Mono keeps an open key's
+            ' values cached.
+            Using software = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE", True), valvobex = software.CreateSubKey("VALVOBEX"), key = valvobex.CreateSubKey("ACCELEROMETER")
+                _outputFolder = CType(key.GetValue("databasePath"), String)
+                _machine = CType(key.GetValue("machine"), String)
+            End Using
             ' Counts are reset on read, so each row covers only the interval since the
             ' previous tick.
             Dim shake As Accelerometer.Shake = Accelerometer.GetAccelerometerShakesAndReset()
