@@ -100,8 +100,8 @@ Public Class AccelerometerTests
         Finally
             AppDomain.Unload(service)
         End Try
-        Assert.Equal("VE1", Assert.Single(ReadRows(Path.Combine(folder, "VE1.accelerometer")).Rows)("machine"))
-        Assert.Equal("VE2", Assert.Single(ReadRows(Path.Combine(folder, "VE2.accelerometer")).Rows)("machine"))
+        Assert.Equal({"VE1"}, ReadRows(Path.Combine(folder, "VE1.accelerometer")).Rows.Cast(Of DataRow)().Select(Function(row) CStr(row("machine"))))
+        Assert.Equal({"VE2"}, ReadRows(Path.Combine(folder, "VE2.accelerometer")).Rows.Cast(Of DataRow)().Select(Function(row) CStr(row("machine"))))
     End Sub
 
     Private Shared Sub StartServiceAndTick()
