@@ -256,6 +256,16 @@ Public Class FrmConfigGPSTests
     End Sub
 
     <Fact>
+    Public Sub TransporterIdTakesUnderscoresForSpacesAndCanBeEmptied()
+        Using frm As New FrmConfigGPS
+            frm.TxtIdTransp.Text = "VE 2"
+            Assert.Equal("VE_2", frm.TxtIdTransp.Text)
+            frm.TxtIdTransp.Text = ""
+            Assert.Equal("", frm.TxtIdTransp.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FtpAccessLineFillsTheFtpBoxes()
         ArrangeSettings()
         Using frm As New FrmConfigGPS

@@ -93,11 +93,12 @@ Partial Public Class FrmConfigGPS
     ''' <summary>
     ''' Unlike the Abat field, this runs on every keystroke. Assigning Text inside its own
     ''' TextChanged handler raises the event again whenever the value differs. It settles only once
-    ''' remapping and the space replacement leave the text unchanged.
+    ''' remapping and the space replacement leave the text unchanged. An empty text stays "" (VB's
+    ''' Replace answers Nothing, which Mono's TextBox takes as a change, raising this without end).
     ''' </summary>
     Private Sub NormalizeTranspId(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtIdTransp.TextChanged
         TxtIdTransp.Text = RemapCharsForward(TxtIdTransp.Text)
-        TxtIdTransp.Text = Replace(TxtIdTransp.Text, " ", "_")
+        TxtIdTransp.Text = TxtIdTransp.Text.Replace(" ", "_")
 
     End Sub
 
