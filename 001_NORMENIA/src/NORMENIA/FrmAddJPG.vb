@@ -179,7 +179,7 @@ Public Class FrmAddJPG
         ' ================================================================================
         Dim pFileger As FileInfo
         For Each pFileger In pDir.GetFiles("*.jpeg")
-            mAlListJPGFiles.Add(pFileger.FullName)
+            If Not mAlListJPGFiles.Contains(pFileger.FullName) Then mAlListJPGFiles.Add(pFileger.FullName)
         Next
     End Sub
 
@@ -189,10 +189,13 @@ Public Class FrmAddJPG
         Dim tempAlDir As New ArrayList
         For Each pDirNext In pDirIn.GetDirectories()
             ' Folders whose access rules are protected (inheritance turned off) are skipped only
-            ' at the first level. Their subfolders are not tested this way.
-            If Not pDirNext.GetAccessControl().AreAccessRulesProtected Then
-                tempAlDir.Add(pDirNext)
-            End If
+            ' at the first level. Their subfolders are not tested this way. Where the rules can't
+            ' be read (Mono), the folder is read.
+            Try
+                If pDirNext.GetAccessControl().AreAccessRulesProtected Then Continue For
+            Catch ex As PlatformNotSupportedException
+            End Try
+            tempAlDir.Add(pDirNext)
         Next
 
         ' The search goes two levels below the given folder: its subfolders and their subfolders.
@@ -401,7 +404,7 @@ Public Class FrmAddJPG
             If Me.GrdProjet.GetCellCheck(ii, 2) = C1.Win.C1FlexGrid.CheckEnum.Checked Then
                 Try
                     'VALVOBEX-0274 cette ligne permet de vérifier si le fichier existe avant de le copier .
-                    pstrChaine = Me.GrdProjet.Item(ii, "FullName")
+                    pstrChaine = Me.GrdProjet.Item(ii, "LPath")
                     ' A .jpeg is copied alone, and a .jpg is copied with its .gts and .sfr. Copies
                     ' overwrite project files of the same name. If one copy throws, the rest of
                     ' that row is skipped silently and the loop goes on, and the closing message
@@ -476,7 +479,7 @@ Public Class FrmAddJPG
         Dim tempString As String
         For ii = 1 To Me.GrdDelete.Rows.Count - 1
             If Me.GrdDelete.GetCellCheck(ii, 2) = C1.Win.C1FlexGrid.CheckEnum.Checked Then
-                tempNomFichier = Me.GrdDelete.Item(ii, "FullName")
+                tempNomFichier = Me.GrdDelete.Item(ii, "LPath")
                 If System.IO.File.Exists(tempNomFichier) = False Then
                     Continue For
                 End If
