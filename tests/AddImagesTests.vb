@@ -8,16 +8,6 @@ Imports Xunit
 ''' </summary>
 Public Class AddImagesTests
 
-    ''' <summary>
-    ''' Opens the window as the main window does; its load looks for removable drives, finds none
-    ''' and says so in a message box, which is closed.
-    ''' </summary>
-    Private Shared Function OpenAddImages() As FrmAddJPG
-        Dim form As New FrmAddJPG
-        CloseDialogsDuring(Sub() form.Show())
-        Return form
-    End Function
-
     Private Shared Function Listed(grid As C1.Win.C1FlexGrid.C1FlexGrid) As List(Of String)
         Return Enumerable.Range(1, grid.Rows.Count - 1).Select(Function(i) Path.GetFileName(CStr(grid.Item(i, "LPath"))).ToLower).ToList()
     End Function
@@ -32,23 +22,23 @@ Public Class AddImagesTests
         Next
         Directory.CreateDirectory(Path.Combine(source, "Vieilles"))
 
-        Dim form As FrmAddJPG = OpenAddImages()
+        Dim form As New FrmAddJPG
+        ' Its load looks for removable drives, finds none and says so in a message box, closed here.
+        CloseDialogsDuring(Sub() form.Show())
         Try
             form.lblDirName.Text = source
             form.ButSearch.PerformClick()
             Assert.Equal({"img1.jpg", "photo2.jpeg"}, Listed(form.GrdProjet))
 
             CloseDialogsDuring(Sub() form.ButAddToProjet.PerformClick())
-        Finally
-            form.Close()
-        End Try
 
-        Dim photos As String = Path.Combine(Support.SettingsModule.Settings.PathProjet, "Parcelle") + VarJpgDir
-        For Each name As String In {"img1.jpg", "img1.gts", "img1.sfr", "photo2.jpeg"}
-            Assert.True(IO.File.Exists(Path.Combine(photos, name)), name)
-        Next
-        form = OpenAddImages()
-        Try
+            Dim photos As String = Path.Combine(Support.SettingsModule.Settings.PathProjet, "Parcelle") + VarJpgDir
+            For Each name As String In {"img1.jpg", "img1.gts", "img1.sfr", "photo2.jpeg"}
+                Assert.True(IO.File.Exists(Path.Combine(photos, name)), name)
+            Next
+            ' A new search lists the folder once more, and the project's photo list holds both.
+            form.ButSearch.PerformClick()
+            Assert.Equal({"img1.jpg", "photo2.jpeg"}, Listed(form.GrdProjet))
             Assert.Equal({"img1.jpg", "photo2.jpeg"}, Listed(form.GrdDelete))
         Finally
             form.Close()

@@ -126,6 +126,7 @@ Public Class FrmAddJPG
             End If
             Return False
         End If
+        mAlListJPGFiles = New ArrayList
         tempDirInfo = New System.IO.DirectoryInfo(pStrDir)
 
         If Not tempDirInfo Is Nothing Then
