@@ -1,6 +1,7 @@
 // Stand-in for AForge.NET (AForge.Video, AForge.Video.DirectShow, AForge.Controls): webcam capture
-// through DirectShow, which is not here. No camera is listed and no frame ever arrives;
-// VideoSourcePlayer is a plain Control. Written from the callers in 001_NORMENIA.
+// through DirectShow, which is not here. One plain camera is listed; while it runs, each frame is
+// a blank image of its frame size (no real capture); VideoSourcePlayer is a plain Control that
+// draws nothing. Written from the callers in 001_NORMENIA.
 using System;
 using System.Collections;
 using System.Drawing;
@@ -37,15 +38,18 @@ namespace AForge.Video.DirectShow
         public static readonly Guid VideoInputDevice = new Guid("860BB310-5D01-11D0-BD3B-00A0C911CE86");
     }
 
-    /// <summary>The capture devices of the machine: always empty here.</summary>
+    /// <summary>The capture devices of the machine: one plain camera for the video input category.</summary>
     public class FilterInfoCollection : ReadOnlyCollectionBase
     {
-        public FilterInfoCollection(Guid category) { }
+        public FilterInfoCollection(Guid category)
+        {
+            if (category == FilterCategory.VideoInputDevice) InnerList.Add(new FilterInfo("Camera"));
+        }
 
         public FilterInfo this[int index] => (FilterInfo)InnerList[index];
     }
 
-    /// <summary>A capture device that never delivers a frame (no DirectShow here).</summary>
+    /// <summary>A capture device whose frames are blank images of 640 x 480 (no DirectShow here).</summary>
     public class VideoCaptureDevice : AForge.Video.IVideoSource
     {
         public VideoCaptureDevice(string deviceMoniker)
@@ -54,10 +58,13 @@ namespace AForge.Video.DirectShow
         }
 
         public string Source { get; }
-        public bool IsRunning => false;
-        public void Start() { }
-        public void SignalToStop() { }
-        public void WaitForStop() { }
+        public bool IsRunning { get; private set; }
+        public void Start() => IsRunning = true;
+        public void SignalToStop() => IsRunning = false;
+        public void WaitForStop() => IsRunning = false;
+
+        /// <summary>The current frame while running: a blank image.</summary>
+        internal Bitmap GetFrame() => IsRunning ? new Bitmap(640, 480) : null;
     }
 }
 
@@ -73,7 +80,7 @@ namespace AForge.Controls
         public void SignalToStop() => VideoSource?.SignalToStop();
         public void WaitForStop() => VideoSource?.WaitForStop();
 
-        /// <summary>The last frame received: none, so null.</summary>
-        public Bitmap GetCurrentVideoFrame() => null;
+        /// <summary>A copy of the source's current frame; null when none is running.</summary>
+        public Bitmap GetCurrentVideoFrame() => (VideoSource as AForge.Video.DirectShow.VideoCaptureDevice)?.GetFrame();
     }
 }

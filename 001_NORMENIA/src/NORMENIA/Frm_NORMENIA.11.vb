@@ -21,14 +21,12 @@ Partial Public Class Frm_NORMENIA
             Lo = p2(1)
         Next
 
-        Lo = Replace(Lo, ".", ",")
-        La = Replace(La, ".", ",")
         ' Drops the last character of each part. An empty list leaves both strings empty, and
         ' Substring then throws.
         Lo = Lo.Substring(0, Lo.Length - 1)
         La = La.Substring(0, La.Length - 1)
-        ' The longitude sign is inverted.
-        cord.X = Val(Lo) / -1
+        ' A western longitude is negative.
+        cord.X = If(p2(1).EndsWith("W"), -Val(Lo), Val(Lo))
         cord.Y = Val(La)
         Return cord
     End Function
@@ -70,20 +68,19 @@ Partial Public Class Frm_NORMENIA
     ''' The value is turned into text with the current culture and cut at that culture's decimal
     ''' separator, so Val only ever sees the integer digits. For example, 45.51 gives deg 45, then
     ''' 0.51 * 60 = 30.6 gives min 30, then 0.6 * 60 gives sec of about 36. A value with no
-    ''' fractional digits, such as exactly 45 or a minutes part of exactly 30, makes IndexOf return
-    ''' -1, and Mid then throws on the negative length.
+    ''' fractional digits, such as exactly 45 or a minutes part of exactly 30, is taken whole.
     ''' </summary>
     Private Shared Sub ToDegreesMinutesSeconds(ByVal degrees As Double, ByRef deg As UInteger, ByRef min As UInteger, ByRef sec As Double)
         Dim pos As String = Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator
         Dim values As Double
         Dim str As String = degrees
         Dim p As Integer = str.IndexOf(pos)
-        Dim str_degre As String = Mid(str, 1, p)
+        Dim str_degre As String = Mid(str, 1, If(p < 0, str.Length, p))
         deg = Val(str_degre)
         values = (degrees - deg) * 60
         str = values
         p = str.IndexOf(pos)
-        Dim str_min As String = Mid(str, 1, p)
+        Dim str_min As String = Mid(str, 1, If(p < 0, str.Length, p))
         min = Val(str_min)
         sec = ((degrees - deg) * 60 - min) * 60
         ' Keeps sec non-negative for the unsigned EXIF fraction.
