@@ -137,4 +137,12 @@ Public Class PhotoTests
             Environment.SetEnvironmentVariable("ZYLGPS_COM3", Nothing)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub WholeDegreesAreWrittenAsDegreesMinutesSeconds()
+        ' A value with no decimal part (no decimal separator in its text), in degrees and minutes.
+        Dim args As Object() = {45.0, 0UI, 0UI, 0.0}
+        GetType(Frm_NORMENIA).GetMethod("ToDegreesMinutesSeconds", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, args)
+        Assert.Equal(New Object() {45UI, 0UI, 0.0}, args.Skip(1).ToArray())
+    End Sub
 End Class

@@ -314,6 +314,8 @@ Partial Public Class Frm_NORMENIA
                 Else
                     If SettingsModule.Settings.CollectData Then
                         SpCont.Panel1Collapsed = True
+                        ' Windows shows the other panel when one collapses; Mono's SplitContainer doesn't.
+                        SpCont.Panel2Collapsed = False
                     Else
                         SpCont.Panel2Collapsed = False
                     End If
