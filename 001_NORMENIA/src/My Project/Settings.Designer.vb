@@ -1769,6 +1769,16 @@ Namespace My
             End Set
         End Property
 
+        <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("192.168.173.255")>
+        Public Property WifiBroadcastAddress() As String
+            Get
+                Return CType(Me("WifiBroadcastAddress"), String)
+            End Get
+            Set(value As String)
+                Me("WifiBroadcastAddress") = value
+            End Set
+        End Property
+
         <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("False")>
         Public Property WinUpdate() As Boolean
             Get

@@ -92,7 +92,7 @@ Public Class WifiTransferReceive
 
             Using broadcaster As New UdpClient()
                 broadcaster.EnableBroadcast = True
-                Dim broadcastEndPoint As New IPEndPoint(IPAddress.Parse(WifiTransfer.BROADCAST_ADDRESS), WifiTransfer.BROADCAST_PORT_SEND)
+                Dim broadcastEndPoint As New IPEndPoint(IPAddress.Parse(SettingsModule.Settings.WifiBroadcastAddress), WifiTransfer.BROADCAST_PORT_SEND)
                 Dim message As Byte() = Encoding.UTF8.GetBytes(WifiTransfer.BROADCAST_MESSAGE)
 
                 Dim cpt = 0

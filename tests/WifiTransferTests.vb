@@ -1,0 +1,57 @@
+Imports System.IO
+Imports System.Threading
+Imports NORMENIA
+Imports Xunit
+
+''' <summary>
+''' The Wi-Fi file transfer between two instances on this machine: the receiver announces itself to
+''' the address of the WifiBroadcastAddress setting, here the loopback address.
+''' </summary>
+Public Class WifiTransferTests
+
+    <Fact>
+    Public Sub SenderFilesArriveAtTheReceiverThroughTheBroadcastSetting()
+        Dim sendFolder As String = NewFolder()
+        Dim receiveFolder As String = NewFolder()
+        Support.SettingsModule.Settings.ArchDir = sendFolder
+        Support.SettingsModule.Settings.WifiBroadcastAddress = "127.0.0.1"
+        Dim random As New Random(24)
+        Dim contents As New Dictionary(Of String, Byte())
+        For Each file As KeyValuePair(Of String, Integer) In {New KeyValuePair(Of String, Integer)("Trace.gpx", 10000), New KeyValuePair(Of String, Integer)("wpts.csv", 300)}
+            Dim bytes(file.Value - 1) As Byte
+            random.NextBytes(bytes)
+            IO.File.WriteAllBytes(Path.Combine(sendFolder, file.Key), bytes)
+            contents(Path.Combine(receiveFolder, file.Key)) = bytes
+        Next
+
+        Dim received As List(Of String) = Nothing
+        Dim receiver As New WifiTransferReceive(receiveFolder)
+        AddHandler receiver.OnFinish, Sub(files) received = files
+        Support.WifiTransferFacade.StartSender()
+        receiver.Start()
+        Try
+            WaitFor(Function() received IsNot Nothing)
+        Finally
+            receiver.Stop()
+            Support.WifiTransferFacade.StopSender()
+            WaitFor(Function() Not receiver.IsRunning AndAlso Not Support.WifiTransferFacade.IsSenderRunning())
+        End Try
+
+        Assert.NotNull(received)
+        Assert.Equal(contents.Keys.OrderBy(Function(f) f), received.OrderBy(Function(f) f))
+        For Each file As String In received
+            Assert.Equal(contents(file), IO.File.ReadAllBytes(file))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Waits up to 30 seconds for the condition, letting the workers' events through.
+    ''' </summary>
+    Private Shared Sub WaitFor(condition As Func(Of Boolean))
+        Dim deadline As Date = Date.Now.AddSeconds(30)
+        While Not condition() AndAlso Date.Now < deadline
+            Application.DoEvents()
+            Thread.Sleep(50)
+        End While
+    End Sub
+End Class
