@@ -27,14 +27,17 @@ Public Class WifiTransferTests
         Dim received As List(Of String) = Nothing
         Dim receiver As New WifiTransferReceive(receiveFolder)
         AddHandler receiver.OnFinish, Sub(files) received = files
-        Support.WifiTransferFacade.StartSender()
+        ' A sender of its own: the program's one (WifiTransferFacade) may already be running,
+        ' started by an earlier main window, and watching the folder of that time.
+        Dim sender As New WifiTransferAutoSend
+        sender.Start()
         receiver.Start()
         Try
             WaitFor(Function() received IsNot Nothing)
         Finally
             receiver.Stop()
-            Support.WifiTransferFacade.StopSender()
-            WaitFor(Function() Not receiver.IsRunning AndAlso Not Support.WifiTransferFacade.IsSenderRunning())
+            sender.Stop()
+            WaitFor(Function() Not receiver.IsRunning AndAlso Not sender.IsRunning)
         End Try
 
         Assert.NotNull(received)
