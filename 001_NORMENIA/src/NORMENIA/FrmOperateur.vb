@@ -232,8 +232,7 @@ Public Class FrmOperateur
                 TableList.Add(row("TABLE_NAME"))
 
             Next
-            ' ArrayList.IndexOf compares with Equals, so this table-name match is case-sensitive.
-            If TableList.IndexOf("COLORPOINT") > -1 Then
+            If TableList.IndexOf("colorpoint") > -1 Then
                 Return True
             End If
 
@@ -268,6 +267,7 @@ Public Class FrmOperateur
         ' Returns True even when ExecSQL fails; ExecSQL reports that failure in its own message
         ' box.
         k = ExecSQL(pathPNDB, sqlCreatetable)
+        k = ExecSQL(pathPNDB, "CREATE TABLE IF NOT EXISTS Operateur (LibOperateur TEXT NOT NULL PRIMARY KEY, ColorTrack TEXT)")
         Return True
 
     End Function
