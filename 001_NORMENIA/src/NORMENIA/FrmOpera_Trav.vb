@@ -20,19 +20,19 @@ Public Class FrmOpera_Trav
             If Not FrmParam.Trim = "" Then
                 Dim tablist As New ArrayList
                 Dim uneLine As String = SettingsModule.Settings.Operateur
-                Dim lesmotsline() As String = Split(uneLine, ";")
+                Dim lesmotsline() As String = Split(uneLine, "/")
                 For Each lemot As String In lesmotsline
                     tablist.Add(lemot)
                 Next
                 ' Exact, case-sensitive match, so a name differing only in case or spaces is still
                 ' added.
                 If tablist.IndexOf(FrmParam) = -1 Then
-                    ' Appends to the saved string, e.g. "A;B" plus "C" gives "A;B;C".
-                    uneLine = uneLine & ";" & FrmParam
+                    ' Appends to the saved string, e.g. "A/B" plus "C" gives "A/B/C".
+                    uneLine = uneLine & "/" & FrmParam
                     SettingsModule.Settings.Operateur = uneLine
                     SettingsModule.Settings.Save()
                     cboOperateur.Items.Clear()
-                    lesmotsline = Split(uneLine, ";")
+                    lesmotsline = Split(uneLine, "/")
                     For Each lemot As String In lesmotsline
                         cboOperateur.Items.Add(lemot)
                     Next
@@ -50,22 +50,22 @@ Public Class FrmOpera_Trav
         Dim Reps As MsgBoxResult = MsgBox(LocalizedStrings.supprimerElement & cboOperateur.Text, vbYesNo, "")
         If Reps = MsgBoxResult.Yes Then
             Dim uneLine As String = SettingsModule.Settings.Operateur
-            Dim lesmots() As String = Split(uneLine, ";")
+            Dim lesmots() As String = Split(uneLine, "/")
             Dim tablist As New ArrayList
             For Each lemot As String In lesmots
                 tablist.Add(lemot)
             Next
             ' Removes by position, so the combo items must stay in the same order as the saved
-            ' semicolon list.
+            ' "/" list.
             tablist.RemoveAt(cboOperateur.SelectedIndex)
             ' Add refuses exact duplicates, so removing by text drops the selected entry.
             cboOperateur.Items.Remove(cboOperateur.Text)
             If cboOperateur.Items.Count > 0 Then cboOperateur.SelectedIndex = 0
             uneLine = ""
-            ' Rejoins without a trailing separator, e.g. "A" and "C" give "A;C".
+            ' Rejoins without a trailing separator, e.g. "A" and "C" give "A/C".
             For i As Integer = 0 To tablist.Count - 1
                 If i < tablist.Count - 1 Then
-                    uneLine += tablist(i) + ";"
+                    uneLine += tablist(i) + "/"
                 Else
                     uneLine = uneLine + tablist(i)
                 End If
@@ -98,7 +98,7 @@ Public Class FrmOpera_Trav
         RadOnMap.Checked = SettingsModule.Settings.OpeOnMap
         ChkSeeOpeName.Checked = SettingsModule.Settings.ShowOpeName
         Dim uneLine As String = SettingsModule.Settings.Operateur
-        Dim lesmots() As String = Split(uneLine, ";")
+        Dim lesmots() As String = Split(uneLine, "/")
         cboOperateur.Items.Clear()
         For Each lemot As String In lesmots
             cboOperateur.Items.Add(lemot)
@@ -158,7 +158,7 @@ Public Class FrmOpera_Trav
         ' combos.
         If ChkTranp.Checked Then
             Dim uneLine As String = SettingsModule.Settings.Operateur
-            Dim lesmots() As String = Split(uneLine, ";")
+            Dim lesmots() As String = Split(uneLine, "/")
             cboOperateur.Items.Clear()
             For Each lemot As String In lesmots
                 cboOperateur.Items.Add(lemot)
@@ -180,7 +180,7 @@ Public Class FrmOpera_Trav
         If LoadOk Then Exit Sub
         If ChkEpandage.Checked Then
             Dim uneLine As String = SettingsModule.Settings.Operateur
-            Dim lesmots() As String = Split(uneLine, ";")
+            Dim lesmots() As String = Split(uneLine, "/")
             cboOperateur.Items.Clear()
             For Each lemot As String In lesmots
                 cboOperateur.Items.Add(lemot)

@@ -12,7 +12,7 @@ Public Class FrmPanierConfig
         Me.numBasketVolume.Controls.Item(0).Visible = False
 
         ' An empty setting yields one blank entry.
-        Dim tableaudeItems As String() = Split(Settings.Operateur, "|")
+        Dim tableaudeItems As String() = Split(Settings.Operateur, "/")
         For Each item As String In tableaudeItems
             Me.cboOperator.Items.Add(item)
         Next
@@ -60,9 +60,9 @@ Public Class FrmPanierConfig
             ' duplicate check is exact and case-sensitive, and the name is stored untrimmed.
             If operatorName.Trim() <> "" AndAlso Not Me.cboOperator.Items.Contains(operatorName) Then
                 Dim resultAdd As Integer = Me.cboOperator.Items.Add(operatorName)
-                ' The whole list is rewritten "|"-joined, so a name containing "|" comes back as
+                ' The whole list is rewritten "/"-joined, so a name containing "/" comes back as
                 ' two entries.
-                Settings.Operateur = String.Join("|", Me.cboOperator.Items.OfType(Of String)().ToArray())
+                Settings.Operateur = String.Join("/", Me.cboOperator.Items.OfType(Of String)().ToArray())
             End If
         Catch ex As Exception
         End Try
