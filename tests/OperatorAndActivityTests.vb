@@ -1,5 +1,6 @@
 Imports System.IO
 Imports NORMENIA
+Imports NPOI.HSSF.UserModel
 Imports Support
 Imports Xunit
 
@@ -116,4 +117,40 @@ Public Class OperatorAndActivityTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ChosenWorkIsLoggedInTheWeeksFileWhenTheMainWindowCloses()
+        Settings.PathProjet = NewFolder()
+        Settings.ArchDir = NewFolder()
+        Settings.Operateur = "/Alice"
+        Settings.OperateurEnCours = "Alice"
+        Settings.Travaux = "Abattage;Débardage"
+        Dim main As New Frm_NORMENIA
+        main.Show()
+        HandleWindowsDuring(Sub(form)
+                                Dim dialog As FrmOpera_Trav = TryCast(form, FrmOpera_Trav)
+                                If dialog Is Nothing Then Return
+                                dialog.Cbodomt.Text = "Débardage"
+                                dialog.btnSave.PerformClick()
+                            End Sub, Sub() main.ButInfOpe_TR.PerformClick())
+        Assert.Equal("Op. Débardage", main.LabTravaux.Text)
+        ' Closing ends the activity and tells its duration in a message box.
+        Dim closed As List(Of String) = CloseDialogsDuring(Sub() main.Close())
+        Assert.True(main.IsDisposed)
+        Assert.NotEmpty(closed)
+
+        Dim log As String = Directory.GetFiles(Settings.ArchDir, "*_" & Settings.IdMAchine & "_Suivi_Travail.xls").Single()
+        Assert.True(File.Exists(Path.ChangeExtension(log, ".xml")), "the grid's XML beside the .xls")
+        Using stream As FileStream = File.OpenRead(log)
+            Dim sheet = New HSSFWorkbook(stream).GetSheetAt(0)
+            Assert.Equal(1, sheet.LastRowNum)
+            Dim row = sheet.GetRow(1)
+            Dim cell As Func(Of Integer, String) = Function(c) row.GetCell(c).StringCellValue
+            Dim started As Date = Date.Parse(cell(1))
+            Dim ended As Date = Date.Parse(cell(2))
+            Assert.InRange(ended, started, started.AddMinutes(1))
+            Assert.Equal("Débardage", cell(3))
+            Assert.Equal("Alice", cell(4))
+            Assert.InRange(Double.Parse(cell(5)), 0.0, 1.0)
+        End Using
+    End Sub
 End Class

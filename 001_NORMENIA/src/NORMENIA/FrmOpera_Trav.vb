@@ -109,6 +109,9 @@ Public Class FrmOpera_Trav
 
         uneLine = SettingsModule.Settings.Travaux
         Dim lesmots2() As String = Split(uneLine, ";")
+        Cbodomt.Items.Clear()
+        Cbodomt.Items.AddRange(lesmots2)
+        Cbodomt.Text = SettingsModule.Settings.TravauxEncours
 
         Cbocolor.Text = SettingsModule.Settings.TrackColor
         RadUseIdConfig.Checked = SettingsModule.Settings.UseIdDeConfig
@@ -117,7 +120,7 @@ Public Class FrmOpera_Trav
         LoadOk = False
     End Sub
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        _currentWork = ""
+        _currentWork = Cbodomt.Text
         _currentOperator = cboOperateur.Text
         SettingsModule.Settings.OperateurEnCours = _currentOperator
         SettingsModule.Settings.TravauxEncours = _currentWork

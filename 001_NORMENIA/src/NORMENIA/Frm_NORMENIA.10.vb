@@ -159,6 +159,8 @@ Partial Public Class Frm_NORMENIA
         If frmTrav._currentWork <> "" Then
             _currentFilePath = frmTrav._currentWork
             LabTravaux.Text = "Op. " & frmTrav._currentWork
+            AppendTravauxEntry(SystemHelper.CachedValue = "", SystemHelper.CachedValue <> "", False, frmTrav._currentWork)
+            SystemHelper.CachedValue = frmTrav._currentWork
         End If
         LabTravaux.Visible = Settings.WelrilinEpand
         If Settings.ShowOpeName = True Then

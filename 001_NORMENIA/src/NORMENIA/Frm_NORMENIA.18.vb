@@ -91,6 +91,7 @@ Partial Public Class Frm_NORMENIA
         ' first. Any failure here is ignored, so the grid keeps the row even if nothing is saved.
         Try
             Dim Filename As String = Me.GetArchivePath
+            _operationName = Path.ChangeExtension(Filename, ".xml")
             If File.Exists(Filename) Then
                 File.Delete(Filename)
             End If

@@ -440,6 +440,7 @@ Partial Public Class Frm_NORMENIA
             End If
             If Not SystemHelper.CachedValue = "" Then
                 AppendTravauxEntry(False, False, True, "")
+                SystemHelper.CachedValue = ""
             End If
 
         Catch ex As Exception
