@@ -1,0 +1,156 @@
+Imports System.IO
+Imports NORMENIA
+Imports NPOI.HSSF.UserModel
+Imports Support
+Imports Xunit
+
+''' <summary>
+''' The operators (FrmOperateur, FrmOpera_Trav, FrmPanierConfig) and the activity log of the main
+''' window.
+''' </summary>
+Public Class OperatorAndActivityTests
+
+    ''' <summary>
+    ''' Runs the action while a timer hands each window that it opens, once, to handle.
+    ''' </summary>
+    Private Shared Sub HandleWindowsDuring(handle As Action(Of Form), action As Action)
+        Dim seen As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If seen.Contains(form) Then Continue For
+                                           seen.Add(form)
+                                           handle(form)
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+    End Sub
+
+    Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
+
+    ''' <summary>
+    ''' Clicks the add button while the input box that it opens is answered with name; any other
+    ''' window, such as a message box, is closed.
+    ''' </summary>
+    Private Shared Sub AddName(addButton As Button, name As String)
+        HandleWindowsDuring(Sub(form)
+                                Dim box As TextBox = Descendants(form).OfType(Of TextBox)().FirstOrDefault()
+                                If box Is Nothing Then
+                                    form.Close()
+                                    Return
+                                End If
+                                box.Text = name
+                                Dim ok As Button = Descendants(form).OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.OK)
+                                If ok IsNot Nothing Then ok.PerformClick() Else form.DialogResult = DialogResult.OK
+                            End Sub, Sub() addButton.PerformClick())
+    End Sub
+
+    Private Shared Sub SaveOperator(name As String, colour As String)
+        Using window As New FrmOperateur
+            window.Show()
+            window.TabControl1.SelectedTab = window.TabPage2
+            window.cboOperateur.Text = name
+            window.Cbocolor.Text = colour
+            window.btnSave.PerformClick()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OperatorSavedIsReadBackWithItsColour()
+        Settings.PathProjet = NewFolder()
+        Settings.Operateur = "/Alice/Bob"
+        Dim errors As List(Of String) = CloseDialogsDuring(
+            Sub()
+                SaveOperator("Alice", "Bleu")
+                SaveOperator("Bob", "Vert")
+                ' The colour shown comes from the database, not from the setting.
+                Settings.TrackColor = ""
+                Using window As New FrmOperateur
+                    window.Show()
+                    Assert.Equal("Bob", window.cboOperateur.Text)
+                    Assert.Equal("Vert", window.Cbocolor.Text)
+                    window.cboOperateur.Text = "Alice"
+                    Assert.Equal("Bleu", window.Cbocolor.Text)
+                End Using
+            End Sub)
+        Assert.Empty(errors)
+        Assert.True(File.Exists(Path.Combine(Settings.PathProjet, "Pointage.sqlite")))
+    End Sub
+
+    <Fact>
+    Public Sub NameAddedInOneOperatorWindowIsListedByTheOtherTwo()
+        Settings.PathProjet = NewFolder()
+        Settings.Operateur = ""
+        Using window As New FrmOperateur
+            window.Show()
+            window.TabControl1.SelectedTab = window.TabPage2
+            AddName(window.ButAddOpe, "Alice")
+        End Using
+        Using window As New FrmOpera_Trav
+            window.Show()
+            AddName(window.ButAddOpe, "Bob")
+        End Using
+        Using window As New FrmPanierConfig
+            window.Show()
+            AddName(window.BtnAddOperator, "Carol")
+        End Using
+
+        Dim names As String() = {"Alice", "Bob", "Carol"}
+        Dim listed As Func(Of ComboBox, String()) = Function(combo) combo.Items.Cast(Of String)().Where(Function(n) n <> "").ToArray()
+        CloseDialogsDuring(
+            Sub()
+                Using window As New FrmOperateur
+                    window.Show()
+                    Assert.Equal(names, listed(window.cboOperateur))
+                End Using
+                Using window As New FrmOpera_Trav
+                    window.Show()
+                    Assert.Equal(names, listed(window.cboOperateur))
+                End Using
+                Using window As New FrmPanierConfig
+                    Assert.Equal(names, listed(window.cboOperator))
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ChosenWorkIsLoggedInTheWeeksFileWhenTheMainWindowCloses()
+        Settings.PathProjet = NewFolder()
+        Settings.ArchDir = NewFolder()
+        Settings.Operateur = "/Alice"
+        Settings.OperateurEnCours = "Alice"
+        Settings.Travaux = "Abattage;Débardage"
+        Dim main As New Frm_NORMENIA
+        main.Show()
+        HandleWindowsDuring(Sub(form)
+                                Dim dialog As FrmOpera_Trav = TryCast(form, FrmOpera_Trav)
+                                If dialog Is Nothing Then Return
+                                dialog.Cbodomt.Text = "Débardage"
+                                dialog.btnSave.PerformClick()
+                            End Sub, Sub() main.ButInfOpe_TR.PerformClick())
+        Assert.Equal("Op. Débardage", main.LabTravaux.Text)
+        ' Closing ends the activity and tells its duration in a message box.
+        Dim closed As List(Of String) = CloseDialogsDuring(Sub() main.Close())
+        Assert.True(main.IsDisposed)
+        Assert.NotEmpty(closed)
+
+        Dim log As String = Directory.GetFiles(Settings.ArchDir, "*_" & Settings.IdMAchine & "_Suivi_Travail.xls").Single()
+        Assert.True(File.Exists(Path.ChangeExtension(log, ".xml")), "the grid's XML beside the .xls")
+        Using stream As FileStream = File.OpenRead(log)
+            Dim sheet = New HSSFWorkbook(stream).GetSheetAt(0)
+            Assert.Equal(1, sheet.LastRowNum)
+            Dim row = sheet.GetRow(1)
+            Dim cell As Func(Of Integer, String) = Function(c) row.GetCell(c).StringCellValue
+            Dim started As Date = Date.Parse(cell(1))
+            Dim ended As Date = Date.Parse(cell(2))
+            Assert.InRange(ended, started, started.AddMinutes(1))
+            Assert.Equal("Débardage", cell(3))
+            Assert.Equal("Alice", cell(4))
+            Assert.InRange(Double.Parse(cell(5)), 0.0, 1.0)
+        End Using
+    End Sub
+End Class
