@@ -121,6 +121,8 @@ Public Class OperatorAndActivityTests
     Public Sub ChosenWorkIsLoggedInTheWeeksFileWhenTheMainWindowCloses()
         Settings.PathProjet = NewFolder()
         Settings.ArchDir = NewFolder()
+        ' No project open: closing writes its map position beside the projects.
+        Settings.LastOpen = ""
         Settings.Operateur = "/Alice"
         Settings.OperateurEnCours = "Alice"
         Settings.Travaux = "Abattage;Débardage"

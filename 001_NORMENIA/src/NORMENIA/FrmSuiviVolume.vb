@@ -72,9 +72,9 @@ Public Class FrmSuiviVolume
             End Try
         End If
         Dim oper As String = CType(SettingsModule.Settings.Operateur, String)
-        Dim res As String() = Split(oper, ";")
+        Dim res As String() = Split(oper, "/")
         Dim maliste As String = ""
-        ' Each item is followed by a semicolon, so "A;B" becomes "A;B;".
+        ' The operators' "/" list; each item is followed by a semicolon, so "A/B" becomes "A;B;".
         For Each Item In res
             maliste = maliste + Item + ";"
         Next
