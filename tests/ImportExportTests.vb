@@ -1,0 +1,220 @@
+Imports System.Data.SQLite
+Imports System.IO
+Imports ESRI.ArcGIS.Mobile.FeatureCaching
+Imports ESRI.ArcGIS.Mobile.Geometries
+Imports NetTopologySuite.IO.Esri
+Imports NORMENIA
+Imports Xunit
+Imports Nts = NetTopologySuite.Geometries
+
+''' <summary>
+''' Import data (behind its licence check) and export data in archive mode, on a project from the
+''' template opened in the main window.
+''' </summary>
+Public Class ImportExportTests
+
+    ''' <summary>
+    ''' Starts the main window and opens a new project from the template the way
+    ''' Frm_NORMENIA.OpenProject does once its licence check has passed.
+    ''' </summary>
+    Private Shared Function MainWindowWithProject() As Frm_NORMENIA
+        Support.SettingsModule.Settings.PathProjet = NewFolder()
+        Support.SettingsModule.Settings.LastOpen = "Parcelle"
+        Dim template As String = Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
+        Dim project As String = Path.Combine(Support.SettingsModule.Settings.PathProjet, "Parcelle")
+        Directory.CreateDirectory(project)
+        For Each file As String In Directory.GetFiles(template)
+            IO.File.Copy(file, Path.Combine(project, Path.GetFileName(file)))
+        Next
+        Dim main As New Frm_NORMENIA
+        main.Show()
+        main.Map1.MapLayers.Clear()
+        main.MobileCache1.StoragePath = project
+        main.MobileCache1.Open()
+        main.Map1.MapLayers.Add(main.MobileCache1)
+        main._valvobexMobileMap = New ValvobexMobileMap(main.MobileCache1, main.Map1, main, main.Timer1)
+        Return main
+    End Function
+
+    ''' <summary>
+    ''' What Frm_NORMENIA.OnImportDataClick does after NewVerifValvobexLicence has passed.
+    ''' </summary>
+    Private Shared Function ImportWindow(main As Frm_NORMENIA) As FrmImportData
+        Dim fi As New FrmImportData(main.MobileCache1)
+        fi._projectOpened = (main.Map1.MapLayers.Count <= 0)
+        fi.Show()
+        Return fi
+    End Function
+
+    ''' <summary>
+    ''' Runs the action while a timer closes every message box it opens, and returns their texts.
+    ''' </summary>
+    Private Shared Function MessagesDuring(action As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If before.Contains(form) Then Continue For
+                                           Dim text = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                           texts.Add(If(text Is Nothing, form.Text, CStr(text.GetValue(form))))
+                                           form.Close()
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+        Return texts
+    End Function
+
+    Private Shared Function Coordinates(main As Frm_NORMENIA, source As String) As List(Of String)
+        Return main.MobileCache1.FeatureSources(source).GetDataTable().Rows.Cast(Of FeatureDataRow)() _
+            .Select(Function(r) String.Join(";", r.Geometry.Parts.SelectMany(Function(p) p).Select(Function(c) String.Format(Globalization.CultureInfo.InvariantCulture, "{0:0.00} {1:0.00}", c.X, c.Y)))).ToList()
+    End Function
+
+    Private Shared Function WriteShapefile(folder As String, name As String, type As ShapeType, wkt As String, geometries As Nts.Geometry()) As String
+        Dim shp As String = Path.Combine(folder, name & ".shp")
+        Dim options As New Shapefiles.Writers.ShapefileWriterOptions(type, New Dbf.Fields.DbfCharacterField("NOM", 20)) With {.Projection = wkt}
+        Using writer = Shapefile.OpenWrite(shp, options)
+            For Each geometry As Nts.Geometry In geometries
+                writer.Geometry = geometry
+                writer.Fields(0).Value = name
+                writer.Write()
+            Next
+        End Using
+        Return shp
+    End Function
+
+    <Fact>
+    Public Sub ShapefilesOfTheBatchListLandInTheProjectWithTheirCoordinates()
+        Dim main As Frm_NORMENIA = MainWindowWithProject()
+        Try
+            Dim folder As String = NewFolder()
+            Dim wkt As String = main.MobileCache1.SpatialReference.CoordinateSystemString
+            Dim factory As New Nts.GeometryFactory()
+            Dim ring = New Nts.Coordinate() {New Nts.Coordinate(700000, 6600000), New Nts.Coordinate(700000, 6600100), New Nts.Coordinate(700100, 6600100), New Nts.Coordinate(700000, 6600000)}
+            Dim files As String() = {
+                WriteShapefile(folder, "bornes", ShapeType.Point, wkt, {factory.CreatePoint(New Nts.Coordinate(651234.5, 6862345.25)), factory.CreatePoint(New Nts.Coordinate(652000, 6863000))}),
+                WriteShapefile(folder, "chemins", ShapeType.PolyLine, wkt, {factory.CreateMultiLineString({factory.CreateLineString({New Nts.Coordinate(640000, 6850000), New Nts.Coordinate(640500, 6850250)})})}),
+                WriteShapefile(folder, "parcelles", ShapeType.Polygon, wkt, {factory.CreateMultiPolygon({factory.CreatePolygon(ring)})})}
+            Using fi As FrmImportData = ImportWindow(main)
+                fi.TabControl1.SelectedIndex = 2
+                ' The rows that ButaddSHP adds for the files picked.
+                For Each file As String In files
+                    Dim row As Integer = fi.GrdShpToImp.Rows.Add().Index
+                    fi.GrdShpToImp(row, 1) = file
+                    fi.GrdShpToImp(row, 2) = "Reservoir"
+                Next
+                Dim messages As List(Of String) = MessagesDuring(Sub() fi.btnImport.PerformClick())
+                Assert.Equal({"Opération terminée."}, messages)
+            End Using
+
+            Dim points As List(Of String) = Coordinates(main, colFSObjet)
+            Assert.Contains("651234.50 6862345.25", points)
+            Assert.Contains("652000.00 6863000.00", points)
+            Assert.Contains("700000.00 6600000.00;700000.00 6600100.00;700100.00 6600100.00;700000.00 6600000.00", points)
+            Assert.Contains("640000.00 6850000.00;640500.00 6850250.00", Coordinates(main, colFSObjetShapeFile))
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A DXF file as the import reads it: an SQLite file whose spatialrefsystem names the geometry
+    ''' and the projection, and whose all_spatial rows hold Esri point shapes in column 2.
+    ''' </summary>
+    Private Shared Function WriteDxf(projection As Integer, points As Double()()) As String
+        Dim path As String = IO.Path.Combine(NewFolder(), "import.dxf")
+        Using connection As New SQLiteConnection("Data Source=" & path)
+            connection.Open()
+            Using command As New SQLiteCommand("CREATE TABLE spatialrefsystem (CODEPROJ TEXT, NAME TEXT, FACTORY INTEGER, WKT TEXT);" &
+                                               "CREATE TABLE all_spatial (ID INTEGER, TypeA TEXT, SHAPE BLOB, CODE TEXT);" &
+                                               "INSERT INTO spatialrefsystem VALUES (@code, 'Point', 1, '');" &
+                                               "INSERT INTO all_spatial VALUES (0, 'GEOM_TABLE', NULL, NULL);", connection)
+                command.Parameters.AddWithValue("@code", projection.ToString())
+                command.ExecuteNonQuery()
+            End Using
+            For Each point As Double() In points
+                Dim shape As New MemoryStream()
+                Using writer As New BinaryWriter(shape)
+                    writer.Write(1)
+                    writer.Write(point(0))
+                    writer.Write(point(1))
+                End Using
+                Using command As New SQLiteCommand("INSERT INTO all_spatial VALUES (1, 'POINT', @shape, NULL)", connection)
+                    command.Parameters.AddWithValue("@shape", shape.ToArray())
+                    command.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+        Return path
+    End Function
+
+    <Fact>
+    Public Sub DxfFileLandsInTheProjectWithItsCoordinates()
+        Dim main As Frm_NORMENIA = MainWindowWithProject()
+        Try
+            Dim dxf As String = WriteDxf(2154, {New Double() {655555.5, 6855555.75}, New Double() {656000, 6856000}})
+            Using fi As FrmImportData = ImportWindow(main)
+                fi.TabControl1.SelectedIndex = 0
+                fi.lblFileName.Text = dxf
+                MessagesDuring(Sub() fi.btnImport.PerformClick())
+            End Using
+            Dim points As List(Of String) = Coordinates(main, colFSObjet)
+            Assert.Contains("655555.50 6855555.75", points)
+            Assert.Contains("656000.00 6856000.00", points)
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DxfFileOfAnotherProjectionIsRefused()
+        Dim main As Frm_NORMENIA = MainWindowWithProject()
+        Try
+            Dim dxf As String = WriteDxf(27572, {New Double() {600000, 2400000}})
+            Dim messages As List(Of String)
+            Using fi As FrmImportData = ImportWindow(main)
+                fi.TabControl1.SelectedIndex = 0
+                fi.lblFileName.Text = dxf
+                messages = MessagesDuring(Sub() fi.btnImport.PerformClick())
+            End Using
+            Assert.Equal({"La projection du projet (2154) n'est pas la même que celle des données importées (27572)." & Chr(10) & "Impossible de continuer."}, messages)
+            Assert.Empty(Coordinates(main, colFSObjet))
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ArchiveExportMovesTheArchivesWithTheSensorAndHeadDataFiles()
+        Dim archives As String = NewFolder()
+        Dim destination As String = NewFolder()
+        File.WriteAllText(Path.Combine(archives, "20260101_VE1.clon"), "archive")
+        Directory.CreateDirectory(Path.Combine(archives, "HData"))
+        File.WriteAllText(Path.Combine(archives, "HData", "tete.hpr"), "head")
+        Directory.CreateDirectory(Path.Combine(archives, "DataSen"))
+        File.WriteAllText(Path.Combine(archives, "DataSen", "capteur.txt"), "sensor")
+        With Support.SettingsModule.Settings
+            .ArchDir = archives
+            .dataExportFolder = destination
+            .dataExportType = "ARCHIVE"
+            .ExpHeadData = True
+            .UseAccelerometer = True
+        End With
+        Dim main As Frm_NORMENIA = MainWindowWithProject()
+        Try
+            Using fe As New FrmExportData(main.MobileCache1)
+                fe.Show()
+                Assert.True(fe.RadFromArchive.Checked)
+                fe.ChkWaypoint.Checked = False
+                MessagesDuring(Sub() fe.btnExport.PerformClick())
+            End Using
+            Assert.Equal({"20260101_VE1.clon", "capteur.txt", "tete.hpr"}, Directory.GetFiles(destination).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
+            Assert.Empty(Directory.GetFiles(archives, "*.clon"))
+        Finally
+            main.Close()
+            Support.SettingsModule.Settings.UseAccelerometer = False
+        End Try
+    End Sub
+End Class
