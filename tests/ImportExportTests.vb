@@ -98,6 +98,8 @@ Public Class ImportExportTests
                 WriteShapefile(folder, "chemins", ShapeType.PolyLine, wkt, {factory.CreateMultiLineString({factory.CreateLineString({New Nts.Coordinate(640000, 6850000), New Nts.Coordinate(640500, 6850250)})})}),
                 WriteShapefile(folder, "parcelles", ShapeType.Polygon, wkt, {factory.CreateMultiPolygon({factory.CreatePolygon(ring)})})}
             Using fi As FrmImportData = ImportWindow(main)
+                ' The user picks the batch tab: with no remembered file, Load stops (IsSHPCreate of
+                ' an empty path) before it selects that tab.
                 fi.TabControl1.SelectedIndex = 2
                 ' The rows that ButaddSHP adds for the files picked.
                 For Each file As String In files
