@@ -66,8 +66,7 @@ namespace ESRI.ArcGIS.Mobile.WinForms
                 double w = Math.Max(ClientSize.Width, 1), h = Math.Max(ClientSize.Height, 1);
                 double res = Math.Max(value.Width / w, value.Height / h);
                 if (res <= 0) res = 1;
-                _extent = new Envelope(value.Center, res * w, res * h);
-                OnExtentChanged();
+                SetExtent(new Envelope(value.Center, res * w, res * h));
             }
         }
 
@@ -90,8 +89,7 @@ namespace ESRI.ArcGIS.Mobile.WinForms
             {
                 if (value <= 0 || _extent.IsEmpty) return;
                 double res = value * 0.0254 / Dpi;
-                _extent = new Envelope(_extent.Center, res * Math.Max(ClientSize.Width, 1), res * Math.Max(ClientSize.Height, 1));
-                OnExtentChanged();
+                SetExtent(new Envelope(_extent.Center, res * Math.Max(ClientSize.Width, 1), res * Math.Max(ClientSize.Height, 1)));
             }
         }
 
@@ -119,8 +117,7 @@ namespace ESRI.ArcGIS.Mobile.WinForms
         public void CenterAt(Coordinate center)
         {
             if (center == null || center.IsEmpty || _extent.IsEmpty) return;
-            _extent = _extent.CenterAt(center);
-            OnExtentChanged();
+            SetExtent(_extent.CenterAt(center));
         }
 
         public Rectangle[] GetRedrawRectangles => new[] { ClientRectangle };
@@ -165,6 +162,17 @@ namespace ESRI.ArcGIS.Mobile.WinForms
 
         System.Drawing.Point ToClientUnrotated(double x, double y) =>
             new System.Drawing.Point((int)Math.Round((x - _extent.XMin) / Resolution), (int)Math.Round((_extent.YMax - y) / Resolution));
+
+        /// <summary>Takes the extent and raises ExtentChanged, only when it differs from the current one
+        /// by more than rounding (a millionth of a pixel).</summary>
+        void SetExtent(Envelope e)
+        {
+            double tolerance = Resolution * 1e-6;
+            if (!_extent.IsEmpty && Math.Abs(e.XMin - _extent.XMin) <= tolerance && Math.Abs(e.XMax - _extent.XMax) <= tolerance
+                && Math.Abs(e.YMin - _extent.YMin) <= tolerance && Math.Abs(e.YMax - _extent.YMax) <= tolerance) return;
+            _extent = e;
+            OnExtentChanged();
+        }
 
         void OnExtentChanged()
         {
@@ -244,10 +252,9 @@ namespace ESRI.ArcGIS.Mobile.WinForms
             var from = ToMap(_panStart.Value);
             var to = ToMap(p);
             var c = _panExtent.Center;
-            _extent = _panExtent.CenterAt(new Coordinate(c.X - (to.X - from.X), c.Y - (to.Y - from.Y)));
+            SetExtent(_panExtent.CenterAt(new Coordinate(c.X - (to.X - from.X), c.Y - (to.Y - from.Y))));
             _panExtent = _extent;
             _panStart = p;
-            OnExtentChanged();
         }
 
         internal void EndPan() => _panStart = null;
