@@ -60,7 +60,7 @@ namespace ZylSoft.Gps
 
     internal sealed class UnixDeviceReader : PortReader
     {
-        private const int O_RDONLY = 0, O_NOCTTY = 0x100;
+        private const int O_RDONLY = 0, O_NOCTTY = 0x100, EINTR = 4;
         private const short POLLIN = 0x1, POLLERR = 0x8, POLLHUP = 0x10, POLLNVAL = 0x20;
 
         [StructLayout(LayoutKind.Sequential)]
@@ -85,7 +85,8 @@ namespace ZylSoft.Gps
             int fd = _fd;
             if (fd < 0) throw new IOException("The port is closed.");
             var fds = new[] { new PollFd { fd = fd, events = POLLIN } };
-            int r = poll(fds, 1, wait);
+            int r;
+            do r = poll(fds, 1, wait); while (r < 0 && Marshal.GetLastWin32Error() == EINTR);
             if (r < 0) throw new IOException("poll failed (errno " + Marshal.GetLastWin32Error() + ").");
             if (r == 0) return 0;
             if ((fds[0].revents & POLLIN) != 0)
