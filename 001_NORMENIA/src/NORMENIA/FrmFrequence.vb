@@ -96,6 +96,7 @@ Public Class FrmFrequence
         End Select
 
         SettingsModule.Settings.Save()
+        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 

@@ -491,7 +491,7 @@ Partial Public Class Frm_NORMENIA
         Try
             Dim extentZoomOut As ESRI.ArcGIS.Mobile.Geometries.Envelope = Map1.Extent
             Dim ExtentZoomIn As ESRI.ArcGIS.Mobile.Geometries.Envelope = extentZoomOut.Resize(0.6)
-            Map1.Extent = extentZoomOut
+            Map1.Extent = ExtentZoomIn
         Catch ex As Exception
         End Try
     End Sub
@@ -499,7 +499,7 @@ Partial Public Class Frm_NORMENIA
         Try
             Dim extentZoomOut As ESRI.ArcGIS.Mobile.Geometries.Envelope = Map1.Extent
             Dim ExtentZoomIn As ESRI.ArcGIS.Mobile.Geometries.Envelope = extentZoomOut.Resize(1.4)
-            Map1.Extent = extentZoomOut
+            Map1.Extent = ExtentZoomIn
         Catch ex As Exception
         End Try
     End Sub
@@ -514,7 +514,7 @@ Partial Public Class Frm_NORMENIA
                 Dim gpsDevice As MobileGPS = _valvobexMobileMap.MobileGPS
                 If gpsDevice.IsFixValid Then
                     Dim buuEvelop As Envelope = myExtent.CenterAt(gpsDevice.GetCoordinate)
-                    Map1.Extent = myExtent
+                    Map1.Extent = buuEvelop
                     gpsDevice.AutoPan = True
                 End If
             End If

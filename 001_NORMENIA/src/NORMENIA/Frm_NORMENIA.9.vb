@@ -576,6 +576,7 @@ Partial Public Class Frm_NORMENIA
         Using frmC As New FrmFrequence
             frmC._mode = 0
             Dim RslFrm As DialogResult = frmC.ShowDialog
+            If RslFrm <> DialogResult.OK Then Exit Sub
             btnFrequence.Text = LocalizedStrings.freq & frmC.Frequence.ToString
             If SettingsModule.Settings.UseAbat Then
                 SettingsModule.Settings.FreqAbat = frmC.Frequence.ToString
