@@ -3,7 +3,8 @@
 // in 001_NORMENIA.
 //
 // A cache lives in its StoragePath folder. The folder holds MobileCache.xml (text schema: the
-// spatial reference and, per feature source, its name, geometry type and columns); on first Open
+// spatial reference, the extent shown while it holds no features and, per feature source, its
+// name, geometry type and columns); on first Open
 // the stand-in creates mobile_data.db (SQLite, one table per feature source named after it, the
 // geometry stored as Esri shape bytes in SHAPE) from that schema, so features persist on disk.
 // A project made from a template folder (MapFiles\<projection>) is such a folder.
@@ -49,6 +50,10 @@ namespace ESRI.ArcGIS.Mobile.FeatureCaching
         public SpatialReference SpatialReference { get; private set; }
         public FeatureSourceCollection FeatureSources => _sources;
 
+        /// <summary>The schema's Extent (xmin, ymin, xmax, ymax), or empty: where the map opens while
+        /// the cache holds no features.</summary>
+        internal Envelope SchemaExtent { get; private set; } = new Envelope();
+
         string DataPath => Path.Combine(StoragePath ?? "", DataFile);
         string SchemaPath => Path.Combine(StoragePath ?? "", SchemaFile);
 
@@ -76,6 +81,8 @@ namespace ESRI.ArcGIS.Mobile.FeatureCaching
             try
             {
                 SpatialReference = ReadSpatialReference(schema.Element("SpatialReference"));
+                var extent = schema.Element("Extent");
+                SchemaExtent = extent == null ? new Envelope() : new Envelope((double)extent.Attribute("xmin"), (double)extent.Attribute("ymin"), (double)extent.Attribute("xmax"), (double)extent.Attribute("ymax"));
                 _sources.Clear();
                 foreach (var fs in schema.Elements("FeatureSource")) _sources.Add(new FeatureSource(this, fs));
                 _connection = conn;
@@ -456,7 +463,7 @@ namespace ESRI.ArcGIS.Mobile.FeatureCaching
             {
                 var e = new Envelope();
                 if (MobileCache.IsOpen) foreach (var fs in MobileCache.FeatureSources.Where(f => f.GeometryType != GeometryType.None)) e = e.Union(fs.FullExtent);
-                return e;
+                return e.IsEmpty ? MobileCache.SchemaExtent.Extent : e;
             }
         }
     }
