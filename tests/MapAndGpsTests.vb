@@ -1,0 +1,419 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Runtime.InteropServices
+Imports System.Text
+Imports System.Threading
+Imports ESRI.ArcGIS.Mobile.FeatureCaching
+Imports ESRI.ArcGIS.Mobile.Geometries
+Imports ESRI.ArcGIS.Mobile.WinForms
+Imports NORMENIA
+Imports Xunit
+
+''' <summary>
+''' The map and GPS jobs of the main window on a project made from the template, opened behind the
+''' licence check; the GPS is fed with NMEA through a pseudo-terminal and the serial stand-in.
+''' </summary>
+Public Class MapAndGpsTests
+    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>A project folder made from the template, as Nouveau projet makes it.</summary>
+    Private Shared Function NewProject() As String
+        Dim projects As String = NewFolder()
+        Support.SettingsModule.Settings.PathProjet = projects
+        Dim template As String = Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
+        Dim project As String = Path.Combine(projects, "Parcelle")
+        Directory.CreateDirectory(project)
+        For Each file As String In Directory.GetFiles(template)
+            IO.File.Copy(file, Path.Combine(project, Path.GetFileName(file)))
+        Next
+        Return project
+    End Function
+
+    ''' <summary>Stores one feature in a source of the project's cache.</summary>
+    Private Shared Sub AddFeature(project As String, source As String, geometry As Geometry)
+        Using cache As New MobileCache(project)
+            cache.Open()
+            Dim table As FeatureDataTable = cache.FeatureSources(source).GetDataTable()
+            Dim row As FeatureDataRow = table.NewRow()
+            table.Rows.Add(row)
+            row.Geometry = geometry
+            table.SaveInFeatureSource()
+        End Using
+    End Sub
+
+    Private Shared Function Line(ParamArray coordinates As Coordinate()) As Polyline
+        Return New Polyline(New CoordinateCollection(coordinates))
+    End Function
+
+    Private Shared Function Rows(main As Frm_NORMENIA, source As String) As FeatureDataTable
+        Return main.MobileCache1.FeatureSources(source).GetDataTable()
+    End Function
+
+    ''' <summary>
+    ''' Opens the project the way Frm_NORMENIA.OpenProject does once its licence check has passed:
+    ''' the cache on the map, the project's map and its GPS, the delete tools, the tool buttons and
+    ''' the fixed scale.
+    ''' </summary>
+    Private Shared Sub OpenProjectBehindLicenceCheck(main As Frm_NORMENIA, project As String, Optional withGps As Boolean = False)
+        main.Map1.MapLayers.Clear()
+        main.MobileCache1.StoragePath = project
+        main.MobileCache1.Open()
+        main.Map1.MapLayers.Add(main.MobileCache1)
+        main._valvobexMobileMap = New ValvobexMobileMap(main.MobileCache1, main.Map1, main, main.Timer1)
+        If withGps Then
+            main._valvobexMobileMap.MobileGPS.ActivateGPS()
+            main.GpsConnection1 = main._valvobexMobileMap.MobileGPS.Connection
+        End If
+        For Each tool As String() In {New String() {"_deleteWaypointMapAction", "wpts"}, New String() {"_deleteLineMapAction", "Traces"}}
+            Dim action As SelectionMapAction = CType(GetType(Frm_NORMENIA).GetProperty(tool(0), Flags).GetValue(main), SelectionMapAction)
+            action.SelectionFeatureSources.Clear()
+            action.SelectionFeatureSources.Add(main._valvobexMobileMap.GetFeatureSourceByName(tool(1)))
+        Next
+        main.Map1.UseBuiltInNavigation = True
+        GetType(Frm_NORMENIA).GetMethod("EnableControls", Flags).Invoke(main, Nothing)
+        main.Map1.Scale = Val(Support.SettingsModule.Settings.ZoomFixe)
+    End Sub
+
+    ''' <summary>A tap on the map at the coordinate: the mouse goes down and up there.</summary>
+    Private Shared Sub Tap(map As Map, coordinate As Coordinate)
+        Dim location As Drawing.Point = map.ToClient(coordinate)
+        Dim args As New MouseEventArgs(MouseButtons.Left, 1, location.X, location.Y, 0)
+        GetType(Control).GetMethod("OnMouseDown", Flags).Invoke(map, {args})
+        GetType(Control).GetMethod("OnMouseUp", Flags).Invoke(map, {args})
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action while a timer hands each window that it opens, once, to answer (which clicks
+    ''' one of its buttons). Returns the windows answered.
+    ''' </summary>
+    Private Shared Function AnswerDialogsDuring(action As Action, answer As Action(Of Form)) As List(Of Form)
+        Dim answered As New List(Of Form)
+        Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+        Using timer As New Windows.Forms.Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If before.Contains(form) OrElse answered.Contains(form) OrElse Not form.Visible Then Continue For
+                                           answered.Add(form)
+                                           answer(form)
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+        Return answered
+    End Function
+
+    Private Shared Sub ClickButton(form As Form, name As String)
+        GetType(Control).GetMethod("OnClick", Flags).Invoke(form.Controls.Find(name, True).Single(), {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Answers Yes to a message box.</summary>
+    Private Shared Sub ClickYes(form As Form)
+        Dim yes As Button = form.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes)
+        If yes IsNot Nothing Then yes.PerformClick() Else form.Close()
+    End Sub
+
+    Private Shared Sub Wait(milliseconds As Integer, Optional until As Func(Of Boolean) = Nothing)
+        Dim limit As Date = Date.Now.AddMilliseconds(milliseconds)
+        While Date.Now < limit AndAlso (until Is Nothing OrElse Not until())
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' A GPS receiver on a pseudo-terminal: it sends a fix (GGA) at Longitude, Latitude every 200 ms,
+    ''' and ZYLGPS_COM3 names its device, which the program's port search finds.
+    ''' </summary>
+    Private NotInheritable Class NmeaFeed
+        Implements IDisposable
+
+        <DllImport("libc", SetLastError:=True)> Private Shared Function posix_openpt(flags As Integer) As Integer
+        End Function
+        <DllImport("libc")> Private Shared Function grantpt(fd As Integer) As Integer
+        End Function
+        <DllImport("libc")> Private Shared Function unlockpt(fd As Integer) As Integer
+        End Function
+        <DllImport("libc")> Private Shared Function ptsname(fd As Integer) As IntPtr
+        End Function
+        <DllImport("libc")> Private Shared Function write(fd As Integer, buffer As Byte(), count As UIntPtr) As IntPtr
+        End Function
+        <DllImport("libc")> Private Shared Function close(fd As Integer) As Integer
+        End Function
+
+        Private ReadOnly _master As Integer
+        Private _running As Boolean = True
+        Public Property Longitude As Double
+        Public Property Latitude As Double
+
+        Public Sub New(longitude As Double, latitude As Double)
+            Me.Longitude = longitude
+            Me.Latitude = latitude
+            _master = posix_openpt(&H2 Or &H100)
+            grantpt(_master)
+            unlockpt(_master)
+            Dim device As String = Marshal.PtrToStringAnsi(ptsname(_master))
+            Process.Start("stty", "-F " & device & " raw -echo").WaitForExit()
+            Environment.SetEnvironmentVariable("ZYLGPS_COM3", device)
+            Support.SettingsModule.Settings.port = ""
+            Dim sender As New Thread(AddressOf Send) With {.IsBackground = True}
+            sender.Start()
+        End Sub
+
+        Private Sub Send()
+            While _running
+                Dim lat As Double = Math.Abs(Latitude), lon As Double = Math.Abs(Longitude)
+                Dim body As String = String.Format(Globalization.CultureInfo.InvariantCulture,
+                    "GPGGA,{0:HHmmss}.00,{1:00}{2:00.000000},{3},{4:000}{5:00.000000},{6},1,08,0.9,100.0,M,46.9,M,,",
+                    Date.UtcNow, Math.Floor(lat), (lat - Math.Floor(lat)) * 60, If(Latitude < 0, "S", "N"),
+                    Math.Floor(lon), (lon - Math.Floor(lon)) * 60, If(Longitude < 0, "W", "E"))
+                Dim sum As Integer = 0
+                For Each c As Char In body
+                    sum = sum Xor AscW(c)
+                Next
+                Dim bytes As Byte() = Encoding.ASCII.GetBytes("$" & body & "*" & sum.ToString("X2") & vbCrLf)
+                write(_master, bytes, New UIntPtr(CUInt(bytes.Length)))
+                Thread.Sleep(200)
+            End While
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _running = False
+            Thread.Sleep(250)
+            close(_master)
+        End Sub
+    End Class
+
+    ''' <summary>Opens the project with its GPS on and waits for the first fix.</summary>
+    Private Shared Sub OpenWithGps(main As Frm_NORMENIA, project As String)
+        OpenProjectBehindLicenceCheck(main, project, True)
+        Wait(10000, Function() main._valvobexMobileMap.MobileGPS.IsFixValid)
+        Assert.True(main._valvobexMobileMap.MobileGPS.IsFixValid, "GPS fix")
+    End Sub
+
+    <Fact>
+    Public Sub ProjectWhoseExtentDoesNotFitTheMapOpensAndResizes()
+        Dim project As String = NewProject()
+        AddFeature(project, "Traces", Line(New Coordinate(650000, 6860000), New Coordinate(652000, 6860010)))
+        Using main As New Frm_NORMENIA
+            main.Show()
+            OpenProjectBehindLicenceCheck(main, project)
+            Assert.True(main.Map1.Scale > 0)
+            Assert.True(main.Map1.Extent.Contains(New Coordinate(650000, 6860000)) AndAlso main.Map1.Extent.Contains(New Coordinate(652000, 6860010)))
+            main.WindowState = FormWindowState.Maximized
+            Application.DoEvents()
+            main.Size = New Drawing.Size(500, 700)
+            Application.DoEvents()
+            Assert.True(main.Map1.Extent.Contains(New Coordinate(651000, 6860005)))
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewProjectOpensOnTheAreaOfItsSpatialReference()
+        Dim project As String = NewProject()
+        Using main As New Frm_NORMENIA
+            main.Show()
+            OpenProjectBehindLicenceCheck(main, project)
+            Assert.True(main.Map1.Scale > 0)
+            Dim paris As Coordinate = main.Map1.SpatialReference.FromGps(2.35, 48.85)
+            Assert.True(main.Map1.FullExtent.Contains(paris), "Paris in the project's extent")
+            Assert.True(main.Map1.Extent.Contains(main.Map1.FullExtent.Center))
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PlayThenStopSavesTrackPoints()
+        Dim project As String = NewProject()
+        Using feed As New NmeaFeed(2.35, 48.85), main As New Frm_NORMENIA
+            main.Show()
+            OpenWithGps(main, project)
+            ' A point each second (the window sets Frequence from its work mode when it starts).
+            Support.SettingsModule.Settings.Frequence = "1"
+            main.ButPlay.PerformClick()
+            Wait(10000, Function() Rows(main, "Waypoints").Rows.Count >= 2)
+            main.ButStop.PerformClick()
+            ' The track's point source (My.Resources.Str_CoatingPTnAME).
+            Dim points As FeatureDataTable = Rows(main, "Waypoints")
+            Assert.True(points.Rows.Count >= 2, points.Rows.Count & " track points")
+            Dim point As FeatureDataRow = CType(points.Rows(0), FeatureDataRow)
+            Assert.StartsWith("Parcelle Created Dates : ", CStr(point("gta_namafile")))
+            Dim saved As Coordinate = CType(point.Geometry, ESRI.ArcGIS.Mobile.Geometries.Point).Coordinate
+            Assert.True(saved.Distance(main.Map1.SpatialReference.FromGps(2.35, 48.85)) < 1)
+            Dim count As Integer = points.Rows.Count
+            Wait(1500)
+            Assert.Equal(count, Rows(main, "Waypoints").Rows.Count)
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GpsKeepsItsFixThroughGarbageCollections()
+        Dim project As String = NewProject()
+        Using feed As New NmeaFeed(2.35, 48.85), main As New Frm_NORMENIA
+            main.Show()
+            OpenWithGps(main, project)
+            Dim lost As Boolean = False
+            AddHandler main.GpsConnection1.GpsChanged, Sub() lost = lost OrElse main.GpsConnection1.FixStatus = ESRI.ArcGIS.Mobile.Gps.GpsFixStatus.Invalid
+            ' The collector stops the reading thread with signals, which interrupt its wait on the port.
+            Dim until As Date = Date.Now.AddSeconds(3)
+            While Date.Now < until
+                GC.Collect()
+                Application.DoEvents()
+            End While
+            Assert.False(lost, "fix lost")
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZoomButtonsChangeTheScaleAndCentreGoesToTheGps()
+        Support.SettingsModule.Settings.ZoomFixe = "5000"
+        Dim project As String = NewProject()
+        Using feed As New NmeaFeed(2.35, 48.85), main As New Frm_NORMENIA
+            main.Show()
+            OpenWithGps(main, project)
+            Dim scale As Double = main.Map1.Scale
+            main.btnSingleZoomIn.PerformClick()
+            Assert.Equal(scale * 0.6, main.Map1.Scale, 3)
+            main.btnSingleZoomOut.PerformClick()
+            Assert.Equal(scale * 0.6 * 1.4, main.Map1.Scale, 3)
+
+            main.Map1.CenterAt(New Coordinate(700000, 6500000))
+            main.btnCenterOnGPS.PerformClick()
+            Dim gps As Coordinate = main._valvobexMobileMap.MobileGPS.GetCoordinate
+            Assert.True(main.Map1.Extent.Center.Distance(gps) < 1, "centred on the GPS")
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WaypointTappedOnTheMapKeepsItsNameDateAndCoordinates()
+        Support.SettingsModule.Settings.WptsDef = "Souche;Rocher"
+        Support.SettingsModule.Settings.LastDescript = ""
+        Dim project As String = NewProject()
+        Using main As New Frm_NORMENIA
+            main.Show()
+            OpenProjectBehindLicenceCheck(main, project)
+            Dim place As Coordinate = main.Map1.Extent.Center
+            ' "Ajouter un point" > "Sur la carte", then a tap and the name's OK.
+            AnswerDialogsDuring(Sub() main.btnCaptureWaypoint.PerformClick(), Sub(f) ClickButton(f, "ButDeterm"))
+            Dim answered As List(Of Form) = AnswerDialogsDuring(Sub() Tap(main.Map1, place), Sub(f) ClickButton(f, "btnAjouter"))
+            Assert.IsType(Of FrmSetWaypoint)(answered.Single())
+
+            Dim row As FeatureDataRow = CType(Rows(main, "wpts").Rows.Cast(Of FeatureDataRow)().Single(), FeatureDataRow)
+            Assert.Equal("Souche", row("WP_Name"))
+            Assert.True(IsDate(row("gta_annotation")), "date")
+            Dim tapped As Coordinate = main.Map1.ToMap(main.Map1.ToClient(place))
+            Assert.Equal(tapped.Y, CDbl(row("gtb_lat")), 3)
+            Assert.Equal(tapped.X, CDbl(row("gtb_lon")), 3)
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TappedLineIsDeleted()
+        Dim project As String = NewProject()
+        AddFeature(project, "Traces", Line(New Coordinate(650000, 6860000), New Coordinate(650100, 6860000)))
+        Using main As New Frm_NORMENIA
+            main.Show()
+            OpenProjectBehindLicenceCheck(main, project)
+            AnswerDialogsDuring(Sub() main.btnDeleteWaypoint.PerformClick(), Sub(f) CType(f.Controls.Find("ChkCreLine", True).Single(), CheckBox).Checked = True)
+            Dim answered As List(Of Form) = AnswerDialogsDuring(Sub() Tap(main.Map1, New Coordinate(650050, 6860000)), AddressOf ClickYes)
+            Assert.Single(answered)
+            Assert.Equal(0, Rows(main, "Traces").Rows.Count)
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MeasuresADistanceAndAnAreaFromTaps()
+        Dim project As String = NewProject()
+        Using main As New Frm_NORMENIA
+            main.Show()
+            OpenProjectBehindLicenceCheck(main, project)
+            Dim corners As Coordinate() = {main.Map1.ToMap(New Drawing.Point(100, 200)), main.Map1.ToMap(New Drawing.Point(200, 200)), main.Map1.ToMap(New Drawing.Point(200, 150))}
+            Dim side As Double = main.Map1.ToMap(100), height As Double = main.Map1.ToMap(50)
+
+            AnswerDialogsDuring(Sub() main.But_Mesure.PerformClick(), Sub(f) ClickButton(f, "ButManuel"))
+            Assert.IsType(Of MeasureMapAction)(main.Map1.MapAction)
+            For Each corner As Coordinate In corners
+                Tap(main.Map1, corner)
+            Next
+            Dim measured As CoordinateCollection = CType(GetType(MeasureMapAction).GetField("_coordinates", Flags).GetValue(main.Map1.MapAction), CoordinateCollection)
+            Assert.InRange(New Polyline(measured).Length, side + height - 0.01, side + height + 0.01)
+
+            main.But_Area.PerformClick()
+            Assert.IsType(Of MeasureAreaMapAction)(main.Map1.MapAction)
+            For Each corner As Coordinate In corners
+                Tap(main.Map1, corner)
+            Next
+            measured = CType(GetType(MeasureAreaMapAction).GetField("_coordinates", Flags).GetValue(main.Map1.MapAction), CoordinateCollection)
+            Dim ring As New CoordinateCollection(measured.Concat({measured(0)}))
+            Assert.InRange(New Polygon(ring).Area, side * height / 2 * 0.9999, side * height / 2 * 1.0001)
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IdentifyListsTheFeatureUnderATap()
+        Dim project As String = NewProject()
+        Dim square As New CoordinateCollection({New Coordinate(650000, 6860000), New Coordinate(650000, 6860100), New Coordinate(650100, 6860100), New Coordinate(650100, 6860000), New Coordinate(650000, 6860000)})
+        AddFeature(project, "Layer_Polygon", New Polygon(square))
+        Using main As New Frm_NORMENIA
+            main.Show()
+            OpenProjectBehindLicenceCheck(main, project)
+            main.chkIdentify.Checked = True
+            Dim listed As New List(Of String)
+            AnswerDialogsDuring(Sub() Tap(main.Map1, New Coordinate(650050, 6860050)),
+                                Sub(f)
+                                    listed.AddRange(CType(f.Controls.Find("lstResults", True).Single(), ListBox).Items.Cast(Of Object)().Select(Function(i) i.ToString()))
+                                    f.Close()
+                                End Sub)
+            Assert.Equal({"1 - Layer_Polygon"}, listed)
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProximityAlertFiresNearAChosenLayer()
+        Support.SettingsModule.Settings.DetectObstacle = True
+        Support.SettingsModule.Settings.ProximityList = "Traces"
+        Support.SettingsModule.Settings.ProximityDistance = 20
+        Dim project As String = NewProject()
+        Dim sr As ESRI.ArcGIS.Mobile.SpatialReferences.SpatialReference = ESRI.ArcGIS.Mobile.SpatialReferences.SpatialReference.Create(2154)
+        Dim gps As Coordinate = sr.FromGps(2.35, 48.85)
+        AddFeature(project, "Traces", Line(New Coordinate(gps.X - 50, gps.Y + 10), New Coordinate(gps.X + 50, gps.Y + 10)))
+        Dim highlighted As FieldInfo = GetType(ProximityDetector).GetField("_listOfGeometries", BindingFlags.NonPublic Or BindingFlags.Static)
+        Using feed As New NmeaFeed(2.35, 48.85), main As New Frm_NORMENIA
+            main.Show()
+            OpenWithGps(main, project)
+            GetType(Frm_NORMENIA).GetMethod("StartObstacleDetection", Flags).Invoke(main, Nothing)
+            feed.Longitude = 2.35001
+            Wait(5000, Function() CType(highlighted.GetValue(Nothing), IList).Count > 0)
+            Assert.NotEmpty(CType(highlighted.GetValue(Nothing), IList))
+            ProximityDetector.Stop()
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelledFrequencyChangesNothing()
+        Support.SettingsModule.Settings.UseSettingPassWord = False
+        Support.SettingsModule.Settings.UseAbat = True
+        Support.SettingsModule.Settings.FreqAbat = "10"
+        Using main As New Frm_NORMENIA
+            main.Show()
+            Dim text As String = main.btnFrequence.Text
+            AnswerDialogsDuring(Sub() main.btnFrequence.PerformClick(),
+                                Sub(f)
+                                    ClickButton(f, "btnPlus")
+                                    ClickButton(f, "btnAnnuler")
+                                End Sub)
+            Assert.Equal(text, main.btnFrequence.Text)
+            Assert.Equal("10", Support.SettingsModule.Settings.FreqAbat)
+            main.Close()
+        End Using
+    End Sub
+End Class
