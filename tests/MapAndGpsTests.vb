@@ -51,10 +51,11 @@ Public Class MapAndGpsTests
 
     ''' <summary>
     ''' Opens the project the way Frm_NORMENIA.OpenProject does once its licence check has passed:
-    ''' the cache on the map, the project's map and its GPS, the delete tools, the tool buttons and
-    ''' the fixed scale.
+    ''' the cache on the map, the project's map and its GPS (or the view centred on the last
+    ''' position), the delete tools, the tool buttons and the fixed scale (1:5000 here).
     ''' </summary>
-    Private Shared Sub OpenProjectBehindLicenceCheck(main As Frm_NORMENIA, project As String, Optional withGps As Boolean = False)
+    Private Shared Sub OpenProjectBehindLicenceCheck(main As Frm_NORMENIA, project As String, Optional withGps As Boolean = False, Optional lastPosition As Coordinate = Nothing)
+        Support.SettingsModule.Settings.ZoomFixe = "5000"
         main.Map1.MapLayers.Clear()
         main.MobileCache1.StoragePath = project
         main.MobileCache1.Open()
@@ -63,6 +64,8 @@ Public Class MapAndGpsTests
         If withGps Then
             main._valvobexMobileMap.MobileGPS.ActivateGPS()
             main.GpsConnection1 = main._valvobexMobileMap.MobileGPS.Connection
+        ElseIf lastPosition IsNot Nothing Then
+            main.Map1.Extent = main.Map1.FullExtent.CenterAt(lastPosition)
         End If
         For Each tool As String() In {New String() {"_deleteWaypointMapAction", "wpts"}, New String() {"_deleteLineMapAction", "Traces"}}
             Dim action As SelectionMapAction = CType(GetType(Frm_NORMENIA).GetProperty(tool(0), Flags).GetValue(main), SelectionMapAction)
@@ -192,19 +195,22 @@ Public Class MapAndGpsTests
     End Sub
 
     <Fact>
-    Public Sub ProjectWhoseExtentDoesNotFitTheMapOpensAndResizes()
+    Public Sub ProjectOpensAndTheMapFollowsResizingAndZoomingOut()
         Dim project As String = NewProject()
-        AddFeature(project, "Traces", Line(New Coordinate(650000, 6860000), New Coordinate(652000, 6860010)))
+        AddFeature(project, "Traces", Line(New Coordinate(650000, 6860000), New Coordinate(650500, 6860010)))
         Using main As New Frm_NORMENIA
             main.Show()
-            OpenProjectBehindLicenceCheck(main, project)
-            Assert.True(main.Map1.Scale > 0)
-            Assert.True(main.Map1.Extent.Contains(New Coordinate(650000, 6860000)) AndAlso main.Map1.Extent.Contains(New Coordinate(652000, 6860010)))
-            main.WindowState = FormWindowState.Maximized
+            OpenProjectBehindLicenceCheck(main, project, lastPosition:=New Coordinate(650250, 6860005))
+            Assert.True(main.Map1.Extent.Contains(New Coordinate(650000, 6860000)) AndAlso main.Map1.Extent.Contains(New Coordinate(650500, 6860010)))
+            ' A large screen, and the map zoomed out as far as it goes: a view larger than the project.
+            main.Size = New Drawing.Size(2400, 1600)
             Application.DoEvents()
-            main.Size = New Drawing.Size(500, 700)
+            main.Map1.Scale = 5000000
             Application.DoEvents()
-            Assert.True(main.Map1.Extent.Contains(New Coordinate(651000, 6860005)))
+            ' The view is the project's full extent fitted to the map, centred where it was.
+            Dim view As Envelope = main.Map1.Extent, full As Envelope = main.Map1.FullExtent
+            Assert.Equal(1, Math.Min(view.Width / full.Width, view.Height / full.Height), 6)
+            Assert.True(view.Center.Distance(New Coordinate(650250, 6860005)) < 1)
             main.Close()
         End Using
     End Sub
@@ -269,7 +275,6 @@ Public Class MapAndGpsTests
 
     <Fact>
     Public Sub ZoomButtonsChangeTheScaleAndCentreGoesToTheGps()
-        Support.SettingsModule.Settings.ZoomFixe = "5000"
         Dim project As String = NewProject()
         Using feed As New NmeaFeed(2.35, 48.85), main As New Frm_NORMENIA
             main.Show()
@@ -318,7 +323,7 @@ Public Class MapAndGpsTests
         AddFeature(project, "Traces", Line(New Coordinate(650000, 6860000), New Coordinate(650100, 6860000)))
         Using main As New Frm_NORMENIA
             main.Show()
-            OpenProjectBehindLicenceCheck(main, project)
+            OpenProjectBehindLicenceCheck(main, project, lastPosition:=New Coordinate(650050, 6860000))
             AnswerDialogsDuring(Sub() main.btnDeleteWaypoint.PerformClick(), Sub(f) CType(f.Controls.Find("ChkCreLine", True).Single(), CheckBox).Checked = True)
             Dim answered As List(Of Form) = AnswerDialogsDuring(Sub() Tap(main.Map1, New Coordinate(650050, 6860000)), AddressOf ClickYes)
             Assert.Single(answered)
@@ -363,7 +368,7 @@ Public Class MapAndGpsTests
         AddFeature(project, "Layer_Polygon", New Polygon(square))
         Using main As New Frm_NORMENIA
             main.Show()
-            OpenProjectBehindLicenceCheck(main, project)
+            OpenProjectBehindLicenceCheck(main, project, lastPosition:=New Coordinate(650050, 6860050))
             main.chkIdentify.Checked = True
             Dim listed As New List(Of String)
             AnswerDialogsDuring(Sub() Tap(main.Map1, New Coordinate(650050, 6860050)),

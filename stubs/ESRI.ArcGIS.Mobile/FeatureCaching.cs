@@ -3,8 +3,8 @@
 // in 001_NORMENIA.
 //
 // A cache lives in its StoragePath folder. The folder holds MobileCache.xml (text schema: the
-// spatial reference, the extent shown while it holds no features and, per feature source, its
-// name, geometry type and columns); on first Open
+// spatial reference, its extent (with the features', the map's full extent) and, per feature
+// source, its name, geometry type and columns); on first Open
 // the stand-in creates mobile_data.db (SQLite, one table per feature source named after it, the
 // geometry stored as Esri shape bytes in SHAPE) from that schema, so features persist on disk.
 // A project made from a template folder (MapFiles\<projection>) is such a folder.
@@ -50,8 +50,8 @@ namespace ESRI.ArcGIS.Mobile.FeatureCaching
         public SpatialReference SpatialReference { get; private set; }
         public FeatureSourceCollection FeatureSources => _sources;
 
-        /// <summary>The schema's Extent (xmin, ymin, xmax, ymax), or empty: where the map opens while
-        /// the cache holds no features.</summary>
+        /// <summary>The schema's Extent (xmin, ymin, xmax, ymax), or empty: with the features' extent,
+        /// the full extent of the cache's map layer.</summary>
         internal Envelope SchemaExtent { get; private set; } = new Envelope();
 
         string DataPath => Path.Combine(StoragePath ?? "", DataFile);
@@ -461,9 +461,9 @@ namespace ESRI.ArcGIS.Mobile.FeatureCaching
         {
             get
             {
-                var e = new Envelope();
+                var e = MobileCache.SchemaExtent.Extent;
                 if (MobileCache.IsOpen) foreach (var fs in MobileCache.FeatureSources.Where(f => f.GeometryType != GeometryType.None)) e = e.Union(fs.FullExtent);
-                return e.IsEmpty ? MobileCache.SchemaExtent.Extent : e;
+                return e;
             }
         }
     }
