@@ -81,7 +81,7 @@ Public Class FrmNewMap
                 Dim dirAppliPath As String = IO.Path.GetDirectoryName(Application.ExecutablePath)
                 ' The selected projection text is the template folder name, so item "UTM" copies
                 ' <exe folder>\MapFiles\UTM.
-                Dim mapsourcePath As String = IO.Path.Combine(dirAppliPath, "MapFiles\" + cboProjection.SelectedItem.ToString())
+                Dim mapsourcePath As String = IO.Path.Combine(dirAppliPath, "MapFiles", cboProjection.SelectedItem.ToString())
 
                 My.Computer.FileSystem.CopyDirectory(mapsourcePath, ProjectPath)
 
@@ -115,14 +115,14 @@ Public Class FrmNewMap
         End If
         'Afficher les differentes projections
         Dim dirAppliPath As String = IO.Path.GetDirectoryName(Application.ExecutablePath)
-        Dim mapsourcePath As String = IO.Path.Combine(dirAppliPath, "MapFiles\")
+        Dim mapsourcePath As String = IO.Path.Combine(dirAppliPath, "MapFiles")
         Dim projectionFolders() As String = System.IO.Directory.GetDirectories(mapsourcePath)
         ' Designer items are replaced by the folders actually present under MapFiles.
         Me.cboProjection.Items.Clear()
         For Each projectionFolder As String In projectionFolders
             ' Only the last folder name is kept, so C:\App\MapFiles\UTM becomes "UTM", the same
             ' text that is later combined with MapFiles.
-            Me.cboProjection.Items.Add(Replace(projectionFolder, System.IO.Directory.GetParent(projectionFolder).ToString + "\", ""))
+            Me.cboProjection.Items.Add(IO.Path.GetFileName(projectionFolder))
         Next
         cboProjection.SelectedItem = My.Settings.defaultProjection
     End Sub
