@@ -4,7 +4,8 @@ Imports NORMENIA
 Imports Xunit
 
 ''' <summary>
-''' A project made by "Nouveau projet" is listed by the windows that open and copy projects.
+''' A project made by "Nouveau projet" is listed by the windows that open and copy projects, and the
+''' map-update and transfer menu items of the main window start their windows and actions.
 ''' </summary>
 Public Class NewProjectAndMenuItemsTests
 
@@ -38,5 +39,41 @@ Public Class NewProjectAndMenuItemsTests
             Assert.Contains("Parcelle", copyData.cboProjetsIn.Items.Cast(Of String))
             Assert.Contains("Parcelle", copyData.ListDelPrj.Items.Cast(Of String))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub MapUpdateAndTransferMenuItemsStartTheirTargets()
+        Dim projects As String = NewFolder()
+        Support.SettingsModule.Settings.PathProjet = projects
+        Dim project As String = Path.Combine(projects, "Parcelle")
+        My.Computer.FileSystem.CopyDirectory(Template(), project)
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            ' What OpenProject does once its licence check has passed.
+            main.MobileCache1.StoragePath = project
+            main.MobileCache1.Open()
+            main.Map1.MapLayers.Add(main.MobileCache1)
+            main._valvobexMobileMap = New ValvobexMobileMap(main.MobileCache1, main.Map1, main, main.Timer1)
+            main.GetType().GetMethod("EnableControls", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, Nothing)
+
+            ' The online catalog can't be reached: the window shows the error it handles.
+            Dim opened As List(Of String) = CloseDialogsDuring(Sub() main.MiseÀJourDeLaCarteToolStripMenuItem.PerformClick())
+            Assert.Contains("Télécharger un projet", opened)
+
+            opened = CloseDialogsDuring(Sub() main.Mnu_Transfert_USB.PerformClick())
+            Assert.Contains("Transfert entre machines", opened)
+
+            ' Receiving takes in the file waiting in the Wi-Fi inbox (its name is one of the
+            ' program's hidden strings) and removes it.
+            Dim inbox As String = Path.Combine(projects, Support.SettingsModule.Settings.ImportWifi)
+            Directory.CreateDirectory(inbox)
+            Dim received As String = inbox & Support.ResourceStrings.GetString(74613)
+            File.WriteAllText(received, "")
+            CloseDialogsDuring(Sub() main.MnureceiveWifi.PerformClick())
+            Assert.False(File.Exists(received), "received file taken in")
+        Finally
+            main.Close()
+        End Try
     End Sub
 End Class

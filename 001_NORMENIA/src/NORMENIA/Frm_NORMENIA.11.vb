@@ -206,6 +206,12 @@ Partial Public Class Frm_NORMENIA
         GC.Collect()
     End Sub
 
+    Private Sub OpenDownloadProjectDialog(ByVal sender As Object, ByVal e As EventArgs) Handles MiseÀJourDeLaCarteToolStripMenuItem.Click
+        Using newf As New FrmDownloadProject
+            newf.ShowDialog()
+        End Using
+    End Sub
+
     Private Sub UpdateOperatorStatus(ByVal sender As Object, ByVal e As EventArgs) Handles LabOpeName.DoubleClick
 
         If Settings.StatFromHead Then

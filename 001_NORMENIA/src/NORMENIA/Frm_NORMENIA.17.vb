@@ -168,7 +168,7 @@ Partial Public Class Frm_NORMENIA
 
     End Sub
 
-    Private Sub ButTReceiveWifi_Click(sender As Object, e As EventArgs) Handles ButTReceiveWifi.Click
+    Private Sub ButTReceiveWifi_Click(sender As Object, e As EventArgs) Handles ButTReceiveWifi.Click, MnureceiveWifi.Click
         ' Both the receive and send buttons share this flag, so one transfer cannot start while
         ' another is running. It is set before the Try so the Finally always clears it, even on
         ' the early Exit Sub at the next check.

@@ -396,6 +396,11 @@ Partial Public Class Frm_NORMENIA
             GC.Collect()
         End Using
     End Sub
+    Private Sub OnTransfertUsbClick(ByVal sender As Object, ByVal e As EventArgs) Handles Mnu_Transfert_USB.Click
+        Using ft As New FrmTransfertMachine(MobileCache1)
+            ft.ShowDialog()
+        End Using
+    End Sub
     Private Sub OnRotationClick(ByVal sender As Object, ByVal e As EventArgs) Handles MnuRotation.Click
         Try
 
