@@ -1,0 +1,79 @@
+Imports System.IO
+Imports System.Reflection
+Imports NORMENIA
+Imports Xunit
+
+''' <summary>
+''' A project made by "Nouveau projet" is listed by the windows that open and copy projects, and the
+''' map-update and transfer menu items of the main window start their windows and actions.
+''' </summary>
+Public Class NewProjectAndMenuItemsTests
+
+    Private Shared Sub CallPrivate(target As Object, method As String)
+        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, New Object() {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Template() As String
+        Return Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
+    End Function
+
+    <Fact>
+    Public Sub ProjectMadeByNewMapIsListedByOpenMapAndCopyData()
+        Support.SettingsModule.Settings.PathProjet = NewFolder()
+        Using newMap As New FrmNewMap
+            newMap.txtProjectName.Text = "Parcelle"
+            ' The tests run under the xunit runner, not from the program's folder: the combo names
+            ' the template by its full path, which the handler combines as it combines a name
+            ' under <exe folder>/MapFiles.
+            newMap.cboProjection.SelectedIndex = newMap.cboProjection.Items.Add(Template())
+            CallPrivate(newMap, "btnCreer_Click")
+        End Using
+        Assert.True(File.Exists(Path.Combine(Support.SettingsModule.Settings.PathProjet, "Parcelle", "Parcelle.proj")))
+
+        Using openMap As New FrmOpenMap
+            openMap.Show()
+            Assert.Contains("Parcelle", openMap.cboProjets.Items.Cast(Of String))
+        End Using
+        Using copyData As New FrmCopyDatatoProject
+            copyData.Show()
+            Assert.Contains("Parcelle", copyData.cboProjetsIn.Items.Cast(Of String))
+            Assert.Contains("Parcelle", copyData.ListDelPrj.Items.Cast(Of String))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MapUpdateAndTransferMenuItemsStartTheirTargets()
+        Dim projects As String = NewFolder()
+        Support.SettingsModule.Settings.PathProjet = projects
+        Dim project As String = Path.Combine(projects, "Parcelle")
+        My.Computer.FileSystem.CopyDirectory(Template(), project)
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            ' What OpenProject does once its licence check has passed.
+            main.MobileCache1.StoragePath = project
+            main.MobileCache1.Open()
+            main.Map1.MapLayers.Add(main.MobileCache1)
+            main._valvobexMobileMap = New ValvobexMobileMap(main.MobileCache1, main.Map1, main, main.Timer1)
+            main.GetType().GetMethod("EnableControls", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, Nothing)
+
+            ' The online catalog can't be reached: the window shows the error it handles.
+            Dim opened As List(Of String) = CloseDialogsDuring(Sub() main.MiseÀJourDeLaCarteToolStripMenuItem.PerformClick())
+            Assert.Contains("Télécharger un projet", opened)
+
+            opened = CloseDialogsDuring(Sub() main.Mnu_Transfert_USB.PerformClick())
+            Assert.Contains("Transfert entre machines", opened)
+
+            ' Receiving takes in the file waiting in the Wi-Fi inbox (its name is one of the
+            ' program's hidden strings) and removes it.
+            Dim inbox As String = Path.Combine(projects, Support.SettingsModule.Settings.ImportWifi)
+            Directory.CreateDirectory(inbox)
+            Dim received As String = inbox & Support.ResourceStrings.GetString(74613)
+            File.WriteAllText(received, "")
+            CloseDialogsDuring(Sub() main.MnureceiveWifi.PerformClick())
+            Assert.False(File.Exists(received), "received file taken in")
+        Finally
+            main.Close()
+        End Try
+    End Sub
+End Class
