@@ -11,8 +11,17 @@ Imports Support
 ''' user settings (My.Settings), so each test first puts the settings it relies on to known values.
 ''' </summary>
 Public Class FrmConfigGPSTests
+    Implements IDisposable
 
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>
+    ''' A main window started later runs the automatic FTP transfer (a ping each turn) while
+    ''' UseFTPTansfer is on: each test leaves it off.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SettingsModule.Settings.UseFTPTansfer = False
+    End Sub
 
     ''' <summary>
     ''' Settings that the window reads while it opens, set to plain values. The password is off, so
