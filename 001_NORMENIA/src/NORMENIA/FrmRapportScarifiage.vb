@@ -46,13 +46,13 @@ Public Class FrmRapportScarifiage
             Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
             Dim polyline2 As New Polyline
-            Dim datedebut As Date = getdebut(CboDebut.SelectedIndex + 1, CboHDeb.SelectedIndex + 1)
+            Dim datedebut As Date = getdebut(CboDebut.SelectedIndex, CboHDeb.SelectedIndex + 1)
             Dim datefin As Date
             Dim BadTimeArray As New ArrayList
             Dim fdt As FeatureDataTable = m_Tracklogfeaturesource.GetDataTable
             ' Without an explicit end, tomorrow is the bound, so every point up to now is kept.
             datefin = Now.AddDays(1)
-            If RadFin.Checked Then datefin = getdebut(CboFin.SelectedIndex + 1, cbohFin.SelectedIndex + 1)
+            If RadFin.Checked Then datefin = getdebut(CboFin.SelectedIndex, cbohFin.SelectedIndex + 1)
             For Each drvw As FeatureDataRow In fdt.Rows
                 Dim mydateout As DateTime
                 If Not DateTime.TryParse(drvw("DATETIME"), mydateout) Then
@@ -159,8 +159,8 @@ Public Class FrmRapportScarifiage
     End Sub
 
     Private Sub FrmRapportScarifiage_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        CboDebut.SelectedIndex = Now.DayOfWeek - 1
-        CboFin.SelectedIndex = Now.DayOfWeek - 1
+        CboDebut.SelectedIndex = Now.DayOfWeek
+        CboFin.SelectedIndex = Now.DayOfWeek
         For i As Integer = 1 To 24
             Dim ret = cbohDeb.Items.Add(i)
             Dim retF = cbohFin.Items.Add(i)

@@ -96,7 +96,12 @@ Partial Public Class Frm_NORMENIA
 
         If SettingsModule.Settings.UseMachTranfert Then
             InitTargetDevisXP()
-            InitTargetDevisXPWifi()
+            ' A missing or invalid RadioTransferIp is shown, and the rest of the start goes on.
+            Try
+                InitTargetDevisXPWifi()
+            Catch ex As ApplicationException
+                MsgBox(ex.Message, MsgBoxStyle.Information, SettingsModule.Settings.NORMENIA_Version)
+            End Try
         End If
 
         If SettingsModule.Settings.UseBluetoothSensor Then

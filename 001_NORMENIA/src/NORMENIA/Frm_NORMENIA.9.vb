@@ -268,8 +268,8 @@ Partial Public Class Frm_NORMENIA
 
         butUserCfg.Visible = SettingsModule.Settings.SeeButConf
         ButOper.Visible = SettingsModule.Settings.SeeOpeBut
-        ' These buttons share ButCam's position. chkIdentify is brought to front so it sits on top
-        ' of the stack when visible.
+        ' These buttons share ButCam's position. chkIdentify, then ButStatScarif, are brought to
+        ' front so the report button sits on top of the stack when visible.
         ButSuivieVol.Location = ButCam.Location
         ButDoublepass.Visible = SettingsModule.Settings.AddDoubPBut
         ' With the double-pass button hidden, ReadyFlag is forced off.
@@ -283,6 +283,7 @@ Partial Public Class Frm_NORMENIA
 
         ButStatScarif.Visible = SettingsModule.Settings.SeeRapScarif Or SettingsModule.Settings.StatFromHead
         ButStatScarif.Location = ButCam.Location
+        ButStatScarif.BringToFront()
         ButPDF.Visible = SettingsModule.Settings.SeeButPDF
 
         ButVl.Visible = SettingsModule.Settings.SeeButVL

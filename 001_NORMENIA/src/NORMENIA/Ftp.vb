@@ -503,7 +503,7 @@ Public Class Ftp
         dtCov1.AcceptChanges()
         Dim Pathzip = Path.Combine(SettingsModule.Settings.ArchDir, "Archiv_Zip")
 
-        Dim filenames As String() = Directory.GetFiles(Pathzip, "*.zip")
+        Dim filenames As String() = Directory.GetFiles(Pathzip, "*.ZIP")
         Dim row2Rasn As DataRow
         Dim finfo As FileInfo
         For Each FiNr In filenames

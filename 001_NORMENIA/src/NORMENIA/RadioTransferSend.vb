@@ -141,6 +141,7 @@ Public Class RadioTransferSend
                     Dim dataBytes As Byte() = System.Text.Encoding.ASCII.GetBytes(location + ControlChars.Cr + ControlChars.Lf)
 
                     tcpSocket.Write(dataBytes)
+                    _backgroundWorker.ReportProgress(0)
                 Next
                 tcpSocket.Close()
             End Using
@@ -154,6 +155,7 @@ Public Class RadioTransferSend
                     'CONEXION UDP
                     'sending data
                     Dim sentDatagram As Dart.Sockets.Datagram = udpSocket.Send(dataBytes, New Dart.Sockets.IPEndPoint(_ipEndPoint, SettingsModule.Settings.RadioTransferPort))
+                    _backgroundWorker.ReportProgress(0)
                     ' The pause applies only between UDP datagrams; zero means send back to back.
                     ' The TCP path writes with no pause.
                     If SettingsModule.Settings.IpTransferSleep <> 0 Then

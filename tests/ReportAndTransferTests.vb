@@ -1,0 +1,198 @@
+Imports System.Data.SQLite
+Imports System.Globalization
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports ESRI.ArcGIS.Mobile.FeatureCaching
+Imports ESRI.ArcGIS.Mobile.Geometries
+Imports NORMENIA
+Imports Xunit
+
+''' <summary>
+''' The scarification report button and window, the archives sent by SFTP, and the positions sent
+''' by IP to the other machines.
+''' </summary>
+Public Class ReportAndTransferTests
+
+    ''' <summary>
+    ''' Pumps the window messages until the condition holds or five seconds have passed.
+    ''' </summary>
+    Private Shared Sub WaitFor(condition As Func(Of Boolean))
+        Dim until As Date = Date.Now.AddSeconds(5)
+        While Not condition() AndAlso Date.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+    Private Shared Function FreePort() As Integer
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+        Return port
+    End Function
+
+    Private Shared Sub Run(file As String, arguments As String)
+        Using p As Process = Process.Start(New ProcessStartInfo(file, arguments) With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportButtonIsTheControlUnderItsPlace()
+        Support.SettingsModule.Settings.SeeRapScarif = True
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            Application.DoEvents()
+            Dim place As Rectangle = main.ButStatScarif.Bounds
+            Dim center As New Drawing.Point(place.X + place.Width \ 2, place.Y + place.Height \ 2)
+            Assert.Same(main.ButStatScarif, main.ButStatScarif.Parent.GetChildAtPoint(center, GetChildAtPointSkip.Invisible))
+        Finally
+            main.Close()
+            Support.SettingsModule.Settings.SeeRapScarif = False
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Two points 100 m apart at noon today: the report opens on today's name (from 1 h, up to now)
+    ''' and counts them.
+    ''' </summary>
+    <Fact>
+    Public Sub ReportForTodaysNameCountsTodaysRows()
+        Dim template As String = Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
+        Dim project As String = NewFolder()
+        For Each file As String In Directory.GetFiles(template)
+            IO.File.Copy(file, Path.Combine(project, Path.GetFileName(file)))
+        Next
+        Dim cache As New MobileCache With {.StoragePath = project}
+        cache.Open()
+        Dim table As FeatureDataTable = cache.FeatureSources("plg_scar").GetDataTable()
+        For Each x As Double In {700000, 700100}
+            Dim row As FeatureDataRow = table.NewRow()
+            table.Rows.Add(row)
+            row.Geometry = New ESRI.ArcGIS.Mobile.Geometries.Point(New Coordinate(x, 6600000))
+            row("DATETIME") = Date.Today.AddHours(12).ToString("yyyy-MM-dd HH:mm:ss")
+            row("Longitude") = x
+            row("Latitude") = 6600000
+        Next
+        table.SaveInFeatureSource()
+
+        Using report As New FrmRapportScarifiage(cache.FeatureSources("plg_scar"))
+            report.Show()
+            Dim today As String = New CultureInfo("fr-FR").DateTimeFormat.GetDayName(Date.Today.DayOfWeek)
+            Assert.Equal(today, report.CboDebut.Text, ignoreCase:=True)
+            report.btnCalculate.PerformClick()
+            Assert.Equal((100.0).ToString("n02") & " m", report.lblLength.Text)
+        End Using
+        cache.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Starts an SSH server of this machine on a free port of 127.0.0.1, serving SFTP only, that
+    ''' lets the user "normenia" in with an empty password (made here when missing).
+    ''' </summary>
+    Private Shared Function StartSftpServer(port As Integer) As Process
+        Dim folder As String = NewFolder()
+        Run("/bin/sh", "-c ""id normenia >/dev/null 2>&1 || useradd -M -s /usr/sbin/nologin normenia; passwd -d normenia >/dev/null""")
+        Run("ssh-keygen", "-q -t ed25519 -N """" -f " & Path.Combine(folder, "host_key"))
+        Directory.CreateDirectory("/run/sshd")
+        Dim config As String = Path.Combine(folder, "sshd_config")
+        IO.File.WriteAllLines(config, {"Port " & port, "ListenAddress 127.0.0.1", "HostKey " & Path.Combine(folder, "host_key"),
+            "PidFile " & Path.Combine(folder, "sshd.pid"), "UsePAM no", "PasswordAuthentication yes", "PermitEmptyPasswords yes",
+            "StrictModes no", "Subsystem sftp internal-sftp", "ForceCommand internal-sftp"})
+        Dim server As Process = Process.Start(New ProcessStartInfo("/usr/sbin/sshd", "-D -E " & Path.Combine(folder, "sshd.log") & " -f " & config) With {.UseShellExecute = False})
+        WaitFor(Function()
+                    Try
+                        Using client As New TcpClient("127.0.0.1", port)
+                            Return True
+                        End Using
+                    Catch ex As SocketException
+                        Return False
+                    End Try
+                End Function)
+        Return server
+    End Function
+
+    <Fact>
+    Public Sub SftpSendUploadsTheBuiltArchives()
+        ' An archive of the day as the program finds it in ArchDir: an SQLite file of two Rasn rows.
+        Dim archives As String = NewFolder()
+        Using connection As New SQLiteConnection("Data Source=" & Path.Combine(archives, "20261215.zip"))
+            connection.Open()
+            Using command As New SQLiteCommand("CREATE TABLE Rasn (Rasn_Id TEXT, Weight REAL); INSERT INTO Rasn VALUES ('A1', 1.5); INSERT INTO Rasn VALUES ('B2', 2.5);", connection)
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim remote As String = NewFolder()
+        Run("chmod", "777 " & remote)
+        Dim port As Integer = FreePort()
+        With Support.SettingsModule.Settings
+            .ArchDir = archives
+            .UseSecureFTP = True
+            .ftpHost = "localhost"
+            .ftpPort = port
+            .ftpUser = "normenia"
+            .ftpPassword = ""
+            .ftpDirectory = remote
+            .IdMAchine = "VE1"
+        End With
+
+        Dim server As Process = StartSftpServer(port)
+        Try
+            Dim sent As Boolean
+            CloseDialogsDuring(Sub() sent = Ftp.SendArchiveFiles(True))
+            Assert.True(sent)
+            Dim built As String() = Directory.GetFiles(Path.Combine(archives, "Archiv_Zip")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray()
+            Assert.Equal(2, built.Length)
+            Assert.Equal(built, Directory.GetFiles(remote).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+        Finally
+            server.Kill()
+            server.WaitForExit()
+        End Try
+    End Sub
+
+    Private Shared Sub UseTransferByIp(ip As String)
+        With Support.SettingsModule.Settings
+            .UseMachTranfert = True
+            .SendByRadio = False
+            .SendByIP = True
+            .IpTransferTcp = False
+            .RadioTransferIp = ip
+            .RadioTransferPort = FreePort()
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub TwoPositionsSentByIpCountTwoOnTheSendButton()
+        UseTransferByIp("127.0.0.1")
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            RadioTransferSend.AddLocationToSend("$VALVOBEX1,1,A")
+            RadioTransferSend.AddLocationToSend("$VALVOBEX1,1,B")
+            WaitFor(Function() main.ButSendRadio.Text = "2")
+            Assert.Equal("2", main.ButSendRadio.Text)
+        Finally
+            main.Close()
+            Support.SettingsModule.Settings.UseMachTranfert = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BadTransferAddressAtStartIsShownAndTheAutomaticSaveRuns()
+        UseTransferByIp("300.1.1.1")
+        Dim main As New Frm_NORMENIA
+        Try
+            ' With its handle made, the window counts as open before the start, so only the message is closed.
+            Dim handle As IntPtr = main.Handle
+            Dim shown As List(Of String) = CloseDialogsDuring(Sub() main.Show())
+            Assert.NotEmpty(shown)
+            Assert.True(main.TimerautoSave.Enabled, "automatic save")
+        Finally
+            main.Close()
+            Support.SettingsModule.Settings.UseMachTranfert = False
+        End Try
+    End Sub
+End Class
