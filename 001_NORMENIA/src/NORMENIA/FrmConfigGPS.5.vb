@@ -97,7 +97,7 @@ Partial Public Class FrmConfigGPS
     ''' </summary>
     Private Sub NormalizeTranspId(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtIdTransp.TextChanged
         TxtIdTransp.Text = RemapCharsForward(TxtIdTransp.Text)
-        TxtIdTransp.Text = Replace(TxtIdTransp.Text, " ", "_")
+        TxtIdTransp.Text = TxtIdTransp.Text.Replace(" ", "_")
 
     End Sub
 
