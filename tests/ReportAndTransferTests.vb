@@ -42,6 +42,7 @@ Public Class ReportAndTransferTests
     <Fact>
     Public Sub ReportButtonIsTheControlUnderItsPlace()
         Support.SettingsModule.Settings.SeeRapScarif = True
+        Support.SettingsModule.Settings.UseFTPTansfer = False
         Dim main As New Frm_NORMENIA
         Try
             main.Show()
@@ -153,8 +154,13 @@ Public Class ReportAndTransferTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Positions go to the other machines by IP (UDP); the automatic FTP send, which a test before
+    ''' may have left on, stays off.
+    ''' </summary>
     Private Shared Sub UseTransferByIp(ip As String)
         With Support.SettingsModule.Settings
+            .UseFTPTansfer = False
             .UseMachTranfert = True
             .SendByRadio = False
             .SendByIP = True
