@@ -2,8 +2,9 @@ Imports System.IO
 Imports Xunit
 
 Public Class GpxControlTests
-    ' The serial number that GpxControl.vb itself holds; the program passes it from its own
-    ' resources.
+    ' The serial number that GpxControl.vb itself holds. The program passes none that matches it
+    ' (FrmImportData passes "", FrmTransfertMachine My.Resources.CritIdentifier): the control's
+    ' serial check is a licence check and stays in force.
     Private Const SerialNumber As String = "28-0670-975-5"
 
     Private Shared Function WriteGpx() As String
