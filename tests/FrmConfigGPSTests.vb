@@ -247,11 +247,16 @@ Public Class FrmConfigGPSTests
     End Sub
 
     <Fact>
-    Public Sub WifiAddressListsTheWifiCardsOfThisMachine()
-        Dim wifiCards As Integer = NetworkInterface.GetAllNetworkInterfaces().Count(Function(card) card.NetworkInterfaceType = NetworkInterfaceType.Wireless80211)
+    Public Sub WifiAddressShowsTheWifiCardsOfThisMachineOrThatThereIsNone()
+        Dim wifiCards As List(Of String) = NetworkInterface.GetAllNetworkInterfaces().Where(Function(card) card.NetworkInterfaceType = NetworkInterfaceType.Wireless80211).Select(Function(card) card.Name).ToList()
+        ArrangeSettings()
         Using frm As New FrmConfigGPS
-            Dim lines = DirectCast(CallPrivate(frm, "GetWifiAddresses"), List(Of String))
-            Assert.Equal(wifiCards, lines.Count)
+            Dim message As String = Assert.Single(AnswerDialogsDuring(Sub() Raise(frm.ButadresWifi, "OnClick", EventArgs.Empty)))
+            If wifiCards.Count = 0 Then
+                Assert.Equal("Aucune carte Wi-Fi sur cette tablette.", message)
+            Else
+                Assert.All(wifiCards, Sub(card) Assert.Contains(card, message))
+            End If
         End Using
     End Sub
 

@@ -1,0 +1,270 @@
+Imports System.IO
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Text
+Imports NORMENIA
+Imports Support
+Imports Xunit
+
+''' <summary>
+''' Answers the windows that the program opens while a job runs.
+''' </summary>
+Public Module DialogAnswers
+    ''' <summary>
+    ''' Runs the action while a timer answers each window that it opens, once, as soon as the window
+    ''' takes input (a window that opens a dialog from its Load waits for it): answer acts on the
+    ''' window, which may open others that are answered in turn, then the window is closed if it is
+    ''' still shown. Returns, in the order the windows were answered, the message of each message
+    ''' box (Mono's message box keeps it in msgbox_text) and the title of each other window.
+    ''' </summary>
+    Public Function AnswerDialogsDuring(action As Action, Optional answer As Action(Of Form) = Nothing) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim failure As Exception = Nothing
+        Dim answered As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+        Dim message As FieldInfo = GetType(MessageBox).Assembly.GetType("System.Windows.Forms.MessageBox+MessageBoxForm").GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If answered.Contains(form) OrElse Not form.Enabled Then Continue For
+                                           answered.Add(form)
+                                           texts.Add(If(message.DeclaringType.IsInstanceOfType(form), CStr(message.GetValue(form)), form.Text))
+                                           ' Answered after the tick, so that the timer answers the windows that the answer opens.
+                                           form.BeginInvoke(Sub()
+                                                                Try
+                                                                    If answer IsNot Nothing Then answer(form)
+                                                                Catch ex As Exception
+                                                                    failure = If(failure, ex)
+                                                                End Try
+                                                                If form.Visible Then form.Close()
+                                                            End Sub)
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+        If failure IsNot Nothing Then Throw New Exception("While a window was answered", failure)
+        Return texts
+    End Function
+End Module
+
+''' <summary>
+''' The dialogs that the main window opens: baskets, PDF list, positions received by IP, About.
+''' </summary>
+Public Class DialogsTests
+
+    ''' <summary>
+    ''' A left click in the middle of a cell of the grid, as the user clicks it.
+    ''' </summary>
+    Private Shared Sub ClickCell(grid As C1.Win.C1FlexGrid.C1FlexGrid, row As Integer, col As Integer)
+        Dim view As DataGridView = grid.Controls.OfType(Of DataGridView)().First()
+        Dim cell As Rectangle = view.GetCellDisplayRectangle(col, row - grid.Rows.Fixed, False)
+        Dim click As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
+        GetType(Control).GetMethod("OnMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(view, New Object() {click})
+    End Sub
+
+    ''' <summary>
+    ''' Opens a project from the template the way Frm_NORMENIA.OpenProject does once its licence
+    ''' check has passed: the cache of the folder on the map, the project's map, the tools enabled.
+    ''' </summary>
+    Private Shared Sub OpenProjectBehindLicenceCheck(main As Frm_NORMENIA)
+        Dim template As String = Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
+        Dim project As String = Path.Combine(SettingsModule.Settings.PathProjet, "Parcelle")
+        Directory.CreateDirectory(project)
+        For Each file As String In Directory.GetFiles(template)
+            IO.File.Copy(file, Path.Combine(project, Path.GetFileName(file)))
+        Next
+        main.Map1.MapLayers.Clear()
+        main.MobileCache1.StoragePath = project
+        main.MobileCache1.Open()
+        main.Map1.MapLayers.Add(main.MobileCache1)
+        main._valvobexMobileMap = New ValvobexMobileMap(main.MobileCache1, main.Map1, main, main.Timer1)
+        GetType(Frm_NORMENIA).GetMethod("EnableControls", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' A connection to the port of this machine, tried again while nothing listens there yet.
+    ''' </summary>
+    Private Shared Function ConnectWhenListening(port As Integer) As TcpClient
+        Dim until As Date = Date.Now.AddSeconds(5)
+        Do
+            Try
+                Return New TcpClient("127.0.0.1", port)
+            Catch ex As SocketException When Date.Now < until
+                Application.DoEvents()
+            End Try
+        Loop
+    End Function
+
+    ''' <summary>
+    ''' Waits until the background worker of RadioTransferSend has ended, as it does within a second
+    ''' of Stop: its Start refuses while it is still busy.
+    ''' </summary>
+    Private Shared Sub WaitUntilTheSenderHasStopped()
+        Dim worker As ComponentModel.BackgroundWorker = CType(GetType(RadioTransferSend).GetProperty("_backgroundWorker", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), ComponentModel.BackgroundWorker)
+        Dim until As Date = Date.Now.AddSeconds(5)
+        While worker.IsBusy AndAlso Date.Now < until
+            Application.DoEvents()
+        End While
+    End Sub
+
+    Private Shared Sub Choose(panel As TableLayoutPanel, tag As String)
+        panel.Controls.OfType(Of RadioButton)().First(Function(b) CStr(b.Tag) = tag).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub BasketChoicesFillTheGridAndSavingWithoutAVolumeIsRefused()
+        SettingsModule.Settings.PathProjet = NewFolder()
+        SettingsModule.Settings.UsePanier = True
+        SettingsModule.Settings.PanierBasketVolume = 0
+        Dim row As Object() = Nothing
+        Dim openAfterSave As Boolean
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            OpenProjectBehindLicenceCheck(main)
+            Dim texts As List(Of String) = AnswerDialogsDuring(
+                Sub() main.ButAddVoyage.PerformClick(),
+                Sub(form)
+                    If TypeOf form Is FrmPourcEss Then
+                        Dim baskets As FrmPourcEss = CType(form, FrmPourcEss)
+                        ClickCell(baskets.GrdPoucEssence, 1, 1)
+                        ClickCell(baskets.GrdPoucEssence, 1, 3)
+                        row = Enumerable.Range(1, 4).Select(Function(col) baskets.GrdPoucEssence(1, col)).ToArray()
+                        baskets.btnSave.PerformClick()
+                        openAfterSave = baskets.Visible
+                    ElseIf TypeOf form Is FrmPanier Then
+                        Dim choice As FrmPanier = CType(form, FrmPanier)
+                        Choose(choice.TableLayoutEssences, "PIN")
+                        Choose(choice.TableLayoutProduits, "BO")
+                        Choose(choice.TableLayoutPourcent, "50")
+                        choice.btnSave.PerformClick()
+                    ElseIf TypeOf form Is FrmPanierDestination Then
+                        Dim destination As FrmPanierDestination = CType(form, FrmPanierDestination)
+                        Choose(destination.TableLayoutDestinations, "VALVOBEX BER 04")
+                        destination.btnSave.PerformClick()
+                    End If
+                End Sub)
+
+            Assert.Equal(New Object() {"PIN", "BO", "VALVOBEX BER 04", "50"}, row)
+            Assert.Contains("Vous devez spécifier le volume du panier.", texts)
+            Assert.True(openAfterSave, "the dialog stays open")
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PdfListShowsTheFolderOldestFirst()
+        SettingsModule.Settings.PathProjet = NewFolder()
+        SettingsModule.Settings.SeeButPDF = True
+        Dim folder As String = Path.Combine(SettingsModule.Settings.PathProjet, SettingsModule.Settings.ImportWifi)
+        Directory.CreateDirectory(folder)
+        Dim age As Integer = 0
+        For Each name As String In {"plan", "coupe", "abattage"}
+            Dim file As String = Path.Combine(folder, name & ".pdf")
+            IO.File.WriteAllText(file, "%PDF-1.4")
+            IO.File.SetLastWriteTime(file, Date.Now.AddDays(-3 + age))
+            age += 1
+        Next
+        IO.File.WriteAllText(Path.Combine(folder, "notes.txt"), "")
+
+        Dim listed As String() = Nothing
+        Dim shown As String = ""
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            AnswerDialogsDuring(Sub() main.ButPDF.PerformClick(),
+                                Sub(form)
+                                    Dim view As Frm_view_PDF = CType(form, Frm_view_PDF)
+                                    listed = view.CboPDF.Items.Cast(Of Object)().Select(Function(item) CStr(item)).ToArray()
+                                    shown = view.Controls.OfType(Of Spire.PdfViewer.Forms.PdfDocumentViewer)().Single().FileName
+                                End Sub)
+        Finally
+            main.Close()
+        End Try
+        Assert.Equal({"plan", "coupe", "abattage"}, listed)
+        Assert.Equal(Path.Combine(folder, "plan.pdf"), shown)
+    End Sub
+
+    <Fact>
+    Public Sub PositionsReceivedByIpAreCountedAndAMalformedLineIsRejected()
+        Dim listener As New TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        listener.Stop()
+        With SettingsModule.Settings
+            .PathProjet = NewFolder()
+            .UseMachTranfert = True
+            .SendByRadio = False
+            .SendByIP = True
+            .IpTransferTcp = True
+            .RadioTransferIp = "127.0.0.1"
+            .RadioTransferPort = port
+        End With
+        WaitUntilTheSenderHasStopped()
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            ' Waits while the receive queue is polled, until the count shows or a time has passed.
+            Dim pollUntil = Sub(count As String, seconds As Integer)
+                                Dim until As Date = Date.Now.AddSeconds(seconds)
+                                While Date.Now < until AndAlso main.ButTReceiveWifi.Text <> count
+                                    Application.DoEvents()
+                                End While
+                            End Sub
+            Using client As TcpClient = ConnectWhenListening(port)
+                Dim send = Sub(text As String)
+                               Dim bytes As Byte() = Encoding.ASCII.GetBytes(text)
+                               client.GetStream().Write(bytes, 0, bytes.Length)
+                           End Sub
+                send("VE2|3|4612.5|00615.0" & vbLf)
+                pollUntil("1", 5)
+                Assert.Equal("1", main.ButTReceiveWifi.Text)
+                send("VE2|3|4612.5" & vbLf & "VE3|1|4613.0|00616.0|12" & vbLf)
+                pollUntil("2", 5)
+                ' One more poll: the malformed line stays out of the count.
+                pollUntil("", 1)
+            End Using
+            Assert.Equal("2", main.ButTReceiveWifi.Text)
+        Finally
+            main.Close()
+            SettingsModule.Settings.UseMachTranfert = False
+            SettingsModule.Settings.SendByIP = False
+            WaitUntilTheSenderHasStopped()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsTheProductCodeAndRefusesAWrongKey()
+        Dim dialogCode As String = "", aboutCode As String = ""
+        Dim openAfterWrongKey As Boolean, keypad As Boolean
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            Dim texts As List(Of String) = AnswerDialogsDuring(
+                Sub() main.ButAbout.PerformClick(),
+                Sub(form)
+                    If TypeOf form Is LicenseDialog Then
+                        Dim dialog As LicenseDialog = CType(form, LicenseDialog)
+                        dialogCode = dialog.lblNumProduit.Text
+                        dialog.txtNumLicense.Text = "ABC-DEF-GHI-JKL"
+                        dialog.btnEnregistrer.PerformClick()
+                        openAfterWrongKey = dialog.Visible
+                        dialog.btnAnnuler.PerformClick()
+                    ElseIf TypeOf form Is LicenseForm Then
+                        Dim about As LicenseForm = CType(form, LicenseForm)
+                        aboutCode = about.TxtProduct.Text
+                        keypad = about.ButKeyBoard.Visible
+                    End If
+                End Sub)
+
+            Assert.Contains("Fausse clé." & vbCrLf & "Veuillez entrer un numéro valide.", texts)
+            Assert.True(openAfterWrongKey, "the licence dialog stays open")
+            Assert.Matches("^\d{3}-\d{3}-\d{3}-\d{3}$", aboutCode)
+            Assert.Equal(aboutCode.Replace("-", ResourceStrings.GetString(11477)), dialogCode)
+            Assert.True(keypad, "the keypad is offered for a key")
+        Finally
+            main.Close()
+        End Try
+    End Sub
+End Class
