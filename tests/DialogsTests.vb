@@ -96,15 +96,20 @@ Public Class DialogsTests
     End Function
 
     ''' <summary>
-    ''' Waits until the background worker of RadioTransferSend has ended, as it does within a second
-    ''' of Stop: its Start refuses while it is still busy.
+    ''' Waits until the background workers of RadioTransferSend and RadioTransferReceive have ended,
+    ''' as they do within a second of Stop: while one is still busy, its Start keeps the old one
+    ''' (and the receiver its old port).
     ''' </summary>
     Private Shared Sub WaitUntilTheSenderHasStopped()
-        Dim worker As ComponentModel.BackgroundWorker = CType(GetType(RadioTransferSend).GetProperty("_backgroundWorker", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), ComponentModel.BackgroundWorker)
-        Dim until As Date = Date.Now.AddSeconds(5)
-        While worker.IsBusy AndAlso Date.Now < until
-            Application.DoEvents()
-        End While
+        RadioTransferReceive.Stop()
+        For Each worker As ComponentModel.BackgroundWorker In {
+                CType(GetType(RadioTransferSend).GetProperty("_backgroundWorker", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), ComponentModel.BackgroundWorker),
+                CType(GetType(RadioTransferReceive).GetProperty("_backgroundWorkerUDP", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), ComponentModel.BackgroundWorker)}
+            Dim until As Date = Date.Now.AddSeconds(5)
+            While worker.IsBusy AndAlso Date.Now < until
+                Application.DoEvents()
+            End While
+        Next
     End Sub
 
     Private Shared Sub Choose(panel As TableLayoutPanel, tag As String)
@@ -228,6 +233,7 @@ Public Class DialogsTests
             Assert.Equal("2", main.ButTReceiveWifi.Text)
         Finally
             main.Close()
+            StopReceivePolling(main)
             SettingsModule.Settings.UseMachTranfert = False
             SettingsModule.Settings.SendByIP = False
             WaitUntilTheSenderHasStopped()

@@ -155,8 +155,8 @@ Public Class ReportAndTransferTests
     End Sub
 
     ''' <summary>
-    ''' Positions go to the other machines by IP (UDP); the automatic FTP send, which a test before
-    ''' may have left on, stays off.
+    ''' Positions go to the other machines by IP (TCP: a UDP receiver, blocked in its receive, never
+    ''' ends); the automatic FTP send, which a test before may have left on, stays off.
     ''' </summary>
     Private Shared Sub UseTransferByIp(ip As String)
         With Support.SettingsModule.Settings
@@ -164,7 +164,7 @@ Public Class ReportAndTransferTests
             .UseMachTranfert = True
             .SendByRadio = False
             .SendByIP = True
-            .IpTransferTcp = False
+            .IpTransferTcp = True
             .RadioTransferIp = ip
             .RadioTransferPort = FreePort()
         End With
@@ -182,6 +182,7 @@ Public Class ReportAndTransferTests
             Assert.Equal("2", main.ButSendRadio.Text)
         Finally
             main.Close()
+            StopReceivePolling(main)
             Support.SettingsModule.Settings.UseMachTranfert = False
         End Try
     End Sub

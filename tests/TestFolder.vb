@@ -34,4 +34,12 @@ Public Module TestFolder
         End Using
         Return closed
     End Function
+
+    ''' <summary>
+    ''' Stops a closed main window's poll of the positions received by IP: its timer goes on ticking
+    ''' and would take the positions meant for a window opened after it.
+    ''' </summary>
+    Public Sub StopReceivePolling(main As NORMENIA.Frm_NORMENIA)
+        CType(GetType(NORMENIA.Frm_NORMENIA).GetProperty("_timerTransfertIP", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main), Timer).Stop()
+    End Sub
 End Module
