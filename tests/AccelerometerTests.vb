@@ -128,7 +128,7 @@ Public Class AccelerometerTests
             Member(Of TextBox)(manager, "txtDatabase").Text = folder
             Member(Of NumericUpDown)(manager, "NumericUpDown1").Value = 2500
             Member(Of TextBox)(manager, "txtMachineName").Text = "M3"
-            Dim dialogs As List(Of String) = CloseDialogsDuring(Sub() Click(manager, "btnSave_Click"))
+            Dim dialogs As List(Of String) = CloseDialogsDuring(Sub() CallPrivate(manager, "btnSave_Click"))
             Assert.NotEmpty(dialogs)
 
             Using key As RegistryKey = ServiceKey()
@@ -146,7 +146,7 @@ Public Class AccelerometerTests
 
             ' The data view opens the file written last.
             Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
-            Click(reloaded, "btnShowData_Click")
+            CallPrivate(reloaded, "btnShowData_Click")
             Dim view As Form = Assert.Single(Application.OpenForms.Cast(Of Form)().Except(before))
             Try
                 Dim grid As DataGridView = view.Controls.OfType(Of DataGridView)().Single()
@@ -217,13 +217,6 @@ Public Class AccelerometerTests
     ''' </summary>
     Private Shared Sub Tick()
         GetType(Service.Logging).GetMethod("OnTick", Flags).Invoke(Nothing, Nothing)
-    End Sub
-
-    ''' <summary>
-    ''' Runs a click handler of the window as its button does.
-    ''' </summary>
-    Private Shared Sub Click(form As Form, handler As String)
-        form.GetType().GetMethod(handler, Flags).Invoke(form, {Nothing, EventArgs.Empty})
     End Sub
 
     Private Shared Function Member(Of T)(form As Form, name As String) As T

@@ -17,12 +17,8 @@ Public Class DataTableToSQLiteTests
 
         Dim copy As New DataTableToSQLite.DataTableToSQLite(table, "SURVEILLANCE", path)
         copy.Start()
-        Dim deadline As Date = Now.AddSeconds(30)
-        Do Until copy.IsFinished() OrElse Now > deadline
-            Application.DoEvents()
-        Loop
 
-        Assert.True(copy.IsFinished())
+        Assert.True(WaitFor(Function() copy.IsFinished(), 30))
         Assert.Equal(100, copy.CurrentProgress)
         Assert.True(File.Exists(path))
         Using connection As New SQLiteConnection("Data Source=" & path)
@@ -55,12 +51,8 @@ Public Class DataTableToSQLiteTests
 
         Dim copy As New DataTableToSQLite.DataTableToSQLite(table, "ARBRES", path)
         copy.Start()
-        Dim deadline As Date = Now.AddSeconds(30)
-        Do Until copy.IsFinished() OrElse Now > deadline
-            Application.DoEvents()
-        Loop
 
-        Assert.True(copy.IsFinished())
+        Assert.True(WaitFor(Function() copy.IsFinished(), 30))
         Using connection As New SQLiteConnection("Data Source=" & path)
             connection.Open()
             Using reader = New SQLiteCommand("SELECT ""Nom arbre"", Hauteur FROM ARBRES", connection).ExecuteReader()

@@ -7,47 +7,6 @@ Imports Support
 Imports Xunit
 
 ''' <summary>
-''' Answers the windows that the program opens while a job runs.
-''' </summary>
-Public Module DialogAnswers
-    ''' <summary>
-    ''' Runs the action while a timer answers each window that it opens, once, as soon as the window
-    ''' takes input (a window that opens a dialog from its Load waits for it): answer acts on the
-    ''' window, which may open others that are answered in turn, then the window is closed if it is
-    ''' still shown. Returns, in the order the windows were answered, the message of each message
-    ''' box (Mono's message box keeps it in msgbox_text) and the title of each other window.
-    ''' </summary>
-    Public Function AnswerDialogsDuring(action As Action, Optional answer As Action(Of Form) = Nothing) As List(Of String)
-        Dim texts As New List(Of String)
-        Dim failure As Exception = Nothing
-        Dim answered As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
-        Dim message As FieldInfo = GetType(MessageBox).Assembly.GetType("System.Windows.Forms.MessageBox+MessageBoxForm").GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Using timer As New Timer With {.Interval = 100}
-            AddHandler timer.Tick, Sub()
-                                       For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                           If answered.Contains(form) OrElse Not form.Enabled Then Continue For
-                                           answered.Add(form)
-                                           texts.Add(If(message.DeclaringType.IsInstanceOfType(form), CStr(message.GetValue(form)), form.Text))
-                                           ' Answered after the tick, so that the timer answers the windows that the answer opens.
-                                           form.BeginInvoke(Sub()
-                                                                Try
-                                                                    If answer IsNot Nothing Then answer(form)
-                                                                Catch ex As Exception
-                                                                    failure = If(failure, ex)
-                                                                End Try
-                                                                If form.Visible Then form.Close()
-                                                            End Sub)
-                                       Next
-                                   End Sub
-            timer.Start()
-            action()
-        End Using
-        If failure IsNot Nothing Then Throw New Exception("While a window was answered", failure)
-        Return texts
-    End Function
-End Module
-
-''' <summary>
 ''' The dialogs that the main window opens: baskets, PDF list, positions received by IP, About.
 ''' </summary>
 Public Class DialogsTests
@@ -60,25 +19,6 @@ Public Class DialogsTests
         Dim cell As Rectangle = view.GetCellDisplayRectangle(col, row - grid.Rows.Fixed, False)
         Dim click As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
         GetType(Control).GetMethod("OnMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(view, New Object() {click})
-    End Sub
-
-    ''' <summary>
-    ''' Opens a project from the template the way Frm_NORMENIA.OpenProject does once its licence
-    ''' check has passed: the cache of the folder on the map, the project's map, the tools enabled.
-    ''' </summary>
-    Private Shared Sub OpenProjectBehindLicenceCheck(main As Frm_NORMENIA)
-        Dim template As String = Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
-        Dim project As String = Path.Combine(SettingsModule.Settings.PathProjet, "Parcelle")
-        Directory.CreateDirectory(project)
-        For Each file As String In Directory.GetFiles(template)
-            IO.File.Copy(file, Path.Combine(project, Path.GetFileName(file)))
-        Next
-        main.Map1.MapLayers.Clear()
-        main.MobileCache1.StoragePath = project
-        main.MobileCache1.Open()
-        main.Map1.MapLayers.Add(main.MobileCache1)
-        main._valvobexMobileMap = New ValvobexMobileMap(main.MobileCache1, main.Map1, main, main.Timer1)
-        GetType(Frm_NORMENIA).GetMethod("EnableControls", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, Nothing)
     End Sub
 
     ''' <summary>
@@ -126,7 +66,7 @@ Public Class DialogsTests
         Dim main As New Frm_NORMENIA
         Try
             main.Show()
-            OpenProjectBehindLicenceCheck(main)
+            OpenProjectBehindLicenceCheck(main, ProjectFromTemplate(SettingsModule.Settings.PathProjet, "Parcelle"), enableControls:=True)
             Dim texts As List(Of String) = AnswerDialogsDuring(
                 Sub() main.ButAddVoyage.PerformClick(),
                 Sub(form)
@@ -193,10 +133,7 @@ Public Class DialogsTests
 
     <Fact>
     Public Sub PositionsReceivedByIpAreCountedAndAMalformedLineIsRejected()
-        Dim listener As New TcpListener(Net.IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
-        listener.Stop()
+        Dim port As Integer = FreePort()
         With SettingsModule.Settings
             .PathProjet = NewFolder()
             .UseMachTranfert = True

@@ -18,21 +18,10 @@ Public Class ImportExportTests
     ''' Frm_NORMENIA.OpenProject does once its licence check has passed.
     ''' </summary>
     Private Shared Function MainWindowWithProject() As Frm_NORMENIA
-        Support.SettingsModule.Settings.PathProjet = NewFolder()
-        Support.SettingsModule.Settings.LastOpen = "Parcelle"
-        Dim template As String = Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
-        Dim project As String = Path.Combine(Support.SettingsModule.Settings.PathProjet, "Parcelle")
-        Directory.CreateDirectory(project)
-        For Each file As String In Directory.GetFiles(template)
-            IO.File.Copy(file, Path.Combine(project, Path.GetFileName(file)))
-        Next
+        Dim project As String = NewProject(lastOpen:=True)
         Dim main As New Frm_NORMENIA
         main.Show()
-        main.Map1.MapLayers.Clear()
-        main.MobileCache1.StoragePath = project
-        main.MobileCache1.Open()
-        main.Map1.MapLayers.Add(main.MobileCache1)
-        main._valvobexMobileMap = New ValvobexMobileMap(main.MobileCache1, main.Map1, main, main.Timer1)
+        OpenProjectBehindLicenceCheck(main, project)
         Return main
     End Function
 
@@ -44,27 +33,6 @@ Public Class ImportExportTests
         fi._projectOpened = (main.Map1.MapLayers.Count <= 0)
         fi.Show()
         Return fi
-    End Function
-
-    ''' <summary>
-    ''' Runs the action while a timer closes every message box it opens, and returns their texts.
-    ''' </summary>
-    Private Shared Function MessagesDuring(action As Action) As List(Of String)
-        Dim texts As New List(Of String)
-        Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
-        Using timer As New Timer With {.Interval = 100}
-            AddHandler timer.Tick, Sub()
-                                       For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                           If before.Contains(form) Then Continue For
-                                           Dim text = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                           texts.Add(If(text Is Nothing, form.Text, CStr(text.GetValue(form))))
-                                           form.Close()
-                                       Next
-                                   End Sub
-            timer.Start()
-            action()
-        End Using
-        Return texts
     End Function
 
     Private Shared Function Coordinates(main As Frm_NORMENIA, source As String) As List(Of String)
@@ -107,7 +75,7 @@ Public Class ImportExportTests
                     fi.GrdShpToImp(row, 1) = file
                     fi.GrdShpToImp(row, 2) = "Reservoir"
                 Next
-                Dim messages As List(Of String) = MessagesDuring(Sub() fi.btnImport.PerformClick())
+                Dim messages As List(Of String) = AnswerDialogsDuring(Sub() fi.btnImport.PerformClick())
                 Assert.Equal({"Opération terminée."}, messages)
             End Using
 
@@ -160,7 +128,7 @@ Public Class ImportExportTests
             Using fi As FrmImportData = ImportWindow(main)
                 fi.TabControl1.SelectedIndex = 0
                 fi.lblFileName.Text = dxf
-                MessagesDuring(Sub() fi.btnImport.PerformClick())
+                AnswerDialogsDuring(Sub() fi.btnImport.PerformClick())
             End Using
             Dim points As List(Of String) = Coordinates(main, colFSObjet)
             Assert.Contains("655555.50 6855555.75", points)
@@ -179,7 +147,7 @@ Public Class ImportExportTests
             Using fi As FrmImportData = ImportWindow(main)
                 fi.TabControl1.SelectedIndex = 0
                 fi.lblFileName.Text = dxf
-                messages = MessagesDuring(Sub() fi.btnImport.PerformClick())
+                messages = AnswerDialogsDuring(Sub() fi.btnImport.PerformClick())
             End Using
             Assert.Equal({"La projection du projet (2154) n'est pas la même que celle des données importées (27572)." & Chr(10) & "Impossible de continuer."}, messages)
             Assert.Empty(Coordinates(main, colFSObjet))
@@ -210,7 +178,7 @@ Public Class ImportExportTests
                 fe.Show()
                 Assert.True(fe.RadFromArchive.Checked)
                 fe.ChkWaypoint.Checked = False
-                MessagesDuring(Sub() fe.btnExport.PerformClick())
+                AnswerDialogsDuring(Sub() fe.btnExport.PerformClick())
             End Using
             Assert.Equal({"20260101_VE1.clon", "capteur.txt", "tete.hpr"}, Directory.GetFiles(destination).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
             Assert.Empty(Directory.GetFiles(archives, "*.clon"))

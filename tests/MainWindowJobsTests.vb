@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Reflection
-Imports System.Runtime.InteropServices
 Imports ESRI.ArcGIS.Mobile.Geometries
 Imports NORMENIA
 Imports NPOI.HSSF.UserModel
@@ -14,87 +12,21 @@ Imports Xunit
 Public Class MainWindowJobsTests
     Implements IDisposable
 
-    <DllImport("libc")> Private Shared Function posix_openpt(flags As Integer) As Integer
-    End Function
-    <DllImport("libc")> Private Shared Function grantpt(fd As Integer) As Integer
-    End Function
-    <DllImport("libc")> Private Shared Function unlockpt(fd As Integer) As Integer
-    End Function
-    <DllImport("libc")> Private Shared Function ptsname(fd As Integer) As IntPtr
-    End Function
-    <DllImport("libc")> Private Shared Function write(fd As Integer, buffer As Byte(), count As IntPtr) As IntPtr
-    End Function
-    <DllImport("libc")> Private Shared Function close(fd As Integer) As Integer
-    End Function
-
-    Private _master As Integer = -1
+    Private _feed As NmeaFeed
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If _master >= 0 Then close(_master)
-        Environment.SetEnvironmentVariable("ZYLGPS_COM3", Nothing)
+        If _feed IsNot Nothing Then _feed.Dispose()
     End Sub
 
-    ''' <summary>A project "Parcelle" from the template in a new PathProjet, as the last opened.</summary>
-    Private Shared Function NewProject() As String
-        Dim projects As String = NewFolder()
-        Support.SettingsModule.Settings.PathProjet = projects
-        Support.SettingsModule.Settings.LastOpen = "Parcelle"
-        Dim template As String = Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
-        Dim project As String = Path.Combine(projects, "Parcelle")
-        Directory.CreateDirectory(project)
-        For Each file As String In Directory.GetFiles(template)
-            IO.File.Copy(file, Path.Combine(project, Path.GetFileName(file)))
-        Next
-        Return project
-    End Function
-
-    ''' <summary>Opens the project as Frm_NORMENIA.OpenProject does once its licence check has passed.</summary>
-    Private Shared Sub OpenProject(main As Frm_NORMENIA, project As String)
-        main.Map1.MapLayers.Clear()
-        main.MobileCache1.StoragePath = project
-        main.MobileCache1.Open()
-        main.Map1.MapLayers.Add(main.MobileCache1)
-        main._valvobexMobileMap = New ValvobexMobileMap(main.MobileCache1, main.Map1, main, main.Timer1)
-    End Sub
-
-    ''' <summary>Writes a fix at the latitude (ddmm.mmmm N), 2°21'07.2" E for a while (as a GGA sentence).</summary>
-    Private Sub Feed(latitude As String)
-        Dim body As String = "GPGGA,120000.00," & latitude & ",N,00221.1200,E,1,08,0.9,35.0,M,47.0,M,,"
-        Dim sum As Integer = 0
-        For Each c As Char In body
-            sum = sum Xor AscW(c)
-        Next
-        Dim sentence As Byte() = Text.Encoding.ASCII.GetBytes("$" & body & "*" & sum.ToString("X2") & vbCrLf)
-        write(_master, sentence, New IntPtr(sentence.Length))
-        For i As Integer = 1 To 10
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Next
-    End Sub
-
-    ''' <summary>Opens a new project with its GPS on and a fix.</summary>
+    ''' <summary>Opens a new project with its GPS on and a fix at 48°30'00" N, 2°21'07.2" E.</summary>
     Private Function OpenProjectWithFix(main As Frm_NORMENIA) As MobileGPS
-        Support.SettingsModule.Settings.port = ""
-        Support.SettingsModule.Settings.baudrate = "4800"
-        _master = posix_openpt(&H102) ' O_RDWR | O_NOCTTY
-        Assert.True(_master >= 0 AndAlso grantpt(_master) = 0 AndAlso unlockpt(_master) = 0, "pseudo-terminal")
-        Dim slave As String = Marshal.PtrToStringAnsi(ptsname(_master))
-        Process.Start("stty", "-F " & slave & " raw -echo").WaitForExit()
-        Environment.SetEnvironmentVariable("ZYLGPS_COM3", slave)
-        OpenProject(main, NewProject())
+        _feed = New NmeaFeed(2.352, 48.5)
+        OpenProjectBehindLicenceCheck(main, NewProject(lastOpen:=True))
         Dim gps As MobileGPS = main._valvobexMobileMap.MobileGPS
         CloseDialogsDuring(Sub() gps.ActivateGPS())
-        Dim until As Date = Date.Now.AddSeconds(20)
-        While Not gps.IsFixValid AndAlso Date.Now < until
-            Feed("4830.0000") ' 48°30'00" N
-        End While
-        Assert.True(gps.IsFixValid, "fix")
+        Assert.True(WaitFor(Function() gps.IsFixValid, 20), "fix")
         Return gps
     End Function
-
-    Private Shared Sub CallPrivate(main As Frm_NORMENIA, method As String)
-        GetType(Frm_NORMENIA).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, New Object() {Nothing, EventArgs.Empty})
-    End Sub
 
     ''' <summary>
     ''' Runs the action while a timer hands the first window of type T that it opens to answer and
@@ -128,7 +60,7 @@ Public Class MainWindowJobsTests
 
     <Fact>
     Public Sub ClosingWritesTheMapCentreAndCopiesTheArchivesToTheCard()
-        Dim project As String = NewProject()
+        Dim project As String = NewProject(lastOpen:=True)
         With Support.SettingsModule.Settings
             .ArchDir = NewFolder()
             .DirMicroSD = NewFolder()
@@ -138,7 +70,7 @@ Public Class MainWindowJobsTests
         IO.File.WriteAllText(Path.Combine(Support.SettingsModule.Settings.ArchDir, "notes.txt"), "other")
         Dim main As New Frm_NORMENIA
         main.Show()
-        OpenProject(main, project)
+        OpenProjectBehindLicenceCheck(main, project)
         ' Two waypoints 10 km apart, so the view below lies inside the project's full extent.
         Dim waypoints As ESRI.ArcGIS.Mobile.FeatureCaching.FeatureDataTable = main.MobileCache1.FeatureSources("VALVOBEX_Tables").GetDataTable()
         For Each corner As Coordinate In {New Coordinate(647000, 6857000), New Coordinate(657000, 6867000)}
@@ -216,10 +148,8 @@ Public Class MainWindowJobsTests
             ' The next position draws the circle of that radius around the fix.
             Dim circles As IEnumerable(Of Polygon) = main.Map1.MapGraphicLayers.OfType(Of ESRI.ArcGIS.Mobile.WinForms.MapGraphicLayer)() _
                 .SelectMany(Function(l) l.Graphics).Select(Function(g) g.Geometry).OfType(Of Polygon)()
-            Dim until As Date = Date.Now.AddSeconds(10)
-            While Not circles.Any() AndAlso Date.Now < until
-                Feed("4830.0060")
-            End While
+            _feed.Latitude = 48.5001
+            WaitFor(Function() circles.Any(), 10)
             Dim circle As Envelope = circles.Single().Extent
             Assert.Equal(22.0, circle.Width, 1)
             Assert.Equal(gps.GetCoordinate.Y, circle.Center.Y, 1)
@@ -248,7 +178,7 @@ Public Class MainWindowJobsTests
 
     <Fact>
     Public Sub VolumeFollowUpSavesTheAddedRowAndTheDifference()
-        Dim project As String = NewProject()
+        Dim project As String = NewProject(lastOpen:=True)
         Support.SettingsModule.Settings.OperateurEnCours = "Martin"
         Dim main As New Frm_NORMENIA
         Try

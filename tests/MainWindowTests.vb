@@ -10,18 +10,6 @@ Imports Xunit
 ''' </summary>
 Public Class MainWindowTests
 
-    ''' <summary>
-    ''' Opens the project folder the way Frm_NORMENIA.OpenProject does once its licence check has
-    ''' passed: the cache of the folder, on the map, wrapped in the project's map.
-    ''' </summary>
-    Private Shared Sub OpenProjectBehindLicenceCheck(main As Frm_NORMENIA, projectFolder As String)
-        main.Map1.MapLayers.Clear()
-        main.MobileCache1.StoragePath = projectFolder
-        main.MobileCache1.Open()
-        main.Map1.MapLayers.Add(main.MobileCache1)
-        main._valvobexMobileMap = New ValvobexMobileMap(main.MobileCache1, main.Map1, main, main.Timer1)
-    End Sub
-
     <Fact>
     Public Sub MainWindowStartsWithToolbarAndMapAndCloses()
         Support.SettingsModule.Settings.UsePanier = True
@@ -47,14 +35,7 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub ProjectFromTheTemplateShowsItsLayersOnTheMap()
-        Dim projects As String = NewFolder()
-        Support.SettingsModule.Settings.PathProjet = projects
-        Dim template As String = Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
-        Dim project As String = Path.Combine(projects, "Parcelle")
-        Directory.CreateDirectory(project)
-        For Each file As String In Directory.GetFiles(template)
-            IO.File.Copy(file, Path.Combine(project, Path.GetFileName(file)))
-        Next
+        Dim project As String = NewProject()
 
         Dim main As New Frm_NORMENIA
         Try
@@ -78,10 +59,6 @@ Public Class MainWindowTests
         Dim dialogs As List(Of String) = CloseDialogsDuring(Sub() accepted = NORMENIA.VALVOBEXLicense.LicenseManager.NewVerifValvobexLicence(True, True))
         Assert.False(accepted)
         Assert.NotEmpty(dialogs)
-    End Sub
-
-    Private Shared Sub CallPrivate(main As Frm_NORMENIA, method As String)
-        GetType(Frm_NORMENIA).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, New Object() {Nothing, EventArgs.Empty})
     End Sub
 
     <Fact>

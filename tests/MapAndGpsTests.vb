@@ -1,8 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Runtime.InteropServices
-Imports System.Text
-Imports System.Threading
 Imports ESRI.ArcGIS.Mobile.FeatureCaching
 Imports ESRI.ArcGIS.Mobile.Geometries
 Imports ESRI.ArcGIS.Mobile.WinForms
@@ -15,19 +12,6 @@ Imports Xunit
 ''' </summary>
 Public Class MapAndGpsTests
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-
-    ''' <summary>A project folder made from the template, as Nouveau projet makes it.</summary>
-    Private Shared Function NewProject() As String
-        Dim projects As String = NewFolder()
-        Support.SettingsModule.Settings.PathProjet = projects
-        Dim template As String = Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
-        Dim project As String = Path.Combine(projects, "Parcelle")
-        Directory.CreateDirectory(project)
-        For Each file As String In Directory.GetFiles(template)
-            IO.File.Copy(file, Path.Combine(project, Path.GetFileName(file)))
-        Next
-        Return project
-    End Function
 
     ''' <summary>Stores one feature in a source of the project's cache.</summary>
     Private Shared Sub AddFeature(project As String, source As String, geometry As Geometry)
@@ -56,11 +40,7 @@ Public Class MapAndGpsTests
     ''' </summary>
     Private Shared Sub OpenProjectBehindLicenceCheck(main As Frm_NORMENIA, project As String, Optional withGps As Boolean = False, Optional lastPosition As Coordinate = Nothing)
         Support.SettingsModule.Settings.ZoomFixe = "5000"
-        main.Map1.MapLayers.Clear()
-        main.MobileCache1.StoragePath = project
-        main.MobileCache1.Open()
-        main.Map1.MapLayers.Add(main.MobileCache1)
-        main._valvobexMobileMap = New ValvobexMobileMap(main.MobileCache1, main.Map1, main, main.Timer1)
+        TestFolder.OpenProjectBehindLicenceCheck(main, project)
         If withGps Then
             main._valvobexMobileMap.MobileGPS.ActivateGPS()
             main.GpsConnection1 = main._valvobexMobileMap.MobileGPS.Connection
@@ -85,113 +65,14 @@ Public Class MapAndGpsTests
         GetType(Control).GetMethod("OnMouseUp", Flags).Invoke(map, {args})
     End Sub
 
-    ''' <summary>
-    ''' Runs the action while a timer hands each window that it opens, once, to answer (which clicks
-    ''' one of its buttons). Returns the windows answered.
-    ''' </summary>
-    Private Shared Function AnswerDialogsDuring(action As Action, answer As Action(Of Form)) As List(Of Form)
-        Dim answered As New List(Of Form)
-        Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
-        Using timer As New Windows.Forms.Timer With {.Interval = 100}
-            AddHandler timer.Tick, Sub()
-                                       For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                           If before.Contains(form) OrElse answered.Contains(form) OrElse Not form.Visible Then Continue For
-                                           answered.Add(form)
-                                           answer(form)
-                                       Next
-                                   End Sub
-            timer.Start()
-            action()
-        End Using
-        Return answered
-    End Function
-
     Private Shared Sub ClickButton(form As Form, name As String)
         GetType(Control).GetMethod("OnClick", Flags).Invoke(form.Controls.Find(name, True).Single(), {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Answers Yes to a message box.</summary>
-    Private Shared Sub ClickYes(form As Form)
-        Dim yes As Button = form.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes)
-        If yes IsNot Nothing Then yes.PerformClick() Else form.Close()
-    End Sub
-
-    Private Shared Sub Wait(milliseconds As Integer, Optional until As Func(Of Boolean) = Nothing)
-        Dim limit As Date = Date.Now.AddMilliseconds(milliseconds)
-        While Date.Now < limit AndAlso (until Is Nothing OrElse Not until())
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-    End Sub
-
-    ''' <summary>
-    ''' A GPS receiver on a pseudo-terminal: it sends a fix (GGA) at Longitude, Latitude every 200 ms,
-    ''' and ZYLGPS_COM3 names its device, which the program's port search finds.
-    ''' </summary>
-    Private NotInheritable Class NmeaFeed
-        Implements IDisposable
-
-        <DllImport("libc", SetLastError:=True)> Private Shared Function posix_openpt(flags As Integer) As Integer
-        End Function
-        <DllImport("libc")> Private Shared Function grantpt(fd As Integer) As Integer
-        End Function
-        <DllImport("libc")> Private Shared Function unlockpt(fd As Integer) As Integer
-        End Function
-        <DllImport("libc")> Private Shared Function ptsname(fd As Integer) As IntPtr
-        End Function
-        <DllImport("libc")> Private Shared Function write(fd As Integer, buffer As Byte(), count As UIntPtr) As IntPtr
-        End Function
-        <DllImport("libc")> Private Shared Function close(fd As Integer) As Integer
-        End Function
-
-        Private ReadOnly _master As Integer
-        Private _running As Boolean = True
-        Public Property Longitude As Double
-        Public Property Latitude As Double
-
-        Public Sub New(longitude As Double, latitude As Double)
-            Me.Longitude = longitude
-            Me.Latitude = latitude
-            _master = posix_openpt(&H2 Or &H100)
-            grantpt(_master)
-            unlockpt(_master)
-            Dim device As String = Marshal.PtrToStringAnsi(ptsname(_master))
-            Process.Start("stty", "-F " & device & " raw -echo").WaitForExit()
-            Environment.SetEnvironmentVariable("ZYLGPS_COM3", device)
-            Support.SettingsModule.Settings.port = ""
-            Dim sender As New Thread(AddressOf Send) With {.IsBackground = True}
-            sender.Start()
-        End Sub
-
-        Private Sub Send()
-            While _running
-                Dim lat As Double = Math.Abs(Latitude), lon As Double = Math.Abs(Longitude)
-                Dim body As String = String.Format(Globalization.CultureInfo.InvariantCulture,
-                    "GPGGA,{0:HHmmss}.00,{1:00}{2:00.000000},{3},{4:000}{5:00.000000},{6},1,08,0.9,100.0,M,46.9,M,,",
-                    Date.UtcNow, Math.Floor(lat), (lat - Math.Floor(lat)) * 60, If(Latitude < 0, "S", "N"),
-                    Math.Floor(lon), (lon - Math.Floor(lon)) * 60, If(Longitude < 0, "W", "E"))
-                Dim sum As Integer = 0
-                For Each c As Char In body
-                    sum = sum Xor AscW(c)
-                Next
-                Dim bytes As Byte() = Encoding.ASCII.GetBytes("$" & body & "*" & sum.ToString("X2") & vbCrLf)
-                write(_master, bytes, New UIntPtr(CUInt(bytes.Length)))
-                Thread.Sleep(200)
-            End While
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _running = False
-            Thread.Sleep(250)
-            close(_master)
-        End Sub
-    End Class
-
     ''' <summary>Opens the project with its GPS on and waits for the first fix.</summary>
     Private Shared Sub OpenWithGps(main As Frm_NORMENIA, project As String)
         OpenProjectBehindLicenceCheck(main, project, True)
-        Wait(10000, Function() main._valvobexMobileMap.MobileGPS.IsFixValid)
-        Assert.True(main._valvobexMobileMap.MobileGPS.IsFixValid, "GPS fix")
+        Assert.True(WaitFor(Function() main._valvobexMobileMap.MobileGPS.IsFixValid, 10), "GPS fix")
     End Sub
 
     <Fact>
@@ -238,7 +119,7 @@ Public Class MapAndGpsTests
             ' A point each second (the window sets Frequence from its work mode when it starts).
             Support.SettingsModule.Settings.Frequence = "1"
             main.ButPlay.PerformClick()
-            Wait(10000, Function() Rows(main, "Waypoints").Rows.Count >= 2)
+            WaitFor(Function() Rows(main, "Waypoints").Rows.Count >= 2, 10)
             main.ButStop.PerformClick()
             ' The track's point source (My.Resources.Str_CoatingPTnAME).
             Dim points As FeatureDataTable = Rows(main, "Waypoints")
@@ -248,7 +129,7 @@ Public Class MapAndGpsTests
             Dim saved As Coordinate = CType(point.Geometry, ESRI.ArcGIS.Mobile.Geometries.Point).Coordinate
             Assert.True(saved.Distance(main.Map1.SpatialReference.FromGps(2.35, 48.85)) < 1)
             Dim count As Integer = points.Rows.Count
-            Wait(1500)
+            WaitFor(Function() False, 1.5)
             Assert.Equal(count, Rows(main, "Waypoints").Rows.Count)
             main.Close()
         End Using
@@ -304,7 +185,12 @@ Public Class MapAndGpsTests
             Dim place As Coordinate = main.Map1.Extent.Center
             ' "Ajouter un point" > "Sur la carte", then a tap and the name's OK.
             AnswerDialogsDuring(Sub() main.btnCaptureWaypoint.PerformClick(), Sub(f) ClickButton(f, "ButDeterm"))
-            Dim answered As List(Of Form) = AnswerDialogsDuring(Sub() Tap(main.Map1, place), Sub(f) ClickButton(f, "btnAjouter"))
+            Dim answered As New List(Of Form)
+            AnswerDialogsDuring(Sub() Tap(main.Map1, place),
+                                Sub(f)
+                                    answered.Add(f)
+                                    ClickButton(f, "btnAjouter")
+                                End Sub)
             Assert.IsType(Of FrmSetWaypoint)(answered.Single())
 
             Dim row As FeatureDataRow = CType(Rows(main, "wpts").Rows.Cast(Of FeatureDataRow)().Single(), FeatureDataRow)
@@ -325,7 +211,7 @@ Public Class MapAndGpsTests
             main.Show()
             OpenProjectBehindLicenceCheck(main, project, lastPosition:=New Coordinate(650050, 6860000))
             AnswerDialogsDuring(Sub() main.btnDeleteWaypoint.PerformClick(), Sub(f) CType(f.Controls.Find("ChkCreLine", True).Single(), CheckBox).Checked = True)
-            Dim answered As List(Of Form) = AnswerDialogsDuring(Sub() Tap(main.Map1, New Coordinate(650050, 6860000)), AddressOf ClickYes)
+            Dim answered As List(Of String) = AnswerDialogsDuring(Sub() Tap(main.Map1, New Coordinate(650050, 6860000)), AddressOf ClickYes)
             Assert.Single(answered)
             Assert.Equal(0, Rows(main, "Traces").Rows.Count)
             main.Close()
@@ -396,7 +282,7 @@ Public Class MapAndGpsTests
             OpenWithGps(main, project)
             GetType(Frm_NORMENIA).GetMethod("StartObstacleDetection", Flags).Invoke(main, Nothing)
             feed.Longitude = 2.35001
-            Wait(5000, Function() CType(highlighted.GetValue(Nothing), IList).Count > 0)
+            WaitFor(Function() CType(highlighted.GetValue(Nothing), IList).Count > 0)
             Assert.NotEmpty(CType(highlighted.GetValue(Nothing), IList))
             ProximityDetector.Stop()
             main.Close()

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports NORMENIA
 Imports Xunit
 
@@ -8,14 +7,6 @@ Imports Xunit
 ''' map-update and transfer menu items of the main window start their windows and actions.
 ''' </summary>
 Public Class NewProjectAndMenuItemsTests
-
-    Private Shared Sub CallPrivate(target As Object, method As String)
-        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, New Object() {Nothing, EventArgs.Empty})
-    End Sub
-
-    Private Shared Function Template() As String
-        Return Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
-    End Function
 
     <Fact>
     Public Sub ProjectMadeByNewMapIsListedByOpenMapAndCopyData()
@@ -43,19 +34,12 @@ Public Class NewProjectAndMenuItemsTests
 
     <Fact>
     Public Sub MapUpdateAndTransferMenuItemsStartTheirTargets()
-        Dim projects As String = NewFolder()
-        Support.SettingsModule.Settings.PathProjet = projects
-        Dim project As String = Path.Combine(projects, "Parcelle")
-        My.Computer.FileSystem.CopyDirectory(Template(), project)
+        Dim project As String = NewProject()
+        Dim projects As String = Support.SettingsModule.Settings.PathProjet
         Dim main As New Frm_NORMENIA
         Try
             main.Show()
-            ' What OpenProject does once its licence check has passed.
-            main.MobileCache1.StoragePath = project
-            main.MobileCache1.Open()
-            main.Map1.MapLayers.Add(main.MobileCache1)
-            main._valvobexMobileMap = New ValvobexMobileMap(main.MobileCache1, main.Map1, main, main.Timer1)
-            main.GetType().GetMethod("EnableControls", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, Nothing)
+            OpenProjectBehindLicenceCheck(main, project, enableControls:=True)
 
             ' The online catalog can't be reached: the window shows the error it handles.
             Dim opened As List(Of String) = CloseDialogsDuring(Sub() main.MiseÀJourDeLaCarteToolStripMenuItem.PerformClick())

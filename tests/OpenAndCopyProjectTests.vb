@@ -12,42 +12,6 @@ Public Class OpenAndCopyProjectTests
 
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
-    ''' <summary>A new project folder under folder, made from the template the program ships.</summary>
-    Private Shared Function ProjectFromTemplate(folder As String, name As String) As String
-        Dim project As String = Path.Combine(folder, name)
-        My.Computer.FileSystem.CopyDirectory(Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93"), project)
-        Return project
-    End Function
-
-    ''' <summary>
-    ''' Runs the action while a timer hands each window it opens to answer, and returns the texts of
-    ''' those windows (a message box's message, else the title).
-    ''' </summary>
-    Private Shared Function AnswerDialogsDuring(action As Action, answer As Action(Of Form)) As List(Of String)
-        Dim texts As New List(Of String)
-        Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
-        Using timer As New Timer With {.Interval = 100}
-            AddHandler timer.Tick, Sub()
-                                       For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                           If before.Contains(form) OrElse Not form.Visible Then Continue For
-                                           before.Add(form)
-                                           Dim text As FieldInfo = form.GetType().GetField("msgbox_text", Flags)
-                                           texts.Add(If(text Is Nothing, form.Text, CStr(text.GetValue(form))))
-                                           answer(form)
-                                       Next
-                                   End Sub
-            timer.Start()
-            action()
-        End Using
-        Return texts
-    End Function
-
-    ''' <summary>Answers Yes to a message box and closes any other window.</summary>
-    Private Shared Sub ClickYes(form As Form)
-        Dim yes As Button = form.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes)
-        If yes IsNot Nothing Then yes.PerformClick() Else form.Close()
-    End Sub
-
     ''' <summary>The values of one column in the rows of a feature source of the project folder.</summary>
     Private Shared Function Rows(project As String, source As String, column As String) As List(Of String)
         Dim cache As New MobileCache(project)

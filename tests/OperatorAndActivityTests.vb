@@ -10,24 +10,6 @@ Imports Xunit
 ''' </summary>
 Public Class OperatorAndActivityTests
 
-    ''' <summary>
-    ''' Runs the action while a timer hands each window that it opens, once, to handle.
-    ''' </summary>
-    Private Shared Sub HandleWindowsDuring(handle As Action(Of Form), action As Action)
-        Dim seen As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
-        Using timer As New Timer With {.Interval = 100}
-            AddHandler timer.Tick, Sub()
-                                       For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                           If seen.Contains(form) Then Continue For
-                                           seen.Add(form)
-                                           handle(form)
-                                       Next
-                                   End Sub
-            timer.Start()
-            action()
-        End Using
-    End Sub
-
     Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
     End Function
@@ -37,7 +19,8 @@ Public Class OperatorAndActivityTests
     ''' window, such as a message box, is closed.
     ''' </summary>
     Private Shared Sub AddName(addButton As Button, name As String)
-        HandleWindowsDuring(Sub(form)
+        AnswerDialogsDuring(Sub() addButton.PerformClick(),
+                            Sub(form)
                                 Dim box As TextBox = Descendants(form).OfType(Of TextBox)().FirstOrDefault()
                                 If box Is Nothing Then
                                     form.Close()
@@ -46,7 +29,7 @@ Public Class OperatorAndActivityTests
                                 box.Text = name
                                 Dim ok As Button = Descendants(form).OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.OK)
                                 If ok IsNot Nothing Then ok.PerformClick() Else form.DialogResult = DialogResult.OK
-                            End Sub, Sub() addButton.PerformClick())
+                            End Sub)
     End Sub
 
     Private Shared Sub SaveOperator(name As String, colour As String)
@@ -128,12 +111,13 @@ Public Class OperatorAndActivityTests
         Settings.Travaux = "Abattage;Débardage"
         Dim main As New Frm_NORMENIA
         main.Show()
-        HandleWindowsDuring(Sub(form)
+        AnswerDialogsDuring(Sub() main.ButInfOpe_TR.PerformClick(),
+                            Sub(form)
                                 Dim dialog As FrmOpera_Trav = TryCast(form, FrmOpera_Trav)
                                 If dialog Is Nothing Then Return
                                 dialog.Cbodomt.Text = "Débardage"
                                 dialog.btnSave.PerformClick()
-                            End Sub, Sub() main.ButInfOpe_TR.PerformClick())
+                            End Sub)
         Assert.Equal("Op. Débardage", main.LabTravaux.Text)
         ' Closing ends the activity and tells its duration in a message box.
         Dim closed As List(Of String) = CloseDialogsDuring(Sub() main.Close())

@@ -1,7 +1,6 @@
 Imports System.Data.SQLite
 Imports System.Globalization
 Imports System.IO
-Imports System.Net
 Imports System.Net.Sockets
 Imports ESRI.ArcGIS.Mobile.FeatureCaching
 Imports ESRI.ArcGIS.Mobile.Geometries
@@ -13,25 +12,6 @@ Imports Xunit
 ''' by IP to the other machines.
 ''' </summary>
 Public Class ReportAndTransferTests
-
-    ''' <summary>
-    ''' Pumps the window messages until the condition holds or five seconds have passed.
-    ''' </summary>
-    Private Shared Sub WaitFor(condition As Func(Of Boolean))
-        Dim until As Date = Date.Now.AddSeconds(5)
-        While Not condition() AndAlso Date.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
-
-    Private Shared Function FreePort() As Integer
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
-        Return port
-    End Function
 
     Private Shared Sub Run(file As String, arguments As String)
         Using p As Process = Process.Start(New ProcessStartInfo(file, arguments) With {.UseShellExecute = False})
@@ -62,11 +42,7 @@ Public Class ReportAndTransferTests
     ''' </summary>
     <Fact>
     Public Sub ReportForTodaysNameCountsTodaysRows()
-        Dim template As String = Path.Combine(Path.GetDirectoryName(GetType(Frm_NORMENIA).Assembly.Location), "MapFiles", "Lambert 93")
-        Dim project As String = NewFolder()
-        For Each file As String In Directory.GetFiles(template)
-            IO.File.Copy(file, Path.Combine(project, Path.GetFileName(file)))
-        Next
+        Dim project As String = ProjectFromTemplate(NewFolder(), "Parcelle")
         Dim cache As New MobileCache With {.StoragePath = project}
         cache.Open()
         Dim table As FeatureDataTable = cache.FeatureSources("plg_scar").GetDataTable()

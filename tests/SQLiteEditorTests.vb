@@ -11,21 +11,13 @@ Public Class SQLiteEditorTests
     Private Const License As String = "ExtData"
     Private Const Key As String = "test-key"
 
-    Private Shared Function WaitFor(isFinished As Func(Of Boolean)) As Boolean
-        Dim deadline As Date = Now.AddSeconds(30)
-        Do Until isFinished() OrElse Now > deadline
-            Threading.Thread.Sleep(10)
-        Loop
-        Return isFinished()
-    End Function
-
     <Fact>
     Public Sub CommandsAndQueriesRunOnARealFile()
         Dim path As String = IO.Path.Combine(NewFolder(), "config.db")
         SQLiteEditor.ExecuteCommand(path, "CREATE TABLE Chantier (Nom TEXT, Surface DOUBLE)", License, Key)
         SQLiteEditor.ExecuteCommand(path, "INSERT INTO Chantier VALUES ('Nord', 3.5)", License, Key)
         Dim command As SQLiteEditor.CommandResult = SQLiteEditor.ExecuteCommandBackground(path, "INSERT INTO Chantier VALUES ('Sud', 1.5)", License, Key)
-        Assert.True(WaitFor(Function() command.IsFinished))
+        Assert.True(WaitFor(Function() command.IsFinished, 30))
 
         Assert.True(SQLiteEditor.TableExists(path, "chantier", License, Key))
         Assert.False(SQLiteEditor.TableExists(path, "Entity", License, Key))
@@ -36,7 +28,7 @@ Public Class SQLiteEditorTests
         Assert.Equal({"Nord", "Sud"}, table.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
 
         Dim background As SQLiteEditor.QueryResult = SQLiteEditor.ExecuteQueryBackground(path, "SELECT SUM(Surface) FROM Chantier", License, Key)
-        Assert.True(WaitFor(Function() background.IsFinished))
+        Assert.True(WaitFor(Function() background.IsFinished, 30))
         Assert.Equal(5.0, CDbl(background.DataTable.Rows(0)(0)))
 
         ' Read without license and key: plain SQLite did not encrypt the file.
@@ -51,7 +43,7 @@ Public Class SQLiteEditorTests
         first.Rows.Add("A")
         first.Rows.Add("B")
         Dim result As SQLiteEditor.OperationResult = SQLiteEditor.UpdateDatabaseTableWithDataTable(path, first, "CodeUtil", False, License, Key)
-        Assert.True(WaitFor(Function() result.IsFinished))
+        Assert.True(WaitFor(Function() result.IsFinished, 30))
         Assert.True(File.Exists(path))
         Assert.Equal(100, result.CurrentProgress)
 
@@ -60,7 +52,7 @@ Public Class SQLiteEditorTests
         second.Columns.Add("Nombre", GetType(Integer))
         second.Rows.Add("C", 7)
         result = SQLiteEditor.UpdateDatabaseTableWithDataTable(path, second, "CodeUtil", True, License, Key)
-        Assert.True(WaitFor(Function() result.IsFinished))
+        Assert.True(WaitFor(Function() result.IsFinished, 30))
 
         Dim rows As DataTable = SQLiteEditor.ExecuteQuery(path, "SELECT Code, Nombre FROM CodeUtil", License, Key)
         Assert.Equal(1, rows.Rows.Count)

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Threading
 Imports NORMENIA
 Imports Xunit
 
@@ -33,11 +32,11 @@ Public Class WifiTransferTests
         sender.Start()
         receiver.Start()
         Try
-            WaitFor(Function() received IsNot Nothing)
+            WaitFor(Function() received IsNot Nothing, 30)
         Finally
             receiver.Stop()
             sender.Stop()
-            WaitFor(Function() Not receiver.IsRunning AndAlso Not sender.IsRunning)
+            WaitFor(Function() Not receiver.IsRunning AndAlso Not sender.IsRunning, 30)
         End Try
 
         Assert.NotNull(received)
@@ -45,16 +44,5 @@ Public Class WifiTransferTests
         For Each file As String In received
             Assert.Equal(contents(file), IO.File.ReadAllBytes(file))
         Next
-    End Sub
-
-    ''' <summary>
-    ''' Waits up to 30 seconds for the condition, letting the workers' events through.
-    ''' </summary>
-    Private Shared Sub WaitFor(condition As Func(Of Boolean))
-        Dim deadline As Date = Date.Now.AddSeconds(30)
-        While Not condition() AndAlso Date.Now < deadline
-            Application.DoEvents()
-            Thread.Sleep(50)
-        End While
     End Sub
 End Class
