@@ -40,15 +40,12 @@ Public Class DialogsTests
     ''' as they do within a second of Stop: while one is still busy, its Start keeps the old one
     ''' (and the receiver its old port).
     ''' </summary>
-    Private Shared Sub WaitUntilTheSenderHasStopped()
+    Private Shared Sub WaitUntilTheTransfersHaveStopped()
         RadioTransferReceive.Stop()
         For Each worker As ComponentModel.BackgroundWorker In {
                 CType(GetType(RadioTransferSend).GetProperty("_backgroundWorker", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), ComponentModel.BackgroundWorker),
                 CType(GetType(RadioTransferReceive).GetProperty("_backgroundWorkerUDP", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), ComponentModel.BackgroundWorker)}
-            Dim until As Date = Date.Now.AddSeconds(5)
-            While worker.IsBusy AndAlso Date.Now < until
-                Application.DoEvents()
-            End While
+            WaitFor(Function() Not worker.IsBusy)
         Next
     End Sub
 
@@ -143,7 +140,7 @@ Public Class DialogsTests
             .RadioTransferIp = "127.0.0.1"
             .RadioTransferPort = port
         End With
-        WaitUntilTheSenderHasStopped()
+        WaitUntilTheTransfersHaveStopped()
         Dim main As New Frm_NORMENIA
         Try
             main.Show()
@@ -173,7 +170,7 @@ Public Class DialogsTests
             StopReceivePolling(main)
             SettingsModule.Settings.UseMachTranfert = False
             SettingsModule.Settings.SendByIP = False
-            WaitUntilTheSenderHasStopped()
+            WaitUntilTheTransfersHaveStopped()
         End Try
     End Sub
 
