@@ -33,6 +33,37 @@ Public Class MainWindowTests
         Assert.True(main.IsDisposed)
     End Sub
 
+    ''' <summary>
+    ''' In data collection mode, a click at the camera button's place, where the volume button also
+    ''' lies: the camera panel opens, and without a camera (opening a project then hides ButCam) the
+    ''' volume window.
+    ''' </summary>
+    <Fact>
+    Public Sub ClickAtTheCameraButtonsPlaceShowsTheCameraPanelOrWithoutACameraTheVolumeWindow()
+        Support.SettingsModule.Settings.CollectData = True
+        For Each camera As Boolean In {True, False}
+            Dim main As New Frm_NORMENIA
+            Try
+                main.Show()
+                If Not camera Then main.ButCam.Visible = False
+                Application.DoEvents()
+                Dim place As Rectangle = main.ButCam.Bounds
+                Dim clicked As Button = CType(main.ButCam.Parent.GetChildAtPoint(New Drawing.Point(place.X + place.Width \ 2, place.Y + place.Height \ 2), GetChildAtPointSkip.Invisible), Button)
+                Dim opened As New List(Of String)
+                AnswerDialogsDuring(Sub() clicked.PerformClick(), Sub(f) opened.Add(f.GetType().Name))
+                If camera Then
+                    Assert.False(main.SpCont.Panel2Collapsed, "camera panel")
+                    Assert.Empty(opened)
+                Else
+                    Assert.Equal({"FrmSuiviVolume"}, opened)
+                End If
+            Finally
+                main.Close()
+            End Try
+        Next
+        Support.SettingsModule.Settings.CollectData = False
+    End Sub
+
     <Fact>
     Public Sub ProjectFromTheTemplateShowsItsLayersOnTheMap()
         Dim project As String = NewProject()

@@ -65,6 +65,15 @@ Public Class MapAndGpsTests
         GetType(Control).GetMethod("OnMouseUp", Flags).Invoke(map, {args})
     End Sub
 
+    ''' <summary>A double-click on the map at the coordinate: two taps, then the double-click.</summary>
+    Private Shared Sub DoubleTap(map As Map, coordinate As Coordinate)
+        Tap(map, coordinate)
+        Tap(map, coordinate)
+        Dim location As Drawing.Point = map.ToClient(coordinate)
+        GetType(Control).GetMethod("OnDoubleClick", Flags).Invoke(map, {EventArgs.Empty})
+        GetType(Control).GetMethod("OnMouseDoubleClick", Flags).Invoke(map, {New MouseEventArgs(MouseButtons.Left, 2, location.X, location.Y, 0)})
+    End Sub
+
     Private Shared Sub ClickButton(form As Form, name As String)
         GetType(Control).GetMethod("OnClick", Flags).Invoke(form.Controls.Find(name, True).Single(), {EventArgs.Empty})
     End Sub
@@ -240,9 +249,18 @@ Public Class MapAndGpsTests
             For Each corner As Coordinate In corners
                 Tap(main.Map1, corner)
             Next
-            measured = CType(GetType(MeasureAreaMapAction).GetField("_coordinates", Flags).GetValue(main.Map1.MapAction), CoordinateCollection)
-            Dim ring As New CoordinateCollection(measured.Concat({measured(0)}))
-            Assert.InRange(New Polygon(ring).Area, side * height / 2 * 0.9999, side * height / 2 * 1.0001)
+            Dim area As Func(Of Double) = Function()
+                                              measured = CType(GetType(MeasureAreaMapAction).GetField("_coordinates", Flags).GetValue(main.Map1.MapAction), CoordinateCollection)
+                                              Return New Polygon(New CoordinateCollection(measured.Concat({measured(0)}))).Area
+                                          End Function
+            Assert.InRange(area(), side * height / 2 * 0.9999, side * height / 2 * 1.0001)
+
+            ' A double-click ends the area: the next taps measure a new one, twice as wide and high.
+            DoubleTap(main.Map1, corners(2))
+            For Each corner As Drawing.Point In {New Drawing.Point(100, 200), New Drawing.Point(300, 200), New Drawing.Point(300, 100)}
+                Tap(main.Map1, main.Map1.ToMap(corner))
+            Next
+            Assert.InRange(area(), side * height * 2 * 0.9999, side * height * 2 * 1.0001)
             main.Close()
         End Using
     End Sub

@@ -48,16 +48,18 @@ Public Class OperatorAndActivityTests
         Settings.Operateur = "/Alice/Bob"
         Dim errors As List(Of String) = CloseDialogsDuring(
             Sub()
-                SaveOperator("Alice", "Bleu")
-                SaveOperator("Bob", "Vert")
+                SaveOperator("Alice", "Blue")
+                SaveOperator("Bob", "Green")
                 ' The colour shown comes from the database, not from the setting.
                 Settings.TrackColor = ""
                 Using window As New FrmOperateur
                     window.Show()
                     Assert.Equal("Bob", window.cboOperateur.Text)
-                    Assert.Equal("Vert", window.Cbocolor.Text)
+                    Assert.Equal("Green", window.Cbocolor.Text)
                     window.cboOperateur.Text = "Alice"
-                    Assert.Equal("Bleu", window.Cbocolor.Text)
+                    Assert.Equal("Blue", window.Cbocolor.Text)
+                    ' Each operator's quick button takes its colour.
+                    Assert.Equal({Color.Blue, Color.Green}, {window.ButOpe1.BackColor, window.ButOpe2.BackColor})
                 End Using
             End Sub)
         Assert.Empty(errors)

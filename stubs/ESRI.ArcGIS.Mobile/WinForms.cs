@@ -1,8 +1,9 @@
 // Stand-in for the ArcGIS Mobile library (ESRI.ArcGIS.Mobile.WinForms): the Map control, map
 // actions, graphic layers. Written from the callers in 001_NORMENIA. The Map keeps the state the
 // program reads and writes (layers, extent, scale, rotation, action, spatial reference), converts
-// between screen and map coordinates, raises ExtentChanged and MapPaint and hands mouse and key
-// events to the active MapAction. It does not render the cache's features (no renderer here).
+// between screen and map coordinates, raises ExtentChanged, MapPaint and MapMouseDoubleClick and
+// hands mouse and key events to the active MapAction. It does not render the cache's features (no
+// renderer here).
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -35,6 +36,7 @@ namespace ESRI.ArcGIS.Mobile.WinForms
 
         public event EventHandler ExtentChanged;
         public event EventHandler<MapPaintEventArgs> MapPaint;
+        public event EventHandler<MapMouseEventArgs> MapMouseDoubleClick;
 
         public MapLayerCollection MapLayers { get; }
         public MapGraphicLayerCollection MapGraphicLayers { get; }
@@ -230,6 +232,12 @@ namespace ESRI.ArcGIS.Mobile.WinForms
         {
             base.OnDoubleClick(e);
             _mapAction?.DoubleClick(e);
+        }
+
+        protected override void OnMouseDoubleClick(MouseEventArgs e)
+        {
+            base.OnMouseDoubleClick(e);
+            MapMouseDoubleClick?.Invoke(this, Args(e));
         }
 
         protected override void OnKeyDown(KeyEventArgs e)

@@ -268,9 +268,10 @@ Partial Public Class Frm_NORMENIA
 
         butUserCfg.Visible = SettingsModule.Settings.SeeButConf
         ButOper.Visible = SettingsModule.Settings.SeeOpeBut
-        ' These buttons share ButCam's position. chkIdentify, then ButStatScarif, are brought to
-        ' front so the report button sits on top of the stack when visible.
+        ' These buttons share ButCam's position. ButCam, then chkIdentify, then ButStatScarif, are
+        ' brought to front so the report button sits on top of the stack when visible.
         ButSuivieVol.Location = ButCam.Location
+        ButCam.BringToFront()
         ButDoublepass.Visible = SettingsModule.Settings.AddDoubPBut
         ' With the double-pass button hidden, ReadyFlag is forced off.
         If ButDoublepass.Visible = False Then

@@ -116,6 +116,7 @@ Public Class MeasureAreaMapAction
             AddHandler Map.KeyUp, AddressOf Me.map_keyup
             AddHandler Map.KeyDown, AddressOf Me._map_keydown
             AddHandler Map.MapPaint, AddressOf Me._map_MapPaint
+            AddHandler Map.MapMouseDoubleClick, AddressOf Me._map_MapMouseDoubleClick
 
         Else
             ' Handlers live only while the tool is active; repainting after removal erases the
@@ -123,6 +124,7 @@ Public Class MeasureAreaMapAction
             RemoveHandler Map.KeyUp, AddressOf Me.map_keyup
             RemoveHandler Map.KeyDown, AddressOf Me._map_keydown
             RemoveHandler Map.MapPaint, AddressOf Me._map_MapPaint
+            RemoveHandler Map.MapMouseDoubleClick, AddressOf Me._map_MapMouseDoubleClick
             Try
                 Map.Invalidate()
             Catch ex As Exception
