@@ -10,6 +10,7 @@
 // ColumnInfo (set by designers and resources) is read as "count,fixedRows,fixedCols[,...],Columns:" followed
 // by column entries separated by tabs or new lines, each "index{Key:Value;Key:"text";...}" with the keys
 // Name, Caption, Width, Visible, ComboList, TextAlign, TextAlignFixed, DataType (a .NET type name).
+// The cells of a Boolean column (below the fixed rows) are check boxes: their check is their value, True for Checked.
 // StyleInfo is read as style entries separated by tabs or new lines, each "Name{BackColor:Orange;ForeColor:...;Font:...;}";
 // the named styles are added to Styles.
 // With AllowFiltering, a click on a column header offers that column's values; choosing one hides the other
@@ -201,6 +202,7 @@ namespace C1.Win.C1FlexGrid
         public void SetCellCheck(int row, int col, CheckEnum check)
         {
             Column c = Cols[col];
+            if (IsBooleanCell(row, c)) { SetData(row, col, check == CheckEnum.Checked); return; }
             Rows[row].GetCell(c, true).Check = check;
             RefreshView();
         }
@@ -208,8 +210,11 @@ namespace C1.Win.C1FlexGrid
         public CheckEnum GetCellCheck(int row, int col)
         {
             Column c = Cols[col];
+            if (IsBooleanCell(row, c)) return true.Equals(GetData(row, col)) ? CheckEnum.Checked : CheckEnum.Unchecked;
             return Rows[row].GetCell(c, false)?.Check ?? CheckEnum.None;
         }
+
+        private bool IsBooleanCell(int row, Column c) { return row >= Rows.Fixed && c.DataType == typeof(bool); }
 
         /// <summary>Gives the cell the style of that name; a name that Styles does not hold leaves the cell without a style of its own.</summary>
         public void SetCellStyle(int row, int col, string styleName)

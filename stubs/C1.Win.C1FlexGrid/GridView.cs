@@ -114,7 +114,7 @@ namespace C1.Win.C1FlexGrid
                 var box = new Rectangle(e.CellBounds.X + 3, e.CellBounds.Y + (e.CellBounds.Height - size) / 2, size, size);
                 ControlPaint.DrawCheckBox(e.Graphics, box, check == CheckEnum.Checked ? ButtonState.Checked | ButtonState.Flat : ButtonState.Flat);
                 var textRect = Rectangle.FromLTRB(box.Right + 3, e.CellBounds.Top, e.CellBounds.Right - 2, e.CellBounds.Bottom);
-                TextRenderer.DrawText(e.Graphics, Convert.ToString(e.FormattedValue), e.CellStyle.Font, textRect,
+                TextRenderer.DrawText(e.Graphics, _grid.Cols[col].DataType == typeof(bool) ? "" : Convert.ToString(e.FormattedValue), e.CellStyle.Font, textRect,
                     selected ? e.CellStyle.SelectionForeColor : e.CellStyle.ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.Left | TextFormatFlags.EndEllipsis);
                 e.Handled = true;
             }

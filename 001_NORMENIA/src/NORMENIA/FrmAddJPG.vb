@@ -89,7 +89,7 @@ Public Class FrmAddJPG
         'Enregistre les fichiers du projet
         Dim tempProjetJPGDir As String = System.IO.Path.Combine(Settings.PathProjet, Settings.LastOpen) + VarJpgDir
 
-        ' Each row holds the project folder path plus the upper-cased name, e.g. ...\IMG1.JPG.
+        ' Each row holds the project folder path plus the file's name, e.g. ...\IMG1.jpg.
         For ii = 0 To (tempAlFiles.Count - 1)
             Dim tempRow As C1.Win.C1FlexGrid.Row = GrdDelete.Rows.Add
             GrdDelete.Item(ii + 1, "LPath") = System.IO.Path.Combine(tempProjetJPGDir, tempAlFiles(ii))
@@ -98,8 +98,8 @@ Public Class FrmAddJPG
         For ii = 0 To (mAlListJPGFiles.Count - 1)
             Dim tempRow As C1.Win.C1FlexGrid.Row = Me.GrdProjet.Rows.Add
             GrdProjet.Item(ii + 1, "LPath") = mAlListJPGFiles(ii)
-            ' Matching is by file name only, upper-cased, so IMG1.jpg on a stick counts as present
-            ' when the project holds IMG1.JPG, whatever folder it came from. Present photos get
+            ' Matching is by file name only, without regard to case, so IMG1.jpg on a stick counts as
+            ' present when the project holds img1.JPG, whatever folder it came from. Present photos get
             ' the orange style and stay unticked, and new ones are ticked with mEnuCheck.
             If ValideFileExistToProjet(tempAlFiles, mAlListJPGFiles(ii).ToString) = False Then
                 GrdProjet.SetCellCheck(ii + 1, c_ColGrdLstCopyed_Sel, mEnuCheck)
@@ -168,8 +168,8 @@ Public Class FrmAddJPG
         ' ================================================================================
 
         For Each pFile In pDir.GetFiles("*.gtg")
-            If System.IO.File.Exists(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(pFile.FullName), System.IO.Path.GetFileNameWithoutExtension(pFile.FullName) + "gts")) Then
-                If System.IO.File.Exists(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(pFile.FullName), System.IO.Path.GetFileNameWithoutExtension(pFile.FullName) + "sfr")) Then
+            If System.IO.File.Exists(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(pFile.FullName), System.IO.Path.GetFileNameWithoutExtension(pFile.FullName) + ".gts")) Then
+                If System.IO.File.Exists(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(pFile.FullName), System.IO.Path.GetFileNameWithoutExtension(pFile.FullName) + ".sfr")) Then
                     mAlListJPGFiles.Add(pFile.FullName)
                 End If
             End If
@@ -243,9 +243,8 @@ Public Class FrmAddJPG
         ' Unique File
         ' ================================================================================
         Dim tempNameFile As String = System.IO.Path.GetFileName(pVarFile)
-        ' pAl must hold upper-cased names, as ReadAllFileJPGProjet builds them, or IndexOf never
-        ' matches.
-        If pAl.IndexOf(tempNameFile.ToUpper) > -1 Then
+        ' The names are compared without regard to case.
+        If pAl.Cast(Of String).Any(Function(n) String.Equals(n, tempNameFile, StringComparison.OrdinalIgnoreCase)) Then
             Return True
         Else
             Return False
@@ -260,13 +259,13 @@ Public Class FrmAddJPG
         Dim tempProjetJPGDir As String = System.IO.Path.Combine(Settings.PathProjet, Settings.LastOpen) + VarJpgDir
         '=======================================================
         For Each pFile As String In System.IO.Directory.GetFiles(tempProjetJPGDir, "*.jpg")
-            tempReturnAl.Add(System.IO.Path.GetFileName(pFile).ToUpper)
+            tempReturnAl.Add(System.IO.Path.GetFileName(pFile))
         Next
         For Each pFile As String In System.IO.Directory.GetFiles(tempProjetJPGDir, "*.gtg")
-            tempReturnAl.Add(System.IO.Path.GetFileName(pFile).ToUpper)
+            tempReturnAl.Add(System.IO.Path.GetFileName(pFile))
         Next
         For Each pFile As String In System.IO.Directory.GetFiles(tempProjetJPGDir, "*.jpeg")
-            tempReturnAl.Add(System.IO.Path.GetFileName(pFile).ToUpper)
+            tempReturnAl.Add(System.IO.Path.GetFileName(pFile))
         Next
         Return tempReturnAl
     End Function
@@ -417,20 +416,20 @@ Public Class FrmAddJPG
                                     'Enregistre le fichier Jpg
                                     System.IO.File.Copy(pstrChaine, System.IO.Path.Combine(mVarDirJPG, System.IO.Path.GetFileName(pstrChaine)), True)
                                     'Enregistre le fichier gts
-                                    pstrChaine = Replace(pstrChaine.ToLower, ".jpg", ".gts")
+                                    pstrChaine = System.IO.Path.ChangeExtension(pstrChaine, ".gts")
                                     System.IO.File.Copy(pstrChaine, System.IO.Path.Combine(mVarDirJPG, System.IO.Path.GetFileName(pstrChaine)), True)
                                     'Enregistre le fichier Sfr
-                                    pstrChaine = Replace(pstrChaine.ToLower, ".gts", ".sfr")
+                                    pstrChaine = System.IO.Path.ChangeExtension(pstrChaine, ".sfr")
                                     System.IO.File.Copy(pstrChaine, System.IO.Path.Combine(mVarDirJPG, System.IO.Path.GetFileName(pstrChaine)), True)
 
                                 Case (".gtg")
                                     'Enregistre le fichier Jpg
                                     System.IO.File.Copy(pstrChaine, System.IO.Path.Combine(mVarDirJPG, System.IO.Path.GetFileName(pstrChaine)), True)
                                     'Enregistre le fichier gts
-                                    pstrChaine = Replace(pstrChaine.ToLower, ".gtg", "gts")
+                                    pstrChaine = System.IO.Path.ChangeExtension(pstrChaine, "gts")
                                     System.IO.File.Copy(pstrChaine, System.IO.Path.Combine(mVarDirJPG, System.IO.Path.GetFileName(pstrChaine)), True)
                                     'Enregistre le fichier Sfr
-                                    pstrChaine = Replace(pstrChaine.ToLower, "gts", "sfr")
+                                    pstrChaine = System.IO.Path.ChangeExtension(pstrChaine, "sfr")
                                     System.IO.File.Copy(pstrChaine, System.IO.Path.Combine(mVarDirJPG, System.IO.Path.GetFileName(pstrChaine)), True)
                             End Select
                         End If
