@@ -119,11 +119,20 @@ Public Class ReportAndTransferTests
         Dim server As Process = StartSftpServer(port)
         Try
             Dim sent As Boolean
-            CloseDialogsDuring(Sub() sent = Ftp.SendArchiveFiles(True))
+            Assert.Empty(AnswerDialogsDuring(Sub() sent = Ftp.SendArchiveFiles(True)))
             Assert.True(sent)
             Dim built As String() = Directory.GetFiles(Path.Combine(archives, "Archiv_Zip")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray()
             Assert.Equal(2, built.Length)
             Assert.Equal(built, Directory.GetFiles(remote).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+            ' Each uploaded archive holds the rows that tell the receiver what it is.
+            For Each uploaded As String In Directory.GetFiles(remote)
+                Using connection As New SQLiteConnection("Data Source=" & uploaded)
+                    connection.Open()
+                    Using command As New SQLiteCommand("SELECT (SELECT COUNT(*) FROM ftpSend WHERE FromTable = 'DataTable') || (SELECT COUNT(*) FROM Managecounters WHERE categorymess = 'RasnSend')", connection)
+                        Assert.Equal("11", CStr(command.ExecuteScalar()))
+                    End Using
+                End Using
+            Next
         Finally
             server.Kill()
             server.WaitForExit()

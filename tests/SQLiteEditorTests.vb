@@ -61,6 +61,20 @@ Public Class SQLiteEditorTests
     End Sub
 
     <Fact>
+    Public Sub UniqueCheckSkipsRowsWithIntegerKeysAlreadyThere()
+        Dim path As String = IO.Path.Combine(NewFolder(), "unique.db")
+        Dim rows As New DataTable
+        rows.Columns.Add("id", GetType(Integer))
+        rows.Rows.Add(1)
+        rows.Rows.Add(2)
+        For Each import As Integer In {1, 2}
+            Dim result As SQLiteEditor.OperationResult = SQLiteEditor.UpdateDatabaseTableWithDataTable(path, rows, "Points", New List(Of String) From {"id"})
+            Assert.True(WaitFor(Function() result.IsFinished, 30))
+        Next
+        Assert.Equal(2, SQLiteEditor.ExecuteQuery(path, "SELECT id FROM Points").Rows.Count)
+    End Sub
+
+    <Fact>
     Public Sub BackgroundFailureIsRethrownByIsFinished()
         Dim path As String = IO.Path.Combine(NewFolder(), "bad.db")
         Dim result As SQLiteEditor.CommandResult = SQLiteEditor.ExecuteCommandBackground(path, "INSERT INTO Missing VALUES (1)")

@@ -266,7 +266,7 @@ Public Class SQLiteEditor
                 Dim checkForUniqueRows = columnsToCheckForUniqueValues IsNot Nothing AndAlso columnsToCheckForUniqueValues.Any
                 ' Existing rows are bucketed by the hash code of their values joined with "|".
                 ' Different values can share a hash, so each bucket keeps the full value
-                ' lists, and CheckIfValuesAlreadyInTable compares them exactly.
+                ' lists, and CheckIfValuesAlreadyInTable compares their text.
                 Dim rowValues As New Dictionary(Of Integer, List(Of List(Of Object)))
                 If checkForUniqueRows Then
                     Dim dbDataTable As DataTable = ExecuteQuery(sqliteConnection, String.Format("SELECT {0} FROM {1}", String.Join(", ", columnsToCheckForUniqueValues.ToArray), tableName))
@@ -340,14 +340,14 @@ Public Class SQLiteEditor
     End Sub
 
     ''' <summary>
-    ''' Returns True only when the hash bucket holds a list whose elements equal the given
-    ''' values one by one and in order. A matching hash alone is not enough.
+    ''' Returns True only when the hash bucket holds a list whose elements' text equals the
+    ''' given values' text one by one and in order. A matching hash alone is not enough.
     ''' </summary>
     Private Shared Function CheckIfValuesAlreadyInTable(uniqueValues As Dictionary(Of Integer, List(Of List(Of Object))), values As IEnumerable(Of Object)) As Boolean
         Dim valuesKey = (String.Join("|", values.Select(Function(v) v.ToString).ToArray)).GetHashCode
         If uniqueValues.ContainsKey(valuesKey) Then
             For Each list In uniqueValues(valuesKey)
-                If list.SequenceEqual(values) Then
+                If list.Select(Function(v) v.ToString).SequenceEqual(values.Select(Function(v) v.ToString)) Then
                     Return True
                 End If
             Next

@@ -619,6 +619,7 @@ Public Class Ftp
                         If VALVOBEX.SQLiteEditor.ColumnExistsInTable(Path_Sqlite_Archive, "Rasn", "LastSend", "", "") = False Then
                             strqcov_Rasn += "ALTER TABLE Rasn ADD LastSend TEXT; "
                         End If
+                        strqcov_Rasn += FtpSendTable & ManagecountersTable
                         strqcov_Rasn += "INSERT INTO ftpSend (FromTable, KeyField, KeyValue, KeyValueText, Fleetnr, LocalIP, Action, DeviceId) "
                         strqcov_Rasn += "   SELECT 'DataTable', 'value', 'Finished', '', '', ''"
                         strqcov_Rasn = strqcov_Rasn + ", 'Rasn', '" & SqlText(SystemHelper.GetMachineSerial()) & "';"
@@ -664,6 +665,7 @@ Public Class Ftp
                     If VALVOBEX.SQLiteEditor.ColumnExistsInTable(Path_Sqlite_Archive, "Rasn", "LastSend", "", "") = False Then
                         strqcov_Rasn += "ALTER TABLE Rasn ADD LastSend TEXT; "
                     End If
+                    strqcov_Rasn += FtpSendTable & ManagecountersTable
                     strqcov_Rasn += "INSERT INTO ftpSend (FromTable, KeyField, KeyValue, KeyValueText, Fleetnr, LocalIP, Action, DeviceId) "
                     strqcov_Rasn += "   SELECT 'DataTable', 'value', 'Finished', '', '', ''"
                     strqcov_Rasn = strqcov_Rasn + ", 'Rasn', '" & SqlText(SystemHelper.GetMachineSerial()) & "';"
@@ -769,9 +771,14 @@ Public Class Ftp
 
     End Function
 
+    ' The tables that the archive's INSERTs write, made in the archive when missing.
+    Private Const FtpSendTable As String = "CREATE TABLE IF NOT EXISTS ftpSend (FromTable TEXT, KeyField TEXT, KeyValue TEXT, KeyValueText TEXT, Fleetnr TEXT, LocalIP TEXT, Action TEXT, DeviceId TEXT); "
+    Private Const ManagecountersTable As String = "CREATE TABLE IF NOT EXISTS Managecounters (IsStored TEXT, juliandate TEXT, MACAddress TEXT, counter INTEGER, categorymess TEXT, sessionnumb TEXT, BLOB TEXT, gsfnavversion TEXT); "
+
     Private Shared Function AddSendColumns(ByVal Path_Sqlite_Archive As String) As Boolean
         Dim strqcov_Cov As String = "ALTER TABLE Covidec ADD sent Integer DEFAULT 0; "
         strqcov_Cov += "ALTER TABLE Covidec ADD LastSend TEXT; "
+        strqcov_Cov += FtpSendTable
         strqcov_Cov += "INSERT INTO ftpSend (FromTable, KeyField, KeyValue, KeyValueText, Fleetnr, LocalIP, Action, DeviceId) "
         strqcov_Cov += "   SELECT 'DataTable', 'value', 'Finished', '', '', '', 'Covidec', '';"
         ExecuteQuery_SqliteDatabase_DB_File(Path_Sqlite_Archive, strqcov_Cov)
