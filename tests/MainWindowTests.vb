@@ -35,8 +35,8 @@ Public Class MainWindowTests
 
     ''' <summary>
     ''' In data collection mode, a click at the camera button's place, where the volume button also
-    ''' lies: the camera panel opens, and without a camera (opening a project then hides ButCam) the
-    ''' volume window.
+    ''' lies: the camera panel opens and its X gives the map back, and without a camera (opening a
+    ''' project then hides ButCam) the volume window.
     ''' </summary>
     <Fact>
     Public Sub ClickAtTheCameraButtonsPlaceShowsTheCameraPanelOrWithoutACameraTheVolumeWindow()
@@ -54,6 +54,8 @@ Public Class MainWindowTests
                 If camera Then
                     Assert.False(main.SpCont.Panel2Collapsed, "camera panel")
                     Assert.Empty(opened)
+                    main.ButcloseCam.PerformClick()
+                    Assert.False(main.SpCont.Panel1Collapsed, "map panel")
                 Else
                     Assert.Equal({"FrmSuiviVolume"}, opened)
                 End If

@@ -3,7 +3,7 @@ Imports NORMENIA
 Imports Xunit
 
 ''' <summary>
-''' A project made by "Nouveau projet" is listed by the windows that open and copy projects, and the
+''' A project made by "Nouveau projet" becomes the open project and is listed by the windows that open and copy projects, and the
 ''' map-update and transfer menu items of the main window start their windows and actions.
 ''' </summary>
 Public Class NewProjectAndMenuItemsTests
@@ -11,6 +11,7 @@ Public Class NewProjectAndMenuItemsTests
     <Fact>
     Public Sub ProjectMadeByNewMapIsListedByOpenMapAndCopyData()
         Support.SettingsModule.Settings.PathProjet = NewFolder()
+        Support.SettingsModule.Settings.LastOpen = ""
         Using newMap As New FrmNewMap
             newMap.txtProjectName.Text = "Parcelle"
             ' The tests run under the xunit runner, not from the program's folder: the combo names
@@ -20,6 +21,7 @@ Public Class NewProjectAndMenuItemsTests
             CallPrivate(newMap, "btnCreer_Click")
         End Using
         Assert.True(File.Exists(Path.Combine(Support.SettingsModule.Settings.PathProjet, "Parcelle", "Parcelle.proj")))
+        Assert.Equal("Parcelle", Support.SettingsModule.Settings.LastOpen)
 
         Using openMap As New FrmOpenMap
             openMap.Show()

@@ -94,6 +94,7 @@ Public Class FrmNewMap
 
 
                 _projectName = txtProjectName.Text
+                My.Settings.LastOpen = txtProjectName.Text
 
                 ' This saved value is preselected the next time the form loads.
                 My.Settings.defaultProjection = cboProjection.SelectedItem.ToString()

@@ -250,6 +250,7 @@ Partial Public Class Frm_NORMENIA
     End Sub
     Private Sub OnCollapseRightPanel(sender As System.Object, e As System.EventArgs) Handles ButcloseCam.Click
         SpCont.Panel2Collapsed = True
+        SpCont.Panel1Collapsed = False
     End Sub
 
     Private Sub OnDeleteTrackClick(sender As System.Object, e As System.EventArgs) Handles MnuDeleteTrack.Click
