@@ -62,6 +62,8 @@ namespace GpsPowerControl
 			// Both bitness paths end up writing to FED0D048; the value chosen earlier is replaced
 			// here.
 			physicalAddress = "FED0D048";
+			try
+			{
 			foo = GetProcAddress(hMod, "SetPhysLong");
 			if(foo != IntPtr.Zero)
 			{
@@ -77,6 +79,14 @@ namespace GpsPowerControl
 				
 			} else
 				throw new Exception("Unable to find SetPhysLong");
+			}
+			finally
+			{
+				IntPtr shutdown = GetProcAddress(hMod, "ShutdownWinIo");
+				if(shutdown != IntPtr.Zero)
+					((ShutdownWinIoType)Marshal.GetDelegateForFunctionPointer(shutdown, typeof(ShutdownWinIoType)))();
+				FreeLibrary(hMod);
+			}
 		}
 	}
 }
