@@ -133,6 +133,7 @@ namespace TouchKeyboard
             _process.StartInfo.FileName = "OpenKeyboard.exe";
 
             _process.Start();
+            _process.WaitForInputIdle();
             SetForegroundWindow(_process.MainWindowHandle);
         }
 
@@ -149,6 +150,10 @@ namespace TouchKeyboard
             }
             catch (Exception) { }
 
+            if (_process != null)
+            {
+                _process.Dispose();
+            }
             _process = null;
         }
         #endregion
