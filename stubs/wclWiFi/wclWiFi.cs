@@ -50,6 +50,12 @@ namespace wclWiFi
             return 0;
         }
 
+        public int Close()
+        {
+            FOpened = false;
+            return 0;
+        }
+
         public int EnumInterfaces(out wclWiFiInterfaceData[] Interfaces)
         {
             Interfaces = null;
@@ -121,6 +127,11 @@ namespace wclWiFi
         }
 
         public int Restart()
+        {
+            return wclWiFiErrors.WCL_E_WIFI_NOT_OPENED;
+        }
+
+        public int Close()
         {
             return wclWiFiErrors.WCL_E_WIFI_NOT_OPENED;
         }

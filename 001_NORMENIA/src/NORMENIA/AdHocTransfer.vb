@@ -29,24 +29,34 @@ Public Class AdHocTransfer
             Dim cs As New wclWiFi.wclWiFiHostedNetworkConnectionSettings
             cs.Ssid = "Gsf-" & My.Settings.IdMAchine
             cs.MaxNumberOfPeers = 10
-            err = wifiMgr.SetConnectionSettings(cs)
+            If err = 0 Then err = wifiMgr.SetConnectionSettings(cs)
 
             Dim bytes As New List(Of Byte)
             bytes.AddRange(System.Text.Encoding.ASCII.GetBytes("gsf1gsf2"))
             bytes.Add(0)
 
             'set key 
-            err = wifiMgr.SetKey(bytes.ToArray, True, True)
+            If err = 0 Then err = wifiMgr.SetKey(bytes.ToArray, True, True)
 
-            err = wifiMgr.SetState(True)
+            If err = 0 Then err = wifiMgr.SetState(True)
 
-            err = wifiMgr.Restart()
+            If err = 0 Then err = wifiMgr.Restart()
+
+            If err <> 0 Then
+                wifiMgr.Close()
+                If My.Settings.UseFrench Then
+                    MsgBox("Échec de la configuration du réseau hébergé, code : " & err.ToString, MsgBoxStyle.Information, My.Settings.NORMENIA_Version)
+                Else
+                    MsgBox("Hosted network setup failed, code: " & err.ToString, MsgBoxStyle.Information, My.Settings.NORMENIA_Version)
+                End If
+            End If
 
 
         Else
             If IsConnectifyOn() Then Return
+            Dim wifiMgr As wclWiFi.wclWiFiClient = Nothing
             Try
-                Dim wifiMgr As New wclWiFi.wclWiFiClient
+                wifiMgr = New wclWiFi.wclWiFiClient
                 wifiMgr.Open()
 
                 Dim wifiInterfaces() As wclWiFi.wclWiFiInterfaceData = Nothing
@@ -114,6 +124,8 @@ Public Class AdHocTransfer
                     MsgBox(ex.Message & "Wifi Ad Hoc connection failure! Pdop not able to connect to other devices! The wireless card on this computer does not support ad hoc mode!", MsgBoxStyle.Information, My.Settings.NORMENIA_Version)
                 End If
 
+            Finally
+                If wifiMgr IsNot Nothing Then wifiMgr.Close()
             End Try
         End If
 
