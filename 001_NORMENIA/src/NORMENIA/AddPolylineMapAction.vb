@@ -171,8 +171,8 @@ Public Class AddPolylineMapAction
             ' Deactivating drops the unfinished line, hides both buttons and releases them. This
             ' instance no longer drives them.
             CancelCapture()
-            Me._btnConfirmPoint.Visible = False
-            Me._btnFinishCapture.Visible = False
+            If Me._btnConfirmPoint IsNot Nothing Then Me._btnConfirmPoint.Visible = False
+            If Me._btnFinishCapture IsNot Nothing Then Me._btnFinishCapture.Visible = False
             Me._btnFinishCapture = Nothing
             Me._btnConfirmPoint = Nothing
             Try : Me.Map.Invalidate() : Catch ex As Exception : End Try
