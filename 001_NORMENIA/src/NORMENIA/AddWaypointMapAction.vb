@@ -40,7 +40,7 @@ Public Class AddWaypointMapAction
         ' all others stay Nothing.
         Dim attributesArr(_Capture.FeatureSource.Columns.Count - 1) As Object
         attributesArr(1) = ptName
-        attributesArr(2) = Date.Now.ToString("MM/dd/yyyy hh:mm:ss")
+        attributesArr(2) = Date.Now.ToString("MM/dd/yyyy HH:mm:ss")
         attributesArr(3) = e.MapCoordinate.Y
         attributesArr(4) = e.MapCoordinate.X
 
