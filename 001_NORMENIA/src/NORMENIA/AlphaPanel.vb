@@ -13,8 +13,9 @@ Public Class AlphaPanel
     Protected Overrides Sub OnPaintBackground(ByVal e As PaintEventArgs)
     End Sub
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
-        Dim solidBrushObj As New SolidBrush(Color.Transparent)
-        e.Graphics.FillRectangle(solidBrushObj, New Rectangle(0, 0, Me.Width, Me.Height))
+        Using solidBrushObj As New SolidBrush(Color.Transparent)
+            e.Graphics.FillRectangle(solidBrushObj, New Rectangle(0, 0, Me.Width, Me.Height))
+        End Using
     End Sub
 End Class
 End Namespace
