@@ -66,9 +66,13 @@ Public Class VertBar
 
                 b = gradientBrush
 
-                e.Graphics.FillRegion(b, New Region(rc))
+                Using rgn As New Region(rc)
+                    e.Graphics.FillRegion(b, rgn)
+                End Using
                 rc.Width -= 1
-                e.Graphics.DrawRectangle(New Pen(Color.FromArgb(CInt((m_Color.R * 0.9)), CInt((m_Color.G * 0.9)), CInt((m_Color.B * 0.9)))), rc)
+                Using p As New Pen(Color.FromArgb(CInt((m_Color.R * 0.9)), CInt((m_Color.G * 0.9)), CInt((m_Color.B * 0.9))))
+                    e.Graphics.DrawRectangle(p, rc)
+                End Using
                 b.Dispose()
             Else
                 MyBase.OnPaint(e)
