@@ -70,7 +70,7 @@ Public Module DeviceDateTime
 
         Status = SetLocalTime(st)
 
-        Return True
+        Return Status <> 0
     End Function
     ''' <summary>
     ''' Adds the local UTC offset to the ticks. For example, 10:00 UTC at offset +2 becomes 12:00.
