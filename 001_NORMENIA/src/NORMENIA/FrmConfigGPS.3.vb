@@ -231,11 +231,10 @@ Partial Public Class FrmConfigGPS
             ' on the upper-cased name, so the prefix is stripped only if that string is itself
             ' upper case.
             sPort = Replace(sPort.ToUpper, ResourceStrings.GetString(29759), "")
-            ' A number above 40 is cut to its first character, and Val reads only leading digits,
-            ' so "47" becomes 4. Two ports can then share one entry, since nothing here removes
-            ' duplicates.
+            ' A number above 40 is reduced to the leading digits that Val reads, so "47" stays 47.
+            ' Nothing here removes duplicates.
             If Val(sPort) > 40 Then
-                sPort = sPort.Substring(0, 1)
+                sPort = Val(sPort).ToString
             End If
             ' Val returns 0 for text with no leading digits, so such a port is listed as port 0.
             Dim I As Integer = cboPorts.Items.Add(Val(sPort).ToString)
