@@ -20,6 +20,7 @@ int GetVolumeInformationA(char **root, char **volumeName, int volumeNameSize, in
                           int *maxComponentLength, int *flags, char **fileSystemName, int fileSystemNameSize) { return 0; }
 int Wow64DisableWow64FsRedirection(int64_t *oldValue) { return 0; }
 int Wow64EnableWow64FsRedirection(int64_t *oldValue) { return 0; }
+int Wow64RevertWow64FsRedirection(void *oldValue) { return 0; }
 int GetSystemFirmwareTable(int provider, int tableId, void *buffer, int bufferSize) { return 0; }
 int GetDriveTypeA(const char *rootPath) { return 1; /* DRIVE_NO_ROOT_DIR */ }
 unsigned int SetLocalTime(void *systemTime) { return 0; }

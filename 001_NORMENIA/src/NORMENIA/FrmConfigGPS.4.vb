@@ -167,10 +167,11 @@ Partial Public Class FrmConfigGPS
 
         My.MySettings.Default.UseRadioIpTransfer = chkRadioTransferIP.Checked
         My.MySettings.Default.RadioTransferIp = txtRadioIpTransferAddress.Text
+        ' Non-numeric port text keeps the previous port.
+        Dim radioPort As Integer
+        If Integer.TryParse(txtRadioIpTransferPort.Text, radioPort) Then My.MySettings.Default.RadioTransferPort = radioPort
         ' A ByRef property argument is copied back after the call, and a failed TryParse sets it
-        ' to 0, so non-numeric port text saves 0, not the previous port.
-        Integer.TryParse(txtRadioIpTransferPort.Text, My.MySettings.Default.RadioTransferPort)
-        ' Non-numeric sleep text likewise saves 0.
+        ' to 0, so non-numeric sleep text saves 0.
         Integer.TryParse(txtIpTransferSleep.Text, My.MySettings.Default.IpTransferSleep)
         My.MySettings.Default.IpTransferTcp = radTCP.Checked
         My.MySettings.Default.StatFromHead = ChkstatFromHead.Checked
@@ -257,6 +258,8 @@ Partial Public Class FrmConfigGPS
         End Try
     End Sub
 
+    Private Declare Function Wow64RevertWow64FsRedirection Lib "kernel32" (ByVal oldvalue As IntPtr) As Boolean
+
     Private Sub OnOpenHelpClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowKeyboard.Click
         Try
             Try
@@ -267,7 +270,11 @@ Partial Public Class FrmConfigGPS
                 Dim isDisabled As Boolean = Wow64DisableWow64FsRedirection(OldValue)
                 ' With WOW64 redirection disabled, a 32-bit process starts the 64-bit mmc.exe from
                 ' System32 instead of the SysWOW64 copy.
-                Dim prs As Process = Process.Start(value)
+                Try
+                    Dim prs As Process = Process.Start(value)
+                Finally
+                    If isDisabled Then Wow64RevertWow64FsRedirection(New IntPtr(OldValue))
+                End Try
 
             Catch ex As Exception
                 Try
@@ -275,10 +282,11 @@ Partial Public Class FrmConfigGPS
                 Catch ex2 As Exception
 
                 End Try
+                Throw
             End Try
 
-            ' Focus returns to the feller ID box whether or not the start succeeded, because the
-            ' inner catch swallows start errors.
+            ' Focus returns to the feller ID box only when the start succeeded; start errors are
+            ' passed on to the message below.
             Dim test As Boolean = TxtIdAbat.Focus()
 
         Catch ex3 As Exception
@@ -320,21 +328,22 @@ Partial Public Class FrmConfigGPS
 #End Region
 
     Private Sub OnBrowseArchiveDirClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectFolder.Click
-        Dim dlg As New FolderBrowserDialog
+        Using dlg As New FolderBrowserDialog
 
-        ' The dialog starts in the stored folder only if that folder still exists.
-        If lblArchiveDir.Text <> "" Then
-            If System.IO.Directory.Exists(lblArchiveDir.Text) = True Then
-                dlg.SelectedPath = lblArchiveDir.Text
+            ' The dialog starts in the stored folder only if that folder still exists.
+            If lblArchiveDir.Text <> "" Then
+                If System.IO.Directory.Exists(lblArchiveDir.Text) = True Then
+                    dlg.SelectedPath = lblArchiveDir.Text
+                End If
             End If
-        End If
 
-        If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            lblArchiveDir.Text = dlg.SelectedPath
-            ' The archive folder is saved at once, so Cancel on this window does not undo it.
-            My.MySettings.Default.ArchDir = dlg.SelectedPath
-            My.MySettings.Default.Save()
-        End If
+            If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                lblArchiveDir.Text = dlg.SelectedPath
+                ' The archive folder is saved at once, so Cancel on this window does not undo it.
+                My.MySettings.Default.ArchDir = dlg.SelectedPath
+                My.MySettings.Default.Save()
+            End If
+        End Using
     End Sub
 
     Private Sub OnShowVersionClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkStartIntGPS.CheckedChanged
