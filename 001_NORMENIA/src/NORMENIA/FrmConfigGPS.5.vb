@@ -62,7 +62,10 @@ Partial Public Class FrmConfigGPS
             proc.StartInfo.Verb = "runas"
             proc.StartInfo.WindowStyle = ProcessWindowStyle.Maximized
             proc.StartInfo.FileName = fichset
-            Dim stat As Boolean = proc.Start
+            Try
+                Dim stat As Boolean = proc.Start
+            Catch ex As System.ComponentModel.Win32Exception
+            End Try
         Else
             If SettingsModule.Settings.UseFrench Then
                 Dim resutmsg As MsgBoxResult = MsgBox("Le Configurateur Setup est  ABSENT!" & vbCrLf & _
@@ -112,12 +115,12 @@ Partial Public Class FrmConfigGPS
     End Sub
 
     ''' <summary>
-    ''' The current radio port is captured only when cboPorts has a selection. Otherwise porrad
+    ''' The current radio port is captured only when CboPortRadio has a selection. Otherwise porrad
     ''' stays empty and the radio combo text is emptied after the refresh.
     ''' </summary>
     Private Sub ChooseRadioPort(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SeePortRadButton.Click
         Dim porrad As String = ""
-        If cboPorts.SelectedIndex > -1 Then
+        If CboPortRadio.SelectedIndex > -1 Then
             If CboPortRadio.SelectedItem IsNot Nothing Then porrad = CboPortRadio.SelectedItem.ToString()
         End If
         Dim f1 As New FrmListePort
@@ -133,11 +136,11 @@ Partial Public Class FrmConfigGPS
 
     ''' <summary>
     ''' Same sequence as ChooseRadioPort, applied to the Bluetooth sensor combo. The capture again
-    ''' depends on cboPorts having a selection.
+    ''' depends on cboPortsBluetoothSensor having a selection.
     ''' </summary>
     Private Sub ChooseBluetoothSensorPort(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButPortSca.Click
         Dim portscan As String = ""
-        If cboPorts.SelectedIndex > -1 Then
+        If cboPortsBluetoothSensor.SelectedIndex > -1 Then
             If cboPortsBluetoothSensor.SelectedItem IsNot Nothing Then portscan = cboPortsBluetoothSensor.SelectedItem.ToString()
         End If
         Dim f1 As New FrmListePort
@@ -243,7 +246,7 @@ Partial Public Class FrmConfigGPS
 
 
                         Catch ex As Exception
-
+                            MsgBox(ex.Message, MsgBoxStyle.Exclamation, SettingsModule.Settings.NORMENIA_Version)
                         Finally
                             MainProgressBar.Visible = False
                         End Try
@@ -319,7 +322,7 @@ Partial Public Class FrmConfigGPS
                             Next
                         End If
                     Catch ex As Exception
-
+                        MsgBox(ex.Message, MsgBoxStyle.Exclamation, SettingsModule.Settings.NORMENIA_Version)
                     Finally
                         MainProgressBar.Visible = False
                     End Try
