@@ -94,8 +94,8 @@ Partial Public Class FrmConfigGPS
     ''' value greater than 32 on success and 32 or less on failure, so a nonzero result alone does
     ''' not mean the file or tool was opened.
     ''' </summary>
-    Private Declare Function ShellExecuteA Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hWnd As Long, ByVal lpOperation As String, ByVal lpFile As String, _
-     ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Long) As Long
+    Private Declare Function ShellExecuteA Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hWnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, _
+     ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Long
 
     ''' <summary>
     ''' Redirection is turned off only for the calling thread, and it stays off until the value
