@@ -28,7 +28,7 @@ Public Class FrmConfig_Panier
             ProgressIndicator.Maximum = nTotal
             ' Any exception here, such as Value leaving the 0..Maximum range, resets the bar to 0
             ' so the file search keeps going. Maximum is reset to nTotal on every call.
-            ProgressIndicator.Value += (nCurrent / nTotal)
+            ProgressIndicator.Value = nCurrent
             Application.DoEvents()
         Catch ex As Exception
             ProgressIndicator.Value = 0
@@ -162,14 +162,14 @@ Public Class FrmConfig_Panier
                     If FolderPath.ShowDialog() = DialogResult.OK Then
                         outfile = System.IO.Path.Combine(FolderPath.SelectedPath, outfile)
                         System.IO.File.Copy(infile, outfile, True)
+                        If Support.SettingsModule.Settings.UseFrench Then
+                            Dim zzz As MsgBoxResult = MsgBox("Fichier de configuration exporté", MsgBoxStyle.Information, "Félicitations")
+                        Else
+                            MsgBox("Configuration file exported", MsgBoxStyle.Information, "Good Job")
+                        End If
+                        Me.Close()
+                        GC.Collect()
                     End If
-                    If Support.SettingsModule.Settings.UseFrench Then
-                        Dim zzz As MsgBoxResult = MsgBox("Fichier de configuration exporté", MsgBoxStyle.Information, "Félicitations")
-                    Else
-                        MsgBox("Configuration file exported", MsgBoxStyle.Information, "Good Job")
-                    End If
-                    Me.Close()
-                    GC.Collect()
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Information, "Good Job")
                 End Try
