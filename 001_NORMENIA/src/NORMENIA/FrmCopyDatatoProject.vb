@@ -16,6 +16,8 @@ Public Class FrmCopyDatatoProject
     ''' </summary>
     Friend _openedProjectFile As String
 
+    Private _copyFailed As Boolean
+
     Private Sub FrmCopyDatatoProject_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         CheckProjectFolders()
     End Sub
@@ -30,6 +32,7 @@ Public Class FrmCopyDatatoProject
         cboProjetsIn.Items.Clear()
         cboProjetsOut.Items.Clear()
         ListDelPrj.Items.Clear()
+        CboMapToUpdate.Items.Clear()
 
         If Not System.IO.Directory.Exists(My.Settings.PathProjet) Then
             Dim di As IO.DirectoryInfo = IO.Directory.CreateDirectory(My.Settings.PathProjet)
@@ -102,7 +105,7 @@ Public Class FrmCopyDatatoProject
 
             CheminProjetSource = CheminProjetSource.Substring(0, CheminProjetSource.IndexOf("\mobile_data.db"))
 
-            Dim MySQLiteConnect As New SQLiteConnection
+            Using MySQLiteConnect As New SQLiteConnection
 
             MySQLiteConnect.ConnectionString = CheminTableGraphique
 
@@ -154,6 +157,7 @@ Public Class FrmCopyDatatoProject
             cmd.Connection.Close()
 
             MySQLiteConnect.Close()
+            End Using
 
 
             Return True
@@ -335,7 +339,7 @@ Public Class FrmCopyDatatoProject
 
         Dim mytable As System.Data.DataTable
         Dim CheminTableGraphique As String
-        Dim SQLiteConnect As SQLiteConnection
+        Dim SQLiteConnect As SQLiteConnection = Nothing
         Dim j As Integer
 
         Try
@@ -411,6 +415,7 @@ Public Class FrmCopyDatatoProject
             End If
 
         Finally
+            If SQLiteConnect IsNot Nothing Then SQLiteConnect.Dispose()
 
             GC.Collect()
 
@@ -523,7 +528,7 @@ Public Class FrmCopyDatatoProject
     ''' Appends every row of tableName in the first cache to the same table in the second. Rows
     ''' always go in as new rows and are never matched against existing ones, so copying twice adds
     ''' them twice. Values are assigned by source column name, so the destination needs every source
-    ''' column. Errors are shown and swallowed, so callers carry on as if the copy worked.
+    ''' column. Errors are shown and swallowed, and set _copyFailed for callers that check it.
     ''' </summary>
     Private Sub CopyFromBDToBD(ByVal MobileCache As MobileCache, ByVal MobileCache2 As MobileCache, ByVal tableName As String)
 
@@ -582,6 +587,7 @@ Public Class FrmCopyDatatoProject
             Dim result As Integer = myFeatureDatatable.SaveInFeatureSource()
 
         Catch ex As Exception
+            _copyFailed = True
             MsgBox(ex.Message)
         Finally
             ProgressBar1.Visible = False
@@ -772,6 +778,7 @@ Public Class FrmCopyDatatoProject
                 ' Data flows from the existing project into the imported data. This way the
                 ' project's cost methods, trackpoints and trackers carry over into the map that
                 ' replaces it.
+                _copyFailed = False
                 CopyFromBDToBD(MobileCache2, MobileCache3, "cost_method")
                 CopyFromBDToBD(MobileCache2, MobileCache3, "trackpoints")
                 CopyFromBDToBD(MobileCache2, MobileCache3, "trackers")
@@ -783,6 +790,8 @@ Public Class FrmCopyDatatoProject
             MobileCache2.Close()
 
         End Using
+
+        If _copyFailed Then Exit Sub
 
 
         If My.Settings.UseFrench Then
@@ -857,10 +866,10 @@ Public Class FrmCopyDatatoProject
     End Function
 
     ''' <summary>
-    ''' Archives PathProjet\name.gpkg and PathProjet\nameRunTime.gpkg into ARCHIVES_MEDIAS, puts the
+    ''' Archives PathProjet\name\name.gpkg and PathProjet\name\nameRunTime.gpkg into ARCHIVES_MEDIAS, puts the
     ''' staged files from CurrentMappedToDelete in their place, then purges old archives. The moves
-    ''' come first because File.Copy will not overwrite. File.Move throws if either project file is
-    ''' missing.
+    ''' come first because File.Copy will not overwrite. A project file that is missing is not
+    ''' archived.
     ''' </summary>
     Private Function DeleteOldMediaFiles(ByVal CurrentMappedToDelete As Object) As Boolean
 
@@ -882,18 +891,18 @@ Public Class FrmCopyDatatoProject
         Dim TargetMap As String
         Dim TargetSource As String
 
-        TargetMap = System.IO.Path.Combine(CheminProject, CboMapToUpdate.Text & ".gpkg")
-        TargetSource = System.IO.Path.Combine(CheminProject, CboMapToUpdate.Text & "RunTime.gpkg")
+        TargetMap = System.IO.Path.Combine(System.IO.Path.Combine(CheminProject, CboMapToUpdate.Text), CboMapToUpdate.Text & ".gpkg")
+        TargetSource = System.IO.Path.Combine(System.IO.Path.Combine(CheminProject, CboMapToUpdate.Text), CboMapToUpdate.Text & "RunTime.gpkg")
 
-        System.IO.File.Move(TargetMap, System.IO.Path.Combine(PathMediaBase, timestring & ".gpkg"))
-        System.IO.File.Move(TargetSource, System.IO.Path.Combine(PathMediaBase, timestring & "RunTime.gpkg"))
+        If System.IO.File.Exists(TargetMap) Then System.IO.File.Move(TargetMap, System.IO.Path.Combine(PathMediaBase, timestring & ".gpkg"))
+        If System.IO.File.Exists(TargetSource) Then System.IO.File.Move(TargetSource, System.IO.Path.Combine(PathMediaBase, timestring & "RunTime.gpkg"))
 
         Dim ProjectSource As String
         ProjectSource = CStr(CurrentMappedToDelete)
 
         ' The staged .mpk is stored under the nameRunTime.gpkg name.
-        System.IO.File.Copy(System.IO.Path.Combine(ProjectSource, "RunTime.gpkg"), System.IO.Path.Combine(CheminProject, CboMapToUpdate.Text & ".gpkg"))
-        System.IO.File.Copy(System.IO.Path.Combine(ProjectSource, "RunTime.mpk"), System.IO.Path.Combine(CheminProject, CboMapToUpdate.Text & "RunTime.gpkg"))
+        System.IO.File.Copy(System.IO.Path.Combine(ProjectSource, "RunTime.gpkg"), TargetMap)
+        System.IO.File.Copy(System.IO.Path.Combine(ProjectSource, "RunTime.mpk"), TargetSource)
 
         Dim RemoveOldMediaFiles As Boolean = RemoveMediaFiles()
         Return True
