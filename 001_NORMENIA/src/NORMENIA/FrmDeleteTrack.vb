@@ -31,7 +31,7 @@ Public Class FrmDeleteTrack
     End Sub
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         ' The same text is shown in the prompt and used as the cutoff.
-        Dim dd As String = CDate(DateStart.Value).ToString("dd/MM/yyyy")
+        Dim dd As String = CDate(DateStart.Value).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
         If MsgBox(LocalizedStrings.Deletetrack & " " & dd & ". " & LocalizedStrings.Continuer, MsgBoxStyle.Critical + MsgBoxStyle.YesNo, SettingsModule.Settings.NORMENIA_Version) = MsgBoxResult.Yes Then
 
             DeleteTrackFeatures(dd)
@@ -43,6 +43,7 @@ Public Class FrmDeleteTrack
     End Sub
     Private Function DeleteTrackFeatures(ByVal DateFrom As String) As Boolean
         Try
+            Dim cutoff As DateTime = DateTime.ParseExact(DateFrom, "dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
             For Each fsource As FeatureSource In _MobileCache.FeatureSources
                 If fsource.Name.ToUpper = "TrackOfProfessional".ToUpper Then
@@ -58,9 +59,9 @@ Public Class FrmDeleteTrack
                         ' A source without this column keeps all its rows.
                         If r.FeatureSource.Columns.IndexOf("DateStruct") >= 0 Then
                             If IsDBNull(r("DateStruct")) = False Then
-                                Select Case r("DateStruct")
+                                Select Case CDate(r("DateStruct"))
 
-                                    Case Is < DateFrom
+                                    Case Is < cutoff
                                         l.Rows(i).Delete()
                                 End Select
 
