@@ -149,6 +149,15 @@ Public Class FrmDownloadProject
     ''' created.
     ''' </summary>
     Private Sub _featureServiceReplicaManager_InitializeAsyncCompleted(sender As FeatureServiceReplicaManager, e As AsyncRequestCompletedEventArgs(Of Boolean)) Handles _featureServiceReplicaManager.InitializeAsyncCompleted
+        If e.Error IsNot Nothing Then
+            MsgBox(LocalizedStrings.erreurTelechargementProjet & vbCrLf & e.Error.Message, MsgBoxStyle.Critical)
+            _featureServiceReplicaManager.Dispose()
+            _featureServiceReplicaManager = Nothing
+            ChangeProgressBarToFinalState()
+            lblStatus.Text = ""
+            EnableAllUsc()
+            Exit Sub
+        End If
         _featureServiceReplicaManager.CreateReplicaAsync()
     End Sub
 
@@ -156,26 +165,32 @@ Public Class FrmDownloadProject
         ' Success is judged from the cache state, not from e.Error.
         If sender.MobileCache.IsValid = False Then
             MsgBox(LocalizedStrings.erreurTelechargementProjet, MsgBoxStyle.Critical)
+            If Directory.Exists(sender.MobileCache.StoragePath) Then Directory.Delete(sender.MobileCache.StoragePath, True)
         Else
             ' Register the current replica so it syncs to the server
             sender.MobileCache.Open()
-            If Not _featureServiceReplicaManager.IsRegistered Then
-                Dim isRegistered As Boolean = _featureServiceReplicaManager.RegisterReplica()
-            End If
-            ' The cache is opened only long enough to register the replica.
-            sender.MobileCache.Close()
+            Try
+                If Not _featureServiceReplicaManager.IsRegistered Then
+                    Dim isRegistered As Boolean = _featureServiceReplicaManager.RegisterReplica()
+                End If
+            Finally
+                ' The cache is opened only long enough to register the replica.
+                sender.MobileCache.Close()
+            End Try
 
             uscClicked.ProjectDownloaded = True
         End If
 
         'write the service url to a file so we can find it later
-        Dim xmlFile As String = IO.Path.Combine(sender.MobileCache.StoragePath, IO.Path.GetFileName(sender.MobileCache.StoragePath) & ".xml")
-        ' The file name repeats the cache folder name, which matches the mapFilePath that
-        ' DownloadProjet deletes before downloading again. CreateText overwrites any existing
-        ' file.
-        Using sw As StreamWriter = File.CreateText(xmlFile)
-            sw.WriteLine(sender.Url)
-        End Using
+        If sender.MobileCache.IsValid Then
+            Dim xmlFile As String = IO.Path.Combine(sender.MobileCache.StoragePath, IO.Path.GetFileName(sender.MobileCache.StoragePath) & ".xml")
+            ' The file name repeats the cache folder name, which matches the mapFilePath that
+            ' DownloadProjet deletes before downloading again. CreateText overwrites any existing
+            ' file.
+            Using sw As StreamWriter = File.CreateText(xmlFile)
+                sw.WriteLine(sender.Url)
+            End Using
+        End If
 
         ' Released after every download, so FormClosing only has one to dispose if the form is
         ' closed while a download is still running.
