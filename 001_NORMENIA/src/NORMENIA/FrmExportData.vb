@@ -60,12 +60,12 @@ Public Class FrmExportData
                 LaDateStart = sr.ReadLine()
                 sr.Close()
             End Using
-            ' CDate parses with the current culture, while WriteStartDate writes dd/MM/yy. The
-            ' saved date reads back as written only where the day comes first. An unparsable line
+            ' The line is parsed with the same dd/MM/yy pattern and current-culture separator that
+            ' WriteStartDate writes. An unparsable line
             ' is swallowed and the 15-day default stays.
             Try
                 If LaDateStart <> "" Then
-                    DateStart.Value = CDate(LaDateStart)
+                    DateStart.Value = Date.ParseExact(LaDateStart, "dd/MM/yy", System.Globalization.CultureInfo.CurrentCulture)
                 End If
             Catch ex As Exception
 
@@ -122,9 +122,9 @@ Public Class FrmExportData
                 fichDirectVL = Path.Combine(fichDirectVL, "DirectVL.txt")
                 If File.Exists(fichDirectVL) = True Then
                     Try
-                        ' No overwrite: if the destination already has this file, the copy throws,
-                        ' the error is swallowed, and the older copy stays.
-                        File.Copy(fichDirectVL, Path.Combine(lblFileName.Text, SettingsModule.Settings.IdMAchine & "_DirectVL.txt"))
+                        ' Overwrite is on, so an older copy in the destination is replaced; any
+                        ' other copy error is swallowed.
+                        File.Copy(fichDirectVL, Path.Combine(lblFileName.Text, SettingsModule.Settings.IdMAchine & "_DirectVL.txt"), True)
                     Catch ex As Exception
 
                     End Try
