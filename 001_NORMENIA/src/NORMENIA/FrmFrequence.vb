@@ -26,8 +26,8 @@ Public Class FrmFrequence
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If _mode = 3 Then
-            _Frequence = SettingsModule.Settings.FreqTrans
-            lblFrequence.Text = SettingsModule.Settings.FreqTrans.ToString
+            _Frequence = SettingsModule.Settings.TailleSweep
+            lblFrequence.Text = SettingsModule.Settings.TailleSweep.ToString
         ElseIf _mode = 1 Then
             _Frequence = CInt(Val(SettingsModule.Settings.FreqAbat))
             lblFrequence.Text = SettingsModule.Settings.FreqAbat
