@@ -155,7 +155,10 @@ Public Class FrmImportData
                     Cursor.Current = Cursors.WaitCursor
                     Try
                         If lblFileName.Text.ToLower.EndsWith(".gpx") Then
-                            Import_GPX(lblFileName.Text, _UpperString(cboType.SelectedItem.ToString), strTypeGeometrie)
+                            If Not Import_GPX(lblFileName.Text, _UpperString(cboType.SelectedItem.ToString), strTypeGeometrie) Then
+                                MsgBox(LocalizedStrings.erreurImportation, MsgBoxStyle.Critical)
+                                Exit Sub
+                            End If
                         ElseIf lblFileName.Text.ToLower.EndsWith(".shp") Then
                             importSHP(lblFileName.Text, _UpperString(cboType.SelectedItem.ToString), strTypeGeometrie)
                         Else
@@ -164,8 +167,8 @@ Public Class FrmImportData
                         End If
 
                         MsgBox(LocalizedStrings.operationTerminee, MsgBoxStyle.Information)
-                        ' An exception keeps the form open for another try; otherwise it closes
-                        ' after the message.
+                        ' An exception or a failed GPX import keeps the form open for another
+                        ' try; otherwise it closes after the message.
                         Me.Close()
 
 
@@ -571,13 +574,14 @@ Public Class FrmImportData
             Finally
                 PBar1.Visible = False
                 PBar1.Value = 0
+                p.Close()
             End Try
         End If
     End Sub
 
     ''' <summary>
     ''' Builds one line feature in colFSObjetShapeFile from an Esri shape buffer. Any failure is
-    ''' dropped without a message, and the Finally block releases the table and forces a collection.
+    ''' passed on to the caller, and the Finally block releases the table and forces a collection.
     ''' </summary>
     Private Sub Insert_Multipoint(ByVal bytAff() As Byte, ByVal strDestinationFeatureSourceName As String)
 
@@ -612,7 +616,7 @@ Public Class FrmImportData
             oFeature.AcceptChanges()
 
         Catch ex As Exception
-
+            Throw
         Finally
             oFeature = Nothing
             oRowF = Nothing
@@ -681,6 +685,7 @@ Public Class FrmImportData
             Dim iNbr As Integer = oFeature.SaveInFeatureSource()
 
         Catch ex As Exception
+            Throw
         Finally
             PBar1.Value = 0
             PBar1.Visible = False
@@ -738,7 +743,7 @@ Public Class FrmImportData
 
     ''' <summary>
     ''' GPS vertices become one line feature in colFSObjetShapeFile after FromGps conversion. Errors
-    ''' are dropped and the bar is reset.
+    ''' are passed on to the caller and the bar is reset.
     ''' </summary>
     Private Sub InsertInLinePolyline(ByVal thevertices As List(Of Coordinate), ByVal ldrName As String)
         Dim oFeature As FeatureDataTable
@@ -771,6 +776,7 @@ Public Class FrmImportData
             Dim iNbr As Integer = oFeature.SaveInFeatureSource()
 
         Catch ex As Exception
+            Throw
         Finally
             PBar1.Value = 0
             PBar1.Visible = False
@@ -837,6 +843,7 @@ Public Class FrmImportData
 
 
         Catch ex As Exception
+            Throw
         Finally
             PBar1.Value = 0
             PBar1.Visible = False
@@ -892,7 +899,10 @@ Public Class FrmImportData
         ' Indexing by name picks the source that ControlFS matched. A Nothing table ends the
         ' import before the bar is shown.
         oFeature = mMobileCache.FeatureSources(strDestinationFeatureSourceName).GetDataTable
-        If oFeature Is Nothing Then Exit Sub
+        If oFeature Is Nothing Then
+            shapefile.Close()
+            Exit Sub
+        End If
 
         PBar1.Visible = True
         PBar1.Maximum = SHPReproject.NumShapes
@@ -919,10 +929,9 @@ Public Class FrmImportData
 
                         For h As Integer = 0 To oFeature.Columns.Count - 1
 
-                            ' Shapefile fields whose index is above 0 are copied by column name,
-                            ' except into the FID column. In this branch a field at index 0 is not
-                            ' copied.
-                            If SHPReproject.FieldIndexByName(oFeature.Columns(h).ColumnName) > 0 Then
+                            ' Shapefile fields found by column name are copied, except into the
+                            ' FID column.
+                            If SHPReproject.FieldIndexByName(oFeature.Columns(h).ColumnName) > -1 Then
                                 If h <> oFeature.FidColumnIndex Then
                                     oRowF(oFeature.Columns(h).ColumnName) = SHPReproject.CellValue(SHPReproject.FieldIndexByName(oFeature.Columns(h).ColumnName), j)
 
@@ -962,13 +971,13 @@ Public Class FrmImportData
                     oRowF.Geometry = thepolyline
 
                     If oFeature.FeatureSource.Columns.IndexOf(colTypeObjet) > 0 Then
-                        oRowF(colTypeObjet) = strDestinationFeatureSourceName
+                        oRowF(colTypeObjet) = gethem
 
                     End If
 
                     For h As Integer = 0 To oFeature.Columns.Count - 1
 
-                        If SHPReproject.FieldIndexByName(oFeature.Columns(h).ColumnName) > 0 Then
+                        If SHPReproject.FieldIndexByName(oFeature.Columns(h).ColumnName) > -1 Then
                             If h <> oFeature.FidColumnIndex Then
                                 oRowF(oFeature.Columns(h).ColumnName) = SHPReproject.CellValue(SHPReproject.FieldIndexByName(oFeature.Columns(h).ColumnName), j)
 
@@ -1016,7 +1025,6 @@ Public Class FrmImportData
 
                     For h As Integer = 0 To oFeature.Columns.Count - 1
 
-                        ' This branch tests > -1, so the shapefile's field 0 is copied as well.
                         If SHPReproject.FieldIndexByName(oFeature.Columns(h).ColumnName) > -1 Then
                             If h <> oFeature.FidColumnIndex Then
                                 Dim tmp = SHPReproject.CellValue(SHPReproject.FieldIndexByName(oFeature.Columns(h).ColumnName), j)
@@ -1053,6 +1061,7 @@ Public Class FrmImportData
         Finally
             PBar1.Visible = False
             PBar1.Value = 0
+            shapefile.Close()
 
         End Try
 
@@ -1310,7 +1319,7 @@ Public Class FrmImportData
                 ' Points are inserted in one batch after the loop, with coordinates exactly as
                 ' stored in the file.
                 Call InsertByShapeFile(thevertices, strData)
-            ElseIf strTypeGeometry = "POLYLINE" Or strTypeGeometry = "POLYGONE" Then '3
+            ElseIf strTypeGeometry = "POLYLINE" Then '3
                 For Each row As DataRow In dtProjection.Rows
 
                     Dim buffer As Object = row(2)
@@ -1336,7 +1345,7 @@ Public Class FrmImportData
                     End If
                 Next
 
-            ElseIf strTypeGeometry = "PONLYGONE" Then '5 'Polygone
+            ElseIf strTypeGeometry = "POLYGONE" Then '5 'Polygone
                 For Each row As DataRow In dtProjection.Rows
 
                     Dim buffer As Object = row(2)
@@ -1540,7 +1549,7 @@ Public Class FrmImportData
         End If
 
         Dim strPPH As String = ""
-        Dim numRow As Integer = 1
+        Dim numRow As Integer = Me.GrdShpToImp.Rows.Count
 
         For H As Integer = 0 To cboType.Items.Count - 1
 
