@@ -41,6 +41,7 @@ Public Class FrmListePort
             GRD_Port.Col = 0
             Return True
         Catch err As ManagementException
+            MsgBox(err.Message, MsgBoxStyle.Information, "Windows")
             Return False
         End Try
     End Function
@@ -55,16 +56,22 @@ Public Class FrmListePort
         Dim ThePath As String = GetDeviceParameterRegistryRoot(KeyPath)
 
         Dim RegKey2 = My.Computer.Registry.LocalMachine.OpenSubKey(
-                                                             "System").OpenSubKey("CurrentControlSet").OpenSubKey("Enum")
+                                                             "System\CurrentControlSet\Enum")
 
         ' PNPDeviceID is a path under HKLM\System\CurrentControlSet\Enum. Each segment is opened
         ' read-only except the last one, which is opened writable for SetValue.
         Dim pathpart() As String = ThePath.Split("\"c)
         For Each abc As String In pathpart
+            Dim ParentKey = RegKey2
             RegKey2 = RegKey2.OpenSubKey(abc, _
                               ThePath.Split(New Char() {"\"c}).Last.Equals(abc))
+            ParentKey.Close()
         Next
-        RegKey2.SetValue("FriendlyName", Readkey)
+        Try
+            RegKey2.SetValue("FriendlyName", Readkey)
+        Finally
+            RegKey2.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -134,7 +141,11 @@ Public Class FrmListePort
             proc.StartInfo.Verb = "runas"
             proc.StartInfo.WindowStyle = ProcessWindowStyle.Normal
             proc.StartInfo.FileName = directoryPath
-            proc.Start()
+            Try
+                proc.Start()
+            Catch ex As System.ComponentModel.Win32Exception
+                MsgBox(ex.Message, MsgBoxStyle.Information, "Windows")
+            End Try
         Else
             If My.Settings.UseFrench Then
                 Dim rep As MsgBoxResult = MsgBox("Vous devriez avoir le " + directoryPath + " sur votre système", MsgBoxStyle.Information, My.Settings.NORMENIA_Version)
@@ -149,11 +160,11 @@ Public Class FrmListePort
             Dim tmp As String = "Change the Port name "
             Dim Name As String = GRD_Port(GRD_Port.Row, 1)
             Dim Str As String
-            ' Only names with "(COM" after their first character are renamed. For example, "GPS
-            ' (COM4)" gives idx 4 and the new name "Change the Port name (COM4)".
-            Dim idx As Integer = Name.IndexOf("(COM")
-            If idx > 0 Then
-                Str = Name.Substring(idx, Name.Length - idx)
+            ' Only names containing "COM" are renamed. For example, "COM4" gives idx 0 and the new
+            ' name "Change the Port name (COM4)".
+            Dim idx As Integer = Name.ToUpper.IndexOf("COM")
+            If idx >= 0 Then
+                Str = "(" + Name.Substring(idx, Name.Length - idx) + ")"
                 tmp += Str
 
                 Try
