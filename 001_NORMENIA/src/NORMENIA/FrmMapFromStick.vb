@@ -64,13 +64,13 @@ Public Class FrmMapFromStick
         ArrFolder = GetArrFolderPrj()
 
         For t = 0 To ArrFileList.Count - 1
-            Dim Row As Row = GrdProjet.Rows.Add
-            ' Data rows start at 1 because row 0 is the header.
-            GrdProjet(t + 1, "FileFullPath") = ArrFileList(t)
-
             If Not FolderIsPrjExist(ArrFolder, ArrFileList(t).ToString) Then
                 Continue For
             End If
+
+            Dim Row As Row = GrdProjet.Rows.Add
+            ' Data rows start at 1 because row 0 is the header.
+            GrdProjet(Row.Index, "FileFullPath") = ArrFileList(t)
         Next
 
         GrdProjet.Row = 0
@@ -104,12 +104,16 @@ Public Class FrmMapFromStick
     ''' Visits every subdirectory depth-first, collecting zip files at each level.
     ''' </summary>
     Private Sub ProcessDirectory(ByVal POMTargetDirectory As IO.DirectoryInfo)
-        CheckFile(POMTargetDirectory)
+        Try
+            CheckFile(POMTargetDirectory)
 
-        Dim poSubDir As IO.DirectoryInfo
-        For Each poSubDir In POMTargetDirectory.GetDirectories
-            ProcessDirectory(poSubDir)           'appel recursif
-        Next
+            Dim poSubDir As IO.DirectoryInfo
+            For Each poSubDir In POMTargetDirectory.GetDirectories
+                ProcessDirectory(poSubDir)           'appel recursif
+            Next
+        Catch ex As UnauthorizedAccessException
+            Return
+        End Try
     End Sub
 
     Private Sub CheckFile(ByVal POMTargetDirectory As IO.DirectoryInfo)
