@@ -31,7 +31,11 @@ Public Class FrmNewMap
                 Dim clebonne As Boolean = Support.SystemHelper.Wow64DisableWow64FsRedirection(retour)
 
 
-                Process.Start(fileName)
+                Try
+                    Process.Start(fileName)
+                Finally
+                    If clebonne Then Wow64RevertWow64FsRedirection(If(IntPtr.Size = 4, New IntPtr(BitConverter.ToInt32(BitConverter.GetBytes(retour), 0)), New IntPtr(retour)))
+                End Try
             Catch ex As Exception
                 ' If the keyboard program cannot start, Explorer is opened instead, and any
                 ' failure there is ignored.
@@ -55,6 +59,8 @@ Public Class FrmNewMap
 
     End Sub
 
+    Private Declare Function Wow64RevertWow64FsRedirection Lib "kernel32" (ByVal oldValue As IntPtr) As Boolean
+
     Private Sub btnAnnuler_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAnnuler.Click
         _Annuler = True
         Me.Close()
@@ -62,8 +68,14 @@ Public Class FrmNewMap
 
     Private Sub btnCreer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreer.Click
 
-        If txtProjectName.Text = "" Then
+        If txtProjectName.Text = "" OrElse txtProjectName.Text.IndexOfAny(IO.Path.GetInvalidFileNameChars()) >= 0 Then
             MsgBox(Support.LocalizedStrings.entrerNomNouveauProjet, MsgBoxStyle.Information, My.Settings.NORMENIA_Version)
+        ElseIf cboProjection.SelectedItem Is Nothing Then
+            If My.Settings.UseFrench = True Then
+                MsgBox("Choisissez une projection", MsgBoxStyle.Information, My.Settings.NORMENIA_Version)
+            Else
+                MsgBox("Choose a projection", MsgBoxStyle.Information, My.Settings.NORMENIA_Version)
+            End If
         Else
 
             If Not System.IO.Directory.Exists(My.Settings.PathProjet) Then
