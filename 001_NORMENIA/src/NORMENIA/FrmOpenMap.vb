@@ -120,6 +120,13 @@ Public Class FrmOpenMap
             End Try
         Else
             Dim fok As Boolean = DeleteTask()
+            If getOSVersionName() Then
+                Try
+                    DeleteLnkOpenAtLogon()
+                Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+                End Try
+            End If
         End If
         Me.Close()
     End Sub
@@ -243,15 +250,15 @@ Public Class FrmOpenMap
             Dim NewPath As String
             ' The file sits at a drive root, where GetFileName returns "". The .mxd, i.units and
             ' spref.txt are moved into a new folder named after the file. The source drive is
-            ' changed, and File.Move throws if either companion file is absent.
+            ' changed, and a companion file that is absent is not moved.
             If nameProject = "" Then
                 nameProject = Path.GetFileNameWithoutExtension(OFD1.FileName)
                 NewPath = IO.Path.Combine(RootProjet, nameProject)
                 Dim di As System.IO.DirectoryInfo = System.IO.Directory.CreateDirectory(NewPath)
                 Dim FileName As String = Path.GetFileName(OFD1.FileName)
                 File.Move(Path.Combine(RootProjet, FileName), Path.Combine(NewPath, FileName))
-                File.Move(Path.Combine(RootProjet, "i.units"), Path.Combine(NewPath, "i.units"))
-                File.Move(Path.Combine(RootProjet, "spref.txt"), Path.Combine(NewPath, "spref.txt"))
+                If File.Exists(Path.Combine(RootProjet, "i.units")) Then File.Move(Path.Combine(RootProjet, "i.units"), Path.Combine(NewPath, "i.units"))
+                If File.Exists(Path.Combine(RootProjet, "spref.txt")) Then File.Move(Path.Combine(RootProjet, "spref.txt"), Path.Combine(NewPath, "spref.txt"))
                 RootProjet = IO.Path.Combine(RootProjet, nameProject)
             End If
             If Directory.Exists(Path.Combine(Settings.PathProjet, Path.GetFileName(RootProjet))) Then
@@ -461,7 +468,10 @@ Public Class FrmOpenMap
         AddFiles(di)
         If di.FullName.ToLower.Contains(FolderToExclude.ToLower) Then Exit Sub 'just a rule
         For Each diChild As DirectoryInfo In di.GetDirectories
-            ShowDir(diChild)
+            Try
+                ShowDir(diChild)
+            Catch ex As UnauthorizedAccessException
+            End Try
         Next diChild
 
     End Sub
@@ -519,8 +529,8 @@ Public Class FrmOpenMap
                         Dim di As System.IO.DirectoryInfo = System.IO.Directory.CreateDirectory(NewPath)
                         Dim FileName As String = Path.GetFileName(GrdProjet(k, 1))
                         File.Move(Path.Combine(RootProjet, FileName), Path.Combine(NewPath, FileName))
-                        File.Move(Path.Combine(RootProjet, "i.units"), Path.Combine(NewPath, "i.units"))
-                        File.Move(Path.Combine(RootProjet, "spref.txt"), Path.Combine(NewPath, "spref.txt"))
+                        If File.Exists(Path.Combine(RootProjet, "i.units")) Then File.Move(Path.Combine(RootProjet, "i.units"), Path.Combine(NewPath, "i.units"))
+                        If File.Exists(Path.Combine(RootProjet, "spref.txt")) Then File.Move(Path.Combine(RootProjet, "spref.txt"), Path.Combine(NewPath, "spref.txt"))
                         RootProjet = IO.Path.Combine(RootProjet, nameProject)
                     End If
 
@@ -579,6 +589,7 @@ FIND:
                 Dim Rep As MsgBoxResult = MsgBox("Add Project was successful", MsgBoxStyle.Information, Settings.NORMENIA_Version)
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, Settings.NORMENIA_Version)
         Finally
             Pb1.Visible = False
         End Try
