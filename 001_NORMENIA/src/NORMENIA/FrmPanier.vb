@@ -181,17 +181,27 @@ Public Class FrmPanier
     Private ReadOnly _produit As String
     Private ReadOnly _percent As String
     Private centeredFormat = New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
+    Private ReadOnly _ownedFonts As New System.Collections.Generic.HashSet(Of Font)
+
+    Private Sub SetRadioFont(pRadio As RadioButton, pSize As Single)
+        Dim lOld = pRadio.Font
+        Dim lNew = New Font(lOld.FontFamily, pSize)
+        _ownedFonts.Add(lNew)
+        pRadio.Font = lNew
+        ' Only fonts created here are disposed; inherited or default fonts are shared.
+        If _ownedFonts.Remove(lOld) Then lOld.Dispose()
+    End Sub
 
     Private Sub SizeChange(sender As Object, e As EventArgs)
         Dim RadioB = DirectCast(sender, RadioButton)
         ' Resetting to 18 first lets a button that got larger grow its text again before it
         ' shrinks.
-        RadioB.Font = New Font(RadioB.Font.FontFamily, 18)
+        SetRadioFont(RadioB, 18)
 
         While DoesRadioButtonsNeedResize(RadioB)
             ' Stops at 1 point so the loop always ends.
             If RadioB.Font.Size <= 1 Then Return
-            RadioB.Font = New Font(RadioB.Font.FontFamily, RadioB.Font.Size - 1)
+            SetRadioFont(RadioB, RadioB.Font.Size - 1)
         End While
     End Sub
 
