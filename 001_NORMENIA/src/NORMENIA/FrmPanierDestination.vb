@@ -160,14 +160,21 @@ Public Class FrmPanierDestination
         Dim RadioButton = DirectCast(sender, RadioButton)
 
         ' Reset to 18 pt first so a button that grows can get larger text again.
-        RadioButton.Font = New Font(RadioButton.Font.FontFamily, 18.0F)
+        Call SetRadioButtonFontSize(RadioButton, 18.0F)
 
         Do While IsMultiLine(RadioButton)
             ' Stop at 1 pt so the size never reaches zero.
             If RadioButton.Font.Size <= 1.0F Then Exit Do
-            RadioButton.Font = New Font(RadioButton.Font.FontFamily, RadioButton.Font.Size - 1.0F)
+            Call SetRadioButtonFontSize(RadioButton, RadioButton.Font.Size - 1.0F)
         Loop
 
+    End Sub
+
+    Private Sub SetRadioButtonFontSize(ByVal RadioButton As RadioButton, ByVal Size As Single)
+        Dim Previous As Font = RadioButton.Font
+        RadioButton.Font = New Font(Previous.FontFamily, Size)
+        ' The inherited font belongs to the table and is kept.
+        If Previous IsNot Me.TableLayoutDestinations.Font Then Previous.Dispose()
     End Sub
 
     Private Sub WhenRadioButtonCheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
