@@ -17,7 +17,8 @@ Public Class FrmPanierStatistics
         DateTimePicker1.Calendar.TitleFont = New Font(Champs.PoliceBoutons, 18)
 
         DateTimePicker2.DropDownForm.Font = New Font(Champs.PoliceBoutons, 18)
-        AddHandler DateTimePicker2.DropDownForm.VisibleChanged, AddressOf DateTimePicker1_DropDownClosed
+        DateTimePicker2.DropDownForm.Owner = Me
+        AddHandler DateTimePicker2.DropDownClosed, AddressOf DateTimePicker1_DropDownClosed
         DateTimePicker2.Calendar.DayNamesFont = New Font(Champs.PoliceBoutons, 18)
         DateTimePicker2.Calendar.TitleFont = New Font(Champs.PoliceBoutons, 18)
 
