@@ -6,20 +6,26 @@ Public Class FrmPasssWord
     Friend _passwordAccepted As Boolean = False
     Friend _passwordPending As Boolean = False
     Dim AskForNewPassword As Boolean = False
+
+    Private Declare Function Wow64RevertWow64FsRedirection Lib "kernel32" (ByVal OldValue As IntPtr) As Boolean
+
     Private Sub btnShowKeyboard_Click(sender As Object, e As EventArgs) Handles btnShowKeyboard.Click
         Try
+            Dim l& = 0
+            Dim redirected As Boolean = False
             Try
                 Dim s$ = "C:\Windows\System32\osk.exe"
-                Dim l& = 0
-                Call SystemHelper.Wow64DisableWow64FsRedirection(l)
+                redirected = SystemHelper.Wow64DisableWow64FsRedirection(l)
                 Process.Start(s)
             Catch ex As Exception
                 Try
                     myprocess = Process.Start("osk")
                 Catch ex1 As Exception
-
+                    Throw
                 End Try
 
+            Finally
+                If redirected Then Wow64RevertWow64FsRedirection(New IntPtr(l))
             End Try
 
             Call TxtPassWord.Focus()
