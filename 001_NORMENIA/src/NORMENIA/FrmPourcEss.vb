@@ -15,7 +15,7 @@ Public Class FrmPourcEss
         AddHandler Panier.CurrentPanierCountChanged, AddressOf UpdatePanierCount
 
         ' Set the label at load so it is right before any count change is raised.
-        UpdatePanierCount()
+        UpdatePanierCount(Nothing, EventArgs.Empty)
 
         Dim oPanier As Panier.Entry = Panier.GetLastPanier()
 
@@ -28,10 +28,14 @@ Public Class FrmPourcEss
         End If
 
     End Sub
-    Private Sub UpdatePanierCount()
+    Private Sub UpdatePanierCount(sender As Object, e As EventArgs)
 
         LabNbVoy.Text = Panier.CurrentPanierCount
 
+    End Sub
+
+    Private Sub FrmPourcEss_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        RemoveHandler Panier.CurrentPanierCountChanged, AddressOf UpdatePanierCount
     End Sub
 
     Private Sub GrdPoucEssence_MouseClick(sender As Object, e As MouseEventArgs) Handles GrdPoucEssence.MouseClick
