@@ -155,7 +155,7 @@ Public Class FrmRotation
     ''' This runs on both checking and unchecking the box.
     ''' </summary>
     Private Sub ChkVoirButSurMap_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkVoirButSurMap.CheckedChanged
-        If ChkRotate.Checked Then ChkRotate.Checked = False
+        If ChkVoirButSurMap.Checked AndAlso ChkRotate.Checked Then ChkRotate.Checked = False
     End Sub
 End Class
 End Namespace
