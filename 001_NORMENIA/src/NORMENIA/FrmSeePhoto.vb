@@ -11,6 +11,14 @@ Public Class FrmSeePhoto
         GC.Collect() 'Release Resources
     End Sub
 
+    Private Sub FrmSeePhoto_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Dim shownImage As Image = PictPhoto.Image
+        If shownImage IsNot Nothing Then
+            PictPhoto.Image = Nothing
+            shownImage.Dispose()
+        End If
+    End Sub
+
     Private Sub FrmSeePhoto_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         PictPhoto.Image = New Bitmap(_photoPath)
         GC.Collect() 'Release Resources
