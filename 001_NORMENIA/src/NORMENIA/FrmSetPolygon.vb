@@ -122,6 +122,7 @@ Public Class FrmSetPolygon
     End Sub
 
     Private Sub ButCancel_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButCancel.Click
+        _CancelClick = True
         _Couleur = Nothing
         _Type = Nothing
         Me.Close()
