@@ -108,6 +108,7 @@ Public Class FrmSetPolyline
     End Sub
 
     Private Sub OnCancelSelection(sender As System.Object, e As System.EventArgs) Handles ButCancel.Click
+        isCancelled = True
         Me.selectedCouleur = Nothing
         Me.selectedType = Nothing
         Me.Close()
