@@ -129,9 +129,8 @@ Public Class FrmSetWaypoint
         For Each s As String In arr
           al.Add(s)
         Next
-        ' Indexes the saved list by combo position, so the combo must list the saved entries in
-        ' the same order.
-        al.RemoveAt(cboType.SelectedIndex)
+        ' Removes the saved entry matching the combo text; nothing is removed if it is not saved.
+        al.Remove(cboType.Text)
         cboType.Items.Remove(cboType.Text)
         If cboType.Items.Count > 0 Then cboType.SelectedIndex = 0
         Desc = ""
