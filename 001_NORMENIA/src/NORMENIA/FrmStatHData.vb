@@ -117,7 +117,7 @@ Public Class FrmStatHData
         PB1.Visible = True
         PB1.Value = 0
 
-        ' Any error in the import or grid load is swallowed here. The grid keeps whatever state it
+        ' Any error in the import or grid load is shown in a message. The grid keeps whatever state it
         ' reached, only the progress bar is reset, and DateStatH is not saved.
         Try
             'Chantier
@@ -194,7 +194,7 @@ Public Class FrmStatHData
             ButSelect.Enabled = True
             GrdStat.AutoSizeCols(10)
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, My.Settings.NORMENIA_Version)
         Finally
             PB1.Visible = False
             PB1.Value = 0
@@ -413,6 +413,10 @@ Public Class FrmStatHData
                 End Try
             Next
             Dim MyTable As System.Data.DataTable = LoadCsvTable(resultFinal, True, PB1, dateStr)
+            Try
+                If File.Exists(resultFinal) Then File.Delete(resultFinal)
+            Catch ex As Exception
+            End Try
 
             PB1.Refresh()
 
@@ -447,14 +451,14 @@ Public Class FrmStatHData
 
     Friend Function ImportRegexRecords(ByVal FileJson As String) As Boolean
         Dim TextJson As String = File.ReadAllText(FileJson)
-        ' Only the text between "[" and the first "]" after "Codes" is captured. Each entry is the
-        ' raw line with its quotes, comma and indentation left in place. Lines are split on LF
-        ' only, so any CR stays attached. Only fully empty lines are dropped.
+        ' Only the text between "[" and the first "]" after "Codes" is captured. Each entry is a
+        ' quoted string taken without its quotes, or a bare value up to the next comma or
+        ' whitespace.
         Dim RegCode As Regex = New Regex("""Codes""\s*:\s*\[([^\]]*)\]")
         Dim MatchCode As Match = RegCode.Match(TextJson)
         Dim ListCode As ArrayList = New ArrayList()
         If MatchCode.Success Then
-            Dim Lines As List(Of String) = MatchCode.Groups(1).Value.Split(ControlChars.Lf).Where(Function(l) Not String.IsNullOrEmpty(l)).ToList()
+            Dim Lines As List(Of String) = Regex.Matches(MatchCode.Groups(1).Value, """([^""]*)""|([^,\s""]+)").Cast(Of Match)().Select(Function(l) l.Groups(1).Value & l.Groups(2).Value).ToList()
             For Each Line As String In Lines
                 ListCode.Add(Line)
             Next
@@ -463,7 +467,7 @@ Public Class FrmStatHData
         Dim MatchName As Match = RegName.Match(TextJson)
         Dim ListName As ArrayList = New ArrayList()
         If MatchName.Success Then
-            Dim Entries As List(Of String) = MatchName.Groups(1).Value.Split(ControlChars.Lf).Where(Function(n) Not String.IsNullOrEmpty(n)).ToList()
+            Dim Entries As List(Of String) = Regex.Matches(MatchName.Groups(1).Value, """([^""]*)""|([^,\s""]+)").Cast(Of Match)().Select(Function(n) n.Groups(1).Value & n.Groups(2).Value).ToList()
             For Each Entry As String In Entries
                 Dim ind As Integer = ListName.Add(Entry)
             Next
@@ -592,6 +596,7 @@ Public Class FrmStatHData
             ListNewCol.Add("Diesel")
             ListNewCol.Add("Temperature")
             Dim StrReader As System.IO.StreamReader = New System.IO.StreamReader(FileName)
+            StrReader.Close()
             StrReader = New System.IO.StreamReader(FileName)
             Dim Line As String = StrReader.ReadLine()
             Dim Headers As String() = Line.Split(";"c)
@@ -634,6 +639,7 @@ Public Class FrmStatHData
                     PB.Value = 0
                 End If
             Loop
+            StrReader.Close()
             MyTable.AcceptChanges()
             ' ListCol and ListNewCol are parallel lists: the source header at index i is renamed
             ' to the name at index i. Every one of the 13 source headers must be present. A
@@ -734,7 +740,7 @@ Public Class FrmStatHData
         If SQLiteEditor.TableExists(PathDB, "TotDerPos", "ExtData", Support.SystemHelper.ConfigFileName) Then
             sql = "SELECT MAX(DateTime) AS DateMax FROM TotDerPos"
             dt_max = SQLiteEditor.ExecuteQuery(PathDB, sql, "ExtData", Support.SystemHelper.ConfigFileName, True)
-            If dt_max.Rows.Count > 0 Then
+            If dt_max.Rows.Count > 0 AndAlso dt_max.Rows(0).Item("DateMax").ToString <> "" Then
                 DateMax = dt_max.Rows(0).Item("DateMax").ToString
             Else
                 DateDefault = DateAndTime.Now
@@ -764,6 +770,7 @@ Public Class FrmStatHData
                 cnx.Open()
             End If
             SchemaTable = cnx.GetSchema("Tables")
+            cnx.Dispose()
             For Each RowTable As DataRow In SchemaTable.Rows
                 ' Names are upper-cased on both sides, so the match ignores case.
                 ListTable.Add(RowTable("TABLE_NAME").ToString.ToUpper)
@@ -941,12 +948,17 @@ Public Class FrmStatHData
     End Function
     Private Function TroUnGrosTabTot(ByVal IsTabRef As Boolean) As DataTable
         Dim temp_name As String = Path.GetTempFileName()
+        File.Delete(temp_name)
 
         Dim PathDB As String = Path.Combine(My.Settings.PathProjet, ViewPoints.TPDA_DB)
         If SQLiteEditor.TableExists(PathDB, "Entity", "ExtData", Support.SystemHelper.ConfigFileName) = True Then
             Dim strinsertTableFinal As String = StrExceTabToutImportExcel()
             If IsTabRef = True Then strinsertTableFinal = StrExceTabToutImportExcelRef()
             Dim dt_Final0 As DataTable = SQLiteEditor.ExecuteQuery(PathDB, strinsertTableFinal, "ExtData", Support.SystemHelper.ConfigFileName, True)
+            If IsTabRef = True AndAlso dt_Final0 IsNot Nothing Then
+                If dt_Final0.Columns.Contains("HeadReference") Then dt_Final0.Columns.Remove("HeadReference")
+                If dt_Final0.Columns.Contains("Commentaire") Then dt_Final0.Columns.Remove("Commentaire")
+            End If
             Return dt_Final0
 
         Else
@@ -996,8 +1008,6 @@ Public Class FrmStatHData
         Dim strEnvoieCBase As String = ""
         strEnvoieCBase += "ALTER TABLE TotDerPos ADD COLUMN [FlexCel_UpperFirstDayWithoutLog] Text " & ComSQLite.Endinstruct
         strEnvoieCBase += "ALTER TABLE TotDerPos ADD COLUMN [FlexCel_LastAbattageEnd] Text " & ComSQLite.Endinstruct
-        strEnvoieCBase += "ALTER TABLE TotDerPos DROP COLUMN HeadReference" & ComSQLite.Endinstruct
-        strEnvoieCBase += "ALTER TABLE TotDerPos DROP COLUMN Commentaire" & ComSQLite.Endinstruct
         strEnvoieCBase = strEnvoieCBase + "SELECT * FROM TotDerPos WHERE DAY >= '" + DateStart.Text + "' AND DAY <= '" + DateStop.Text + "'"
         strEnvoieCBase += " ORDER BY DAY" & ComSQLite.Endinstruct
         Return strEnvoieCBase
@@ -1089,7 +1099,7 @@ Public Class FrmStatHData
                 End If
                 System.Windows.Forms.Application.DoEvents()
             Next
-            CellRange = New TXlsCellRange("A3:BZ3")
+            CellRange = New TXlsCellRange("A2:BZ2")
             Xls.DeleteRange(CellRange, CType(4, TFlxInsertMode))
             CellRange = New TXlsCellRange("A" + (NumRow + 1).ToString + ":BZ" + (NumRow + 1).ToString)
             Xls.DeleteRange(CellRange, CType(4, TFlxInsertMode))
