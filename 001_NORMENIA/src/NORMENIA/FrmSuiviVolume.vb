@@ -4,22 +4,28 @@ Imports Support
 Namespace NORMENIA
 Public Class FrmSuiviVolume
 
+    Private Declare Function Wow64RevertWow64FsRedirection Lib "kernel32" (ByVal OldValue As IntPtr) As Boolean
+
     Private Sub btnShowKeyboard_Click(sender As Object, e As EventArgs) Handles btnShowKeyboard.Click
         Try
+            Dim ProcessID As Long = 0
+            Dim Result As Boolean = False
             Try
                 Dim NomClavier As String = "osk.exe"
-                Dim ProcessID As Long = 0
-                Dim Result As Boolean = SystemHelper.Wow64DisableWow64FsRedirection(ProcessID)
+                Result = SystemHelper.Wow64DisableWow64FsRedirection(ProcessID)
                 Process.Start(NomClavier)
             Catch ex As Exception
                 Dim x As Process
                 Try
                     ' If starting by name fails, the full System32 path is tried. A failure here
-                    ' is swallowed.
+                    ' is passed on to the outer handler.
                     x = Process.Start("C:\windows\system32\osk.exe")
                 Catch ex1 As Exception
+                    Throw
                 End Try
 
+            Finally
+                If Result Then Wow64RevertWow64FsRedirection(New IntPtr(ProcessID))
             End Try
         Catch ex As Exception
             If SettingsModule.Settings.UseFrench Then
@@ -109,7 +115,7 @@ Public Class FrmSuiviVolume
     Private Sub btnEnregistrer_Click(sender As Object, e As EventArgs) Handles btnEnregistrer.Click
 
         ' Only the last row is checked. Earlier rows can be saved with empty cells.
-        If IsDBNull(GrdSuivieVol.Item(GrdSuivieVol.Rows.Count - 1, "Effectué")) Then
+        If IsDBNull(GrdSuivieVol.Item(GrdSuivieVol.Rows.Count - 1, "Effectué")) OrElse GrdSuivieVol.Item(GrdSuivieVol.Rows.Count - 1, "Effectué") Is Nothing Then
             If SettingsModule.Settings.UseFrench = False Then
                 Dim rslt = MsgBox("The column 'Performed' is empty, fill it by specifying the operation's state!", vbInformation, "'Performed' column is empty")
             Else
@@ -118,7 +124,7 @@ Public Class FrmSuiviVolume
             End If
         Else
             ' Saving is blocked whenever Remarque is empty, whatever Effectué holds.
-            If IsDBNull(GrdSuivieVol.Item(GrdSuivieVol.Rows.Count - 1, "Remarque")) Then
+            If IsDBNull(GrdSuivieVol.Item(GrdSuivieVol.Rows.Count - 1, "Remarque")) OrElse GrdSuivieVol.Item(GrdSuivieVol.Rows.Count - 1, "Remarque") Is Nothing Then
                 If SettingsModule.Settings.UseFrench = False Then
                     Dim rslt = MsgBox("Indicate the reason why the operation was not performed, FillIn the column 'Remarks'!", vbInformation, "Remarque")
                 Else
