@@ -33,7 +33,7 @@ Public Class FrmTransfertMachine
         Dim bool As Boolean = True
 
         If RadExport.Checked = True Then
-            If (RadPoint.Checked = True) Then
+            If (RadPoint.Checked = False) Then
                 ExportLine()
             Else
 
@@ -50,7 +50,12 @@ Public Class FrmTransfertMachine
         ElseIf (RadImport.Checked = True) Then
             ' Import runs the GPX road-axis import first, then the text line import. ImportLine
             ' returns False without a message when its file is missing.
-            ImportGPX(Path.Combine(Me.lblFileName.Text, My.Resources.axeRoutes))
+            Try
+                ImportGPX(Path.Combine(Me.lblFileName.Text, My.Resources.axeRoutes))
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Information, Settings.NORMENIA_Version)
+                Exit Sub
+            End Try
             If ImportLine() Then
                 If Settings.UseFrench Then
                     MsgBox(My.Resources.importRéussi, MsgBoxStyle.Information, Settings.NORMENIA_Version)
@@ -121,6 +126,8 @@ Public Class FrmTransfertMachine
             ' once per line, so Maximum equals the line count of the first pass.
             For i As Integer = 0 To AxeList.Count - 1
                 LastIdentifier = ""
+                obj = New ESRI.ArcGIS.Mobile.Geometries.Polyline
+                coordPrevious = New ESRI.ArcGIS.Mobile.Geometries.Coordinate
                 Using fluxFich As New StreamReader((New FileStream(FilePathGPX, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)))
                     Dim ligne As String = fluxFich.ReadLine
                     ValuesFound = 0
@@ -219,7 +226,7 @@ Public Class FrmTransfertMachine
             Return True
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, Settings.NORMENIA_Version)
             Return False
         Finally
             PBar1.Value = 0
@@ -492,8 +499,8 @@ Public Class FrmTransfertMachine
         If Not File.Exists(filePath) Then Exit Sub
         '1) Charger le tableau selon un gpx 
         Dim ListTable As ArrayList = GpxControl.GpxControl.GetAllGpxPoint(filePath, 0, My.Resources.CritIdentifier)
-        ' An empty GPX stops the import with an exception. btnExport_Click does not catch it, so
-        ' ImportLine is not reached.
+        ' An empty GPX stops the import with an exception. btnExport_Click catches it and shows its
+        ' message, so ImportLine is not reached.
         If ListTable.Count = 0 Then Throw New Exception(LocalizedStrings.fichierGPXVide)
 
         Dim table As DataTable = CType(ListTable(0), DataTable)
