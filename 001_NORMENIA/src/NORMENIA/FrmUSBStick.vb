@@ -172,6 +172,8 @@ Public Class FrmUSBStick
         If Me.GrdUSBStick.Rows.Count > 1 Then
             Me.GrdUSBStick.SetCellStyle(1, 1, "ClickedCell")
             _selectedDrive = Me.GrdUSBStick(1, 1)
+        Else
+            _selectedDrive = ""
         End If
 
     End Sub
@@ -231,9 +233,9 @@ Public Class FrmUSBStick
                 Exit Sub
             End If
 
-            ' EntryState.Done equals 2, so this reads grid column 2 of the selected row; the drive
-            ' letters are written to column 1.
-            UsbStickPath = Me.GrdUSBStick(Idx, EntryState.Done)
+            ' The drive letters are written to grid column 1, so this reads column 1 of the
+            ' selected row.
+            UsbStickPath = Me.GrdUSBStick(Idx, 1)
             Dim MessMsg As String = "Vous allez sauvegarder le projet courant sur la cle 'USB' dans '" & UsbStickPath & "', êtes-vous sur de vouloir poursuivre?"
             If My.Settings.UseFrench = False Then
                 MessMsg = "You are now going to backup the running project on the 'USB' device '" & UsbStickPath & "'." & vbLf & "Do you want to continue."
@@ -290,7 +292,7 @@ Public Class FrmUSBStick
                 Exit Sub
             End If
 
-            UsbStickPath = Me.GrdUSBStick(Idx, EntryState.Done)
+            UsbStickPath = Me.GrdUSBStick(Idx, 1)
             Dim MessMsg As String = "Vous allez sauvegarder le projet courant sur la cle 'USB' dans '" & UsbStickPath & "', êtes-vous sur de vouloir poursuivre?"
             If My.Settings.UseFrench = False Then
                 MessMsg = "You are now going to backup the running project on the 'USB' device '" & UsbStickPath & "'." & vbLf & "Do you want to continue."
