@@ -29,6 +29,7 @@ Public Class FrmVerifLong
                 Try
                 Catch ex2 As Exception
                 End Try
+                Throw
 
             End Try
         Catch ex As Exception
