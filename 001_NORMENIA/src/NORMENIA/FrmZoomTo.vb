@@ -4,9 +4,9 @@ Public Class FrmZoomTo
     Friend _endDateText As String
 
     Private Sub FrmZoomTo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Monday maps to index 0. Sunday gives -1, which leaves no day selected.
-        CboDebut.SelectedIndex = Now.DayOfWeek - 1
-        CboFin.SelectedIndex = Now.DayOfWeek - 1
+        ' Monday maps to index 0 and Sunday to 6.
+        CboDebut.SelectedIndex = (Now.DayOfWeek + 6) Mod 7
+        CboFin.SelectedIndex = (Now.DayOfWeek + 6) Mod 7
         For i = 1 To 24
             CboHDeb.Items.Add(i)
             CboHFin.Items.Add(i)
@@ -31,14 +31,14 @@ Public Class FrmZoomTo
         Try
             Dim temp As Date = Now
             If RadThisWeek.Checked Then
-                ' Days count Monday as 1, like DayOfWeek. On a Wednesday (3), xDay 1 moves back 2
+                ' Days count Monday as 1 and Sunday as 7. On a Wednesday (3), xDay 1 moves back 2
                 ' days to Monday. Minutes and seconds stay those of Now, and hour 24 rolls into
                 ' the next day.
-                temp = temp.AddDays(xDay - Now.DayOfWeek)
+                temp = temp.AddDays(xDay - ((Now.DayOfWeek + 6) Mod 7 + 1))
                 temp = temp.AddHours(xHour - Now.Hour)
             Else
                 ' Seven more days back selects the same weekday in the previous week.
-                temp = temp.AddDays(xDay - (Now.DayOfWeek + 7))
+                temp = temp.AddDays(xDay - (((Now.DayOfWeek + 6) Mod 7 + 1) + 7))
                 temp = temp.AddHours(xHour - Now.Hour)
             End If
             Return temp
