@@ -193,6 +193,7 @@ Partial Public Class Frm_NORMENIA
                         Exit For
                     End If
                 Next
+                If zipCreated AndAlso zip IsNot Nothing Then zip.Close()
             End If
         End If
     End Sub
@@ -273,7 +274,7 @@ Partial Public Class Frm_NORMENIA
         Dim tableNames As New ArrayList()
         Dim schema As DataTable
         Dim connectionString As String
-        Dim connection As SQLiteConnection
+        Dim connection As SQLiteConnection = Nothing
         Try
             connectionString = ResourceStrings.GetString(14581) & dbPath
             connection = New SQLiteConnection()
@@ -290,6 +291,8 @@ Partial Public Class Frm_NORMENIA
         Catch ex As Exception
             ' Any failure, including an open failure, reports the table as absent.
             result = False
+        Finally
+            If connection IsNot Nothing Then connection.Dispose()
         End Try
         Return result
     End Function
