@@ -28,6 +28,7 @@ Partial Public Class Frm_NORMENIA
     Private Sub OnAbatteuseClick(sender As Object, e As EventArgs) Handles butAbatteuse.Click
         StopGpsCapture()
         SystemHelper.LaunchPending = False
+        TimerSweep.Stop()
         LabTravaux.Visible = False
         MnuTypMachine.Image = butAbatteuse.Image
         SettingsModule.Settings.Frequence = SettingsModule.Settings.FreqAbat
