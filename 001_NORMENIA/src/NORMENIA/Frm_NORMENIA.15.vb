@@ -10,8 +10,8 @@ Namespace NORMENIA
 
         ''' <summary>
         ''' Returns True only when the geometry type is recognised and every row has been processed.
-        ''' It returns False when the first query yields no table, the spatial references differ,
-        ''' the type is unknown, or an exception is caught.
+        ''' It returns False when either query yields no table, the spatial reference is empty or
+        ''' differs, the type is unknown, or an exception is caught.
         ''' </summary>
         Private Function ImportGeometryLayer(ByVal PathOfFDB As String) As Boolean
 
@@ -48,9 +48,12 @@ Namespace NORMENIA
                 End If
             End If
 
-            ' The layer's value is text and is converted to a number for this comparison. This
-            ' check sits before the Try, so a conversion failure is not handled here and goes to
-            ' the caller.
+            ' The layer's value is text and is converted to a number for this comparison. An
+            ' empty value returns False before the comparison.
+            If Spatial_Reference_Of_Route = "" Then
+                Return False
+            End If
+
             If Factory_Code_Of_SpatialRef <> Spatial_Reference_Of_Route Then
                 ' When the cache code is 2953, a mismatch is accepted and the import goes on.
                 If Factory_Code_Of_SpatialRef = 2953 Then
@@ -71,6 +74,10 @@ Namespace NORMENIA
 
             SqlQuery = ResourceStrings.GetString(43114)
             ListTable = QueryDataTable(SqlQuery, PathOfFDB)
+
+            If ListTable Is Nothing Then
+                Return False
+            End If
 
             ' Select Case compares exactly, so the case labels must match this upper-cased text.
             Type_Of_Geometry = Type_Of_Geometry.ToUpper()
@@ -124,7 +131,7 @@ Namespace NORMENIA
                                 'Check Description
                                 '================================================================================================
                                 If SettingsModule.Settings.BigWaypoint = True Then
-                                    If (ListTable.Columns.IndexOf(ResourceStrings.GetString(43195)) <> 0) Then
+                                    If (ListTable.Columns.IndexOf(ResourceStrings.GetString(43195)) > -1) Then
                                         If IsDBNull(Row(ResourceStrings.GetString(43195))) = False Then
                                             Value_NazmFdb_For_Values = Row(ResourceStrings.GetString(43195))
                                         End If
@@ -275,7 +282,7 @@ Namespace NORMENIA
                 Dim MapGeometry_Point As New ESRI.ArcGIS.Mobile.Geometries.Point(coord)
                 Row_of_FDT1.Geometry = MapGeometry_Point
 
-                If FeatureDataTable1.FeatureSource.Columns.IndexOf(ResourceStrings.GetString(42718)) > 0 Then
+                If FeatureDataTable1.FeatureSource.Columns.IndexOf(ResourceStrings.GetString(42718)) > -1 Then
                     Row_of_FDT1(ResourceStrings.GetString(42718)) = LayerName_FromFDB
 
                 End If
@@ -310,7 +317,7 @@ Namespace NORMENIA
 
             MapGeometry_Polygon.ImportFromEsriShape(ValueOfRow)
 
-            If FeatureDataTable1.FeatureSource.Columns.IndexOf(ResourceStrings.GetString(42718)) > 0 Then
+            If FeatureDataTable1.FeatureSource.Columns.IndexOf(ResourceStrings.GetString(42718)) > -1 Then
                 Row_of_FDT1(ResourceStrings.GetString(42718)) = LayerName_FromFDB
             End If
             Row_of_FDT1.Geometry = MapGeometry_Polygon
@@ -340,7 +347,7 @@ Namespace NORMENIA
                 MapGeometry_Line.ImportFromEsriShape(ValueOfRow)
                 Row_of_FDT1.Geometry = MapGeometry_Line
 
-                If FeatureDataTable1.FeatureSource.Columns.IndexOf(ResourceStrings.GetString(42718)) > 0 Then
+                If FeatureDataTable1.FeatureSource.Columns.IndexOf(ResourceStrings.GetString(42718)) > -1 Then
                     Row_of_FDT1(ResourceStrings.GetString(42718)) = LayerName_FromFDB
                 End If
 
