@@ -93,6 +93,8 @@ Partial Public Class Frm_NORMENIA
                 ' machine count times the line count.
                 For s = 0 To List_Machine_Feat_ID.Count - 1
                     List_Machine_Name_Use = ""
+                    My_Line = New Polyline
+                    My_Last_Point_Coord_InMachineOK = New Coordinate
                     Using reader4 As StreamReader = New StreamReader(New FileStream(Wifi_Fichier_Joint_All, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
                         r_point_wifi = reader4.ReadLine ' skip the first String
                         Nb_Point_In_Line = 0
@@ -120,7 +122,7 @@ Partial Public Class Frm_NORMENIA
                                         End If
                                     End If
 
-                                    If wpts_days_ori(0) = List_Machine_Feat_ID(s) Then
+                                    If If(wpts_days_ori(0).StartsWith("WPTS_WLI"), Replace(wpts_days_ori(0), "WPTS_WLI", ""), wpts_days_ori(0)) = List_Machine_Feat_ID(s) Then
 
                                         If List_Machine_Name_Use = "" Then
                                             List_Machine_Name_Use = wpts_days_ori(1)
@@ -194,7 +196,7 @@ Partial Public Class Frm_NORMENIA
 
                                 ElseIf wpts_days_ori.Length = 5 Then
 
-                                    ImportWaypointLine(r_point_wifi)
+                                    If s = 0 Then ImportWaypointLine(r_point_wifi)
                                 ElseIf wpts_days_Windows.Length >= 4 Then
 
                                     If Is_List_Machine = True Then
@@ -203,7 +205,7 @@ Partial Public Class Frm_NORMENIA
                                         End If
                                     End If
 
-                                    If wpts_days_Windows(0) = List_Machine_Feat_ID(s) Then
+                                    If If(wpts_days_Windows(0).StartsWith("WPTS_WLI"), Replace(wpts_days_Windows(0), "WPTS_WLI", ""), wpts_days_Windows(0)) = List_Machine_Feat_ID(s) Then
 
                                         If List_Machine_Name_Use = "" Then
                                             List_Machine_Name_Use = wpts_days_Windows(1)
@@ -293,14 +295,14 @@ Partial Public Class Frm_NORMENIA
                         Loop Until r_point_wifi Is Nothing
                     End Using
 
-                    ' After the pass, the remaining open piece is saved if more than one matching
-                    ' line was counted for this machine. The count includes "|" lines whose
-                    ' coordinates failed to convert.
+                    ' After the pass, the remaining open piece is saved if it is not empty and more
+                    ' than one matching line was counted for this machine. The count includes "|"
+                    ' lines whose coordinates failed to convert.
                     If Nb_Point_In_Line > 1 Then
                         If List_Machine_Name_Use = "" Then
                             List_Machine_Name_Use = "Wifi_Test"
                         End If
-                        SaveTrackFeature(My_Line, List_Machine_Name_Use)
+                        If My_Line.IsEmpty = False Then SaveTrackFeature(My_Line, List_Machine_Name_Use)
                         My_Line = New Polyline
                         ButTReceiveWifi.Text = ""
                         ButTReceiveWifi.Invalidate()
@@ -511,6 +513,7 @@ Partial Public Class Frm_NORMENIA
                                 Try
                                     wpts_text_c.X = wpts_days_ori(2)
                                     wpts_text_c.Y = wpts_days_ori(3)
+                                    wpts_days = New Point
                                     wpts_days.AddCoordinate(wpts_text_c)
                                     If wpts_days IsNot Nothing Then
                                         If wpts_days.IsEmpty = False Then
