@@ -102,7 +102,7 @@ Partial Public Class Frm_NORMENIA
         End Try
     End Sub
 
-    Private Sub ButBuffer_EnabledChanged(sender As Object, e As System.EventArgs) Handles But_Area.DisplayStyleChanged
+    Private Sub ButBuffer_EnabledChanged(sender As Object, e As System.EventArgs) Handles But_Area.EnabledChanged
         ' The sender is late-bound here. The background image is copied from CreateWaypointsCheckBox while
         ' enabled and cleared otherwise.
         If sender.Enabled Then
@@ -225,9 +225,8 @@ Partial Public Class Frm_NORMENIA
             ' Each port name is reduced to the number after the prefix and then rebuilt, so it
             ' compares in the same form as the configured name. Val reads only the leading digits.
             Port = Replace(Port.ToUpper, ResourceStrings.GetString(29759), "")
-            ' If the number reads above 40, only its first character is kept. For example, a
-            ' remainder of "51" becomes "5".
-            If Val(Port) > 40 Then Port = Port.Substring(0, 1)
+            ' A number above 40 is reduced to the leading digits that Val reads, so "51" stays 51.
+            If Val(Port) > 40 Then Port = Val(Port).ToString
             serialPortnames.Add(ResourceStrings.GetString(29759) & Val(Port).ToString)
         Next
         ' The configured port must match one of the rebuilt names exactly. On a mismatch the
