@@ -72,7 +72,7 @@ Partial Public Class Frm_NORMENIA
                     ' 65 min 7 s gives TotalMinutes 65.1167 and "1h05h07''".
                     Me.Grdtravaux(Me.Grdtravaux.Rows.Count - 1, DureeString) = ActTime.Hours.ToString & "h" & ActTime.Minutes.ToString("00") & "h" & ActTime.Seconds.ToString("00") & "''"
                     Me.Grdtravaux(Me.Grdtravaux.Rows.Count - 1, [Operator]) = My.Settings.OperateurEnCours
-                    MsgBox("Tu as passé " & ActTime.Hours.ToString & "h" & ActTime.Minutes.ToString("00") & "h" & ActTime.Seconds.ToString("00") & "'' sur la tache: ", MsgBoxStyle.OkOnly)
+                    MsgBox("Tu as passé " & ActTime.Hours.ToString & "h" & ActTime.Minutes.ToString("00") & "h" & ActTime.Seconds.ToString("00") & "'' sur la tache: " & CStr(Me.Grdtravaux(Me.Grdtravaux.Rows.Count - 1, Activit)), MsgBoxStyle.OkOnly)
                 End If
             ElseIf ActivityChange = True Then
                 Me.Grdtravaux(Me.Grdtravaux.Rows.Count - 1, HeaderEnd) = Now.ToString(Lang.FormatDate)
@@ -122,11 +122,11 @@ Partial Public Class Frm_NORMENIA
                 ' Every entry of one week therefore goes to the same file, named from that week's
                 ' first day and the machine id.
                 DirRep = MyDate.ToString("yyyyMMdd") & "_" & My.Settings.IdMAchine
-                Return System.IO.Path.Combine(My.Settings.ArchDir, DirRep & "_Suivi_Travail.xls")
+                GetArchivePath = System.IO.Path.Combine(My.Settings.ArchDir, DirRep & "_Suivi_Travail.xls")
             Else
                 MyDate = Now.AddDays(-(Now.DayOfWeek - (My.Settings.JourneArchivage + 1) + 7))
                 DirRep = MyDate.ToString("yyyyMMdd") & "_" & My.Settings.IdMAchine
-                Return System.IO.Path.Combine(My.Settings.ArchDir, DirRep & "_Suivi_Travail.xls")
+                GetArchivePath = System.IO.Path.Combine(My.Settings.ArchDir, DirRep & "_Suivi_Travail.xls")
             End If
         Catch ex As Exception
             MsgBox("Error" & ex.Message, MsgBoxStyle.Information, My.Settings.NORMENIA_Version)
