@@ -13,11 +13,13 @@ Partial Public Class Frm_NORMENIA
 #Region "Menu principal"
     Private Sub OpenReportOrStats(ByVal sender As Object, ByVal e As EventArgs) Handles ButStatScarif.Click
         If SettingsModule.Settings.SeeRapScarif Then
-            ' First throws InvalidOperationException when no feature source name contains this
-            ' text, and nothing here catches it.
-            Dim fs As FeatureSource = MobileCache1.FeatureSources.First(Function(f) f.Name.ToLower.Contains("plg_scar"))
+            ' FirstOrDefault returns Nothing when no feature source name contains this
+            ' text, and the click then does nothing.
+            Dim fs As FeatureSource = MobileCache1.FeatureSources.FirstOrDefault(Function(f) f.Name.ToLower.Contains("plg_scar"))
+            If fs Is Nothing Then Return
             Dim frp As New FrmRapportScarifiage(fs)
             Dim rdg = frp.ShowDialog(Me)
+            frp.Dispose()
         Else
             ' With neither setting on, the click does nothing.
             If SettingsModule.Settings.StatFromHead Then
@@ -272,9 +274,10 @@ Partial Public Class Frm_NORMENIA
     End Sub
 
     Private Sub ToggleImageLayerOrder()
+        Dim wasOnTop As Boolean = _imageOnTop
         If Not _tileCacheLayer Is Nothing Then
             Map1.MapLayers.Remove(_tileCacheLayer)
-            If _imageOnTop Then
+            If wasOnTop Then
                 Map1.MapLayers.Insert(0, _tileCacheLayer)
                 _imageOnTop = False
             Else
@@ -284,11 +287,11 @@ Partial Public Class Frm_NORMENIA
         End If
 
         If Not _rasterLayer Is Nothing Then
-            ' Both layers share _imageOnTop and each block flips it, so when both exist the raster
-            ' layer lands at the opposite end from the tile cache layer and the saved flag ends
-            ' where it started.
+            ' Both blocks test the order from before the toggle, so when both exist the raster
+            ' layer lands at the same end as the tile cache layer and the saved flag flips
+            ' once.
             Dim r As Boolean = Map1.MapLayers.Remove(_rasterLayer)
-            If _imageOnTop Then
+            If wasOnTop Then
                 Map1.MapLayers.Insert(0, _rasterLayer)
                 _imageOnTop = False
             Else
@@ -312,14 +315,17 @@ Partial Public Class Frm_NORMENIA
         Dim retmy As MsgBoxResult = MsgBox(myhe)
     End Sub
     Private Function GetHardwareId() As String
-        Dim mos As ManagementObjectSearcher = New ManagementObjectSearcher
-        Dim m As ManagementObject = New ManagementObject
+        Dim mos As ManagementObjectSearcher = Nothing
+        Dim m As ManagementObject = Nothing
         Try
             Dim macAdres As List(Of String) = New List(Of String)
             mos = New ManagementObjectSearcher(ResourceStrings.GetString(78029))
-            For Each m In mos.Get
-                macAdres.Add(m(ResourceStrings.GetString(78118)).ToString())
-            Next
+            Using moc As ManagementObjectCollection = mos.Get
+                For Each m In moc
+                    macAdres.Add(m(ResourceStrings.GetString(78118)).ToString())
+                    m.Dispose()
+                Next
+            End Using
             ' Sorting makes the result the smallest value rather than whichever one WMI returns
             ' first, so the id stays the same across calls.
             macAdres.Sort()
