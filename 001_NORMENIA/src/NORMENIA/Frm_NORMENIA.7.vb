@@ -18,7 +18,7 @@ Partial Public Class Frm_NORMENIA
 
             If btnCaptureWaypoint.Checked Then
 
-                Dim FrmDef As New FrmposiWPTS
+                Using FrmDef As New FrmposiWPTS
                 FrmDef.ShowDialog()
                 ' ExitMode 1 saves at the GPS position and returns. 0 returns with nothing set.
                 ' Any other value falls through to tap-to-place.
@@ -31,6 +31,7 @@ Partial Public Class Frm_NORMENIA
                         Exit Sub
 
                 End Select
+                End Using
                 ' Set the map action to add waypoints
                 Map1.MapAction = New AddWaypointMapAction(MobileCache1.FeatureSources("wpts"), Map1, MobileCache1)
 
@@ -85,7 +86,7 @@ Partial Public Class Frm_NORMENIA
             End Using
 
             ' Sized to the column count of "wpts", but only indexes 1 to 4 are filled. A layer
-            ' with fewer than 5 columns throws here, and the outer Catch silently drops the
+            ' with fewer than 5 columns throws here, and the outer Catch reports it and drops the
             ' waypoint.
             Dim LesVAlue(MobileCache1.FeatureSources("wpts").Columns.Count - 1)
             LesVAlue(1) = strWaypointName
@@ -109,7 +110,7 @@ Partial Public Class Frm_NORMENIA
 
 
         Catch ex As Exception
-
+            Dim reste As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -199,7 +200,7 @@ Partial Public Class Frm_NORMENIA
 
             Dim mdisit As Integer = FeaturesDS.SaveInFeatureSource
         Catch ex As Exception
-
+            Dim reste As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -287,13 +288,14 @@ Partial Public Class Frm_NORMENIA
             ' WriteXml on a DataTable throws when TableName is empty.
             Dtnew.TableName = "SuiviCarte"
             Dtnew.AcceptChanges()
-            File.Delete(fichierarch)
             Try
                 ' WriteSchema stores the column definitions, so the next ReadXml restores the
                 ' Date/IdMachine/Chemin/Version columns.
-                Dtnew.WriteXml(fichierarch, XmlWriteMode.WriteSchema, True)
+                Dtnew.WriteXml(fichierarch & ".tmp", XmlWriteMode.WriteSchema, True)
+                File.Delete(fichierarch)
+                File.Move(fichierarch & ".tmp", fichierarch)
             Catch ex As Exception
-
+                Dim reste As MsgBoxResult = MsgBox(ex.Message)
             End Try
         End If
 
@@ -414,10 +416,7 @@ Partial Public Class Frm_NORMENIA
                     End If
                     Try
                         If Not SettingsModule.Settings.CollectData Then
-                            If SettingsModule.Settings.StratGPSAuto Then
-                                Call StartGpsCapture()
-
-                            End If
+                            Call StartGpsCapture()
 
                         End If
                     Catch ex As Exception
@@ -465,6 +464,7 @@ Partial Public Class Frm_NORMENIA
             _deleteWaypointMapAction.SelectionFeatureSources.Add(_valvobexMobileMap.GetFeatureSourceByName("wpts"))
             _deleteLineMapAction.SelectionFeatureSources.Clear()
             _deleteLineMapAction.SelectionFeatureSources.Add(_valvobexMobileMap.GetFeatureSourceByName(CircuitChar))
+            _changeTransfertPointStatusMapAction.SelectionFeatureSources.Clear()
             _changeTransfertPointStatusMapAction.SelectionFeatureSources.Add(_valvobexMobileMap.GetFeatureSourceByName(ptstbchar))
 
             Map1.UseBuiltInNavigation = True
@@ -512,7 +512,7 @@ Partial Public Class Frm_NORMENIA
                 Call LoadTileCacheLayers()
                 Call LoadTileCacheLayersFromBase()
             Catch ex As Exception
-
+                Dim reste As MsgBoxResult = MsgBox(ex.Message)
             End Try
             Try
                 DeleteExcessAutoLines()
