@@ -134,7 +134,7 @@ Partial Public Class Frm_NORMENIA
                     Next i
                     ' Re-places the surviving layer: at index 0 or at the end of MapLayers, as
                     ' ImgOnTop says, and _imageOnTop records which was used.
-                    If _tileCacheLayer IsNot Nothing Then
+                    If _tileCacheLayer IsNot Nothing AndAlso _tileCacheLayer.SpatialReference.FactoryCode = Map1.SpatialReference.FactoryCode Then
                         Map1.MapLayers.Remove(_tileCacheLayer)
                         If Not SettingsModule.Settings.ImgOnTop Then
                             Map1.MapLayers.Insert(0, _tileCacheLayer)
