@@ -244,6 +244,7 @@ Public Class Frm_find_BlueT
             Exit Function
         End If
 
+        If services Is Nothing OrElse services.Length = 0 Then Return s
         PairRemoteDevice(ARadio, ADevice, services(0))
 
         Return s
@@ -281,9 +282,12 @@ Public Class Frm_find_BlueT
 
         'Ensure connectivity for data at serial port
         Dim AMethod As wclBluetooth.wclBluetoothPairingMethod = wclBluetooth.wclBluetoothPairingMethod.pmFailTryUsePIN
-        ' This result is replaced by the next call, so the port steps run whatever pairing
-        ' returns.
+        ' The port steps run only when pairing succeeds.
         res = ARadio.RemotePair(ADevice, AMethod)
+        If res <> wclBluetooth.wclBluetoothError.WCL_E_SUCCESS Then
+            Alert(res)
+            Return False
+        End If
 
         Dim CollecCom As New ArrayList
         If fComPorts IsNot Nothing Then
