@@ -127,14 +127,13 @@ Public Class Frm_view_PDF
         ' ========================================================================
         Dim PDF_dir As String = Path.Combine(Settings.PathProjet, Settings.ImportWifi)
 
+        Try
         If CboPDF.Items.Count > 0 Then
             If CboPDF.SelectedIndex < 0 Then CboPDF.SelectedIndex = 0
             Dim PDF_FileName As String = Path.Combine(PDF_dir, CboPDF.SelectedItem.ToString & ".pdf")
             ' A missing file is skipped without a message.
             If File.Exists(PDF_FileName) Then pdfDocumentViewer1.LoadFromFile(PDF_FileName)
         End If
-
-        Try
 
 
         Catch ex As Exception
