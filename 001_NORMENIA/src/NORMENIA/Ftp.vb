@@ -190,7 +190,7 @@ Public Class Ftp
             sftp.Settings.SshParameters.PreferredHostKeyAlgorithm = SshHostKeyAlgorithm.RSA
 
             Try
-
+                sftp.Connect(SettingsModule.Settings.ftpHost, SettingsModule.Settings.ftpPort)
             Catch ex As Exception
                 Try
                     RemoveHandler sftp.TransferProgressChanged, AddressOf TransferProgressChanged
@@ -343,8 +343,9 @@ Public Class Ftp
     End Function
 
     Public Shared Function GetTimeGSF(ByVal sftp As Rebex.Net.Sftp) As Double
+        Dim fi1 As String = ""
         Try
-            Dim fi1 As String = System.IO.Path.GetTempFileName
+            fi1 = System.IO.Path.GetTempFileName
 
             Using sw As StreamWriter = File.CreateText(fi1)
                 sw.WriteLine(Now.ToString("yyyy-MM-dd HH:mm:ss"))
@@ -362,6 +363,10 @@ Public Class Ftp
 
         Catch ex As Exception
 
+        Finally
+            If fi1 <> "" Then
+                File.Delete(fi1)
+            End If
         End Try
     End Function
 
@@ -393,7 +398,7 @@ Public Class Ftp
             Using ftp As Rebex.Net.Ftp = New Rebex.Net.Ftp()
                 AddHandler ftp.TransferProgressChanged, AddressOf TransferProgressChanged
 
-                If SettingsModule.Settings.ftpPort = 21 Then
+                If SettingsModule.Settings.UseSecureFTP = True AndAlso SettingsModule.Settings.ftpPort = 21 Then
                     SettingsModule.Settings.ftpPort = 22
                     SettingsModule.Settings.Save()
                 End If
@@ -709,11 +714,11 @@ Public Class Ftp
         Dim Path_Sqlite_Archive As String
         For Each dr1 As DataRow In dr1Cov.Rows
             If strprev = "" Then
-                strprev = dr1("Rasn_Id")
+                strprev = dr1("COV_Id")
 
 
             Else
-                strerb = dr1("Rasn_Id")
+                strerb = dr1("COV_Id")
 
                 strqcov_Cov = "SELECT * FROM Covidec WHERE Covidec.COV_Id BETWEEN '" + SqlText(strprev) + "' AND '" + SqlText(strerb) + "'"
 
