@@ -152,8 +152,8 @@ Public Class Gps
     End Sub
 
     ''' <summary>
-    ''' Names are compared without "COM". Numbers above 40 keep only their first digit, so "COM45"
-    ''' becomes "4". The placeholder always counts as present.
+    ''' Names are compared without "COM". Numbers above 40 are reduced to the leading digits that Val
+    ''' reads, so "COM45" becomes "45". The placeholder always counts as present.
     ''' </summary>
     Private Function IsInArrayPort(ByVal value As String) As Boolean
         Dim myarray As ArrayList = New ArrayList
@@ -166,7 +166,7 @@ Public Class Gps
             s = Replace(s.ToUpper, "COM", "")
 
             If Val(s) > 40 Then
-                s = s.Substring(0, 1)
+                s = Val(s).ToString
             End If
             myarray.Add(s)
         Next
@@ -220,7 +220,7 @@ Public Class Gps
     End Sub
 
     Private Sub OnSpeedChanged(ByVal sender As Object, ByVal e As ZylSoft.Gps.ParamEventArgs) Handles _gpsReceiver.SpeedChanged
-        Me.Speed = 50
+        Me.Speed = e.Value
     End Sub
 
     Private Sub OnIdle(ByVal sender As Object, ByVal e As ZylSoft.Gps.DmsPositionEventArgs) Handles _gpsReceiver.Idle
