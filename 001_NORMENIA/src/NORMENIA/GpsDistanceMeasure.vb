@@ -16,6 +16,7 @@ Public Class GpsDistanceMeasure
   Shared _startPoint As Coordinate
   Shared _layer As MapGraphicLayer
   Shared _currentLine As New Polyline
+  Shared ReadOnly _lock As New Object
 
   Public Shared Sub Initialize(ByVal map As Map, ByVal measureLabel As Label, ByVal gpsConnection As GpsConnection)
 
@@ -49,16 +50,20 @@ Public Class GpsDistanceMeasure
     _layer.Graphics.Add(New MapGraphic() With {.Geometry = _currentLine, .Symbol = New LineSymbol(Color.Red, 2)})
 
     ' Set last, so GPS events are ignored until the start point and layer exist.
-    _isOn = True
+    SyncLock _lock
+      _isOn = True
+    End SyncLock
   End Sub
   Public Shared Sub [Stop]()
-    _isOn = False
-    If _layer IsNot Nothing Then
-      _layer.Graphics.Clear()
-      Dim removeResult As Boolean = _map.MapGraphicLayers.Remove(_layer)
-    End If
-    _startPoint = Nothing
-    _currentLine.Clear()
+    SyncLock _lock
+      _isOn = False
+      If _layer IsNot Nothing Then
+        _layer.Graphics.Clear()
+        Dim removeResult As Boolean = _map.MapGraphicLayers.Remove(_layer)
+      End If
+      _startPoint = Nothing
+      _currentLine.Clear()
+    End SyncLock
     _disGPS.Text = ""
   End Sub
   Private Shared Sub GpsChanged() Handles _gpsConnection.GpsChanged
@@ -67,16 +72,19 @@ Public Class GpsDistanceMeasure
     'must be projected into Map SR
     Dim text As String = ""
     Try
-      ' The line graphic holds this same Polyline, so rebuilding it in place redraws the line.
-      _currentLine.Clear()
-      Dim currentPoint As New Coordinate(_gpsConnection.Longitude, _gpsConnection.Latitude)
-      Dim projectedPoint As Coordinate = _map.SpatialReference.FromWgs84(currentPoint)
-      ' Returning here still runs Finally, which blanks the label.
-      If projectedPoint Is Nothing Then Return
-      'draw line and calculate distance between start and current point
-      _currentLine.AddCoordinate(_startPoint)
-      _currentLine.AddCoordinate(projectedPoint)
-      text = String.Format("Distance: {0} meters", Math.Round(_currentLine.Length, 1))
+      SyncLock _lock
+        If Not _isOn Then Return
+        ' The line graphic holds this same Polyline, so rebuilding it in place redraws the line.
+        _currentLine.Clear()
+        Dim currentPoint As New Coordinate(_gpsConnection.Longitude, _gpsConnection.Latitude)
+        Dim projectedPoint As Coordinate = _map.SpatialReference.FromWgs84(currentPoint)
+        ' Returning here still runs Finally, which blanks the label.
+        If projectedPoint Is Nothing Then Return
+        'draw line and calculate distance between start and current point
+        _currentLine.AddCoordinate(_startPoint)
+        _currentLine.AddCoordinate(projectedPoint)
+        text = String.Format("Distance: {0} meters", Math.Round(_currentLine.Length, 1))
+      End SyncLock
     Finally
      Dim result As Object
      ' GPS events may arrive off the UI thread, so the label is set through Invoke.
