@@ -110,7 +110,7 @@ Public Class InclusionDetector
 
 
             If ErrorLabel IsNot Nothing Then
-                Dim noDangerString As String = "No danger"
+                Dim noDangerString As String = "Zone de danger non pénétrée"
                 If Not My.Settings.UseFrench Then noDangerString = "Gevarenzone niet betreden"
                 ' The label is empty while inside a feature and shows the warning text only when
                 ' outside all of them. The language of that text follows the UseFrench setting.
