@@ -249,18 +249,18 @@ Public Class MobileExporter
                     End If
                 End If
             End If
-            ' The name combines the date, an extra underscore, the upper-cased layer name and the
-            ' machine id, giving the form yyyyMMdd__LAYER_id_.gpx. File.CreateText replaces any
-            ' file already there with that name.
-            outFileName = Path.Combine(folderPath, Now.ToString("yyyyMMdd_") & "_" & fsource.Name.ToUpper & "_" & Global.Support.SettingsModule.Settings.IdMAchine & "_.gpx")
-            Using writer As StreamWriter = File.CreateText(outFileName)
-                writer.WriteLine(GPX_header())
-                For Each line As String In V_data
-                    writer.WriteLine(line)
-                Next
-                writer.WriteLine(Gpx_Tail())
-            End Using
         End If
+        ' The name combines the date, an extra underscore, the upper-cased layer name and the
+        ' machine id, giving the form yyyyMMdd__LAYER_id_.gpx. File.CreateText replaces any
+        ' file already there with that name.
+        outFileName = Path.Combine(folderPath, Now.ToString("yyyyMMdd_") & "_" & fsource.Name.ToUpper & "_" & Global.Support.SettingsModule.Settings.IdMAchine & "_.gpx")
+        Using writer As StreamWriter = File.CreateText(outFileName)
+            writer.WriteLine(GPX_header())
+            For Each line As String In V_data
+                writer.WriteLine(line)
+            Next
+            writer.WriteLine(Gpx_Tail())
+        End Using
     End Sub
 
     Private Sub ExportGpxTrack(ByVal folderPath As String, ByVal fsource As FeatureSource, ByVal WayPt As Boolean, ByVal TrackL As Boolean, ByVal cTime As String,
@@ -306,6 +306,7 @@ Public Class MobileExporter
         Catch ex As Exception
             Pb1.Visible = False
             Pb1.Value = 0
+            Throw
         End Try
     End Sub
 
@@ -339,7 +340,7 @@ Public Class MobileExporter
                     ' result lines up with its source vertex. The 8 is passed through unchanged.
                     proPoints = fsource.MobileCache.SpatialReference.ToDecimalDegree(8, projCoordinates)
                     coord = ToCoordinate(proPoints)
-                    V_data.Add(CreateTrackPt(coord.Y, coord.X, 0, Now.ToString("hhmmss")))
+                    V_data.Add(CreateTrackPt(coord.Y, coord.X, 0, Now.ToString("HHmmss")))
                 Next
             Next
             V_data.Add(CreateGroupTail())
@@ -369,7 +370,7 @@ Public Class MobileExporter
                     projCoordinates.Add(coord)
                     proPoints = fsource.MobileCache.SpatialReference.ToDecimalDegree(8, projCoordinates)
                     coord = ToCoordinate(proPoints)
-                    V_data.Add(CreateTrackPt(coord.Y, coord.X, 0, Now.ToString("hhmmss")))
+                    V_data.Add(CreateTrackPt(coord.Y, coord.X, 0, Now.ToString("HHmmss")))
                 Next
             Next
             V_data.Add(CreateGroupTail())
@@ -460,6 +461,7 @@ Public Class MobileExporter
                 Application.DoEvents()
             Next
         Catch ex As Exception
+            Throw
         End Try
 
         ' Points are written in the reverse of table order.
@@ -481,7 +483,7 @@ Public Class MobileExporter
             projCoordinates.Add(coord)
             proPoints = fsource.MobileCache.SpatialReference.ToDecimalDegree(8, projCoordinates)
             coord = ToCoordinate(proPoints)
-            If fsource.Columns.IndexOf("PHOTONUM") > 0 Then
+            If fsource.Columns.IndexOf("PHOTONUM") >= 0 Then
                 If Not IsDBNull(dataRow("PHOTONUM")) Then
                     ' The PHOTONUM text becomes the point name through Gpx_Wptxt_1, which parses
                     ' it as a date. Values that cannot be parsed, and the empty string used below,
@@ -518,14 +520,18 @@ Public Class MobileExporter
         Next
         ty = Replace(ty, ",", ".", 1, -1, CompareMethod.Binary)
         tx = Replace(tx, ",", ".", 1, -1, CompareMethod.Binary)
+        Dim yHem As String = ty.Substring(ty.Length - 1).ToUpper
+        Dim xHem As String = tx.Substring(tx.Length - 1).ToUpper
         ty = ty.Substring(0, ty.Length - 1)
         tx = tx.Substring(0, tx.Length - 1)
         ' Both tokens have had their last character dropped and commas turned into dots, because
         ' Val reads only a dot as the decimal separator and stops at the first character it cannot
-        ' parse. The first token ends up in Y and the second, negated, in X; callers pass Y as
-        ' latitude and X as longitude.
-        returnResult.X = Val(ty) / -1
+        ' parse. The first token ends up in Y and the second in X, each negated when its dropped
+        ' letter is S or W; callers pass Y as latitude and X as longitude.
+        returnResult.X = Val(ty)
+        If yHem = "S" OrElse yHem = "W" Then returnResult.X = -returnResult.X
         returnResult.Y = Val(tx)
+        If xHem = "S" OrElse xHem = "W" Then returnResult.Y = -returnResult.Y
         Return returnResult
     End Function
 
@@ -608,7 +614,7 @@ Public Class MobileExporter
                     End If
                     ' When PHOTONUM is present and not null it replaces the description as the
                     ' name.
-                    If Row.FeatureSource.Columns.IndexOf("PHOTONUM") > 0 Then
+                    If Row.FeatureSource.Columns.IndexOf("PHOTONUM") >= 0 Then
                         If Not IsDBNull(Row("PHOTONUM")) Then
                             Name = CStr(Row("PHOTONUM"))
                         End If
@@ -642,9 +648,9 @@ Public Class MobileExporter
         ' attribute values in the dot-decimal form that GPX requires.
         tmpResult = "   <wpt lat=" & Chr(34) & Replace(CStr(lat), ",", ".", 1, -1, CompareMethod.Binary) & Chr(34) & " lon=" & Chr(34) & Replace(CStr(lon), ",", ".", 1, -1, CompareMethod.Binary) & Chr(34) & ">" & vbCrLf
         tmpResult = tmpResult & "        <ele>" & ele.ToString & "</ele>" & vbCrLf
-        tmpResult = tmpResult & "        <name>" & wptname & "</name>" & vbCrLf
-        tmpResult = tmpResult & "        <cmt>" & wptcmt & "</cmt>" & vbCrLf
-        tmpResult = tmpResult & "        <desc>" & wptdesc & "</desc>" & vbCrLf
+        tmpResult = tmpResult & "        <name>" & System.Security.SecurityElement.Escape(wptname) & "</name>" & vbCrLf
+        tmpResult = tmpResult & "        <cmt>" & System.Security.SecurityElement.Escape(wptcmt) & "</cmt>" & vbCrLf
+        tmpResult = tmpResult & "        <desc>" & System.Security.SecurityElement.Escape(wptdesc) & "</desc>" & vbCrLf
         tmpResult = tmpResult & "        <sym>" & Get_ObservationCode(wptsym) & "</sym>" & vbCrLf
         tmpResult = tmpResult & "      <extensions>" & vbCrLf
         tmpResult = tmpResult & "        <garmin>" & vbCrLf
@@ -828,12 +834,12 @@ Public Class MobileExporter
         If Trim(groupName) = "" Then
             groupName = "Default"
         End If
-        tresult = "   <gpxx:rpt>"
+        tresult = "   <trk>" & vbCrLf
         tresult = tresult & "      <name>" & groupName & "</name>" & vbCrLf
-        tresult = tresult & "      <extensions>" & vbCrLf
-        tresult = tresult & "      </gpxx:rpt>" & vbCrLf
         tresult = tresult & "<desc>" & Resultname & "</desc>" & vbCrLf
-        tresult = tresult & "     </gpxx:trkext>" & vbCrLf
+        tresult = tresult & "      <extensions>" & vbCrLf
+        tresult = tresult & "     <gpxx:TrackExtension>" & vbCrLf
+        tresult = tresult & "     </gpxx:TrackExtension>" & vbCrLf
         tresult = tresult & "       </extensions>" & vbCrLf
         tresult = tresult & "<trkseg>" & vbCrLf
 
@@ -859,11 +865,11 @@ Public Class MobileExporter
     Private Function Gpx_Wptxt_1(ByVal dateText As String) As String
         Dim tresult As String
         Try
-            ' CDate parses using the current culture. The "hh" format is 12-hour, so 14:05:09 and
-            ' 02:05:09 both become "020509". Unparseable text falls back to the current time.
-            tresult = CDate(dateText).ToString("hhmmss")
+            ' CDate parses using the current culture. The "HH" format is 24-hour, so 14:05:09
+            ' becomes "140509". Unparseable text falls back to the current time.
+            tresult = CDate(dateText).ToString("HHmmss")
         Catch ex As Exception
-            tresult = Now.ToString("hhmmss")
+            tresult = Now.ToString("HHmmss")
         End Try
         Return tresult
     End Function
@@ -886,10 +892,10 @@ Public Class MobileExporter
     End Function
 
     ''' <summary>
-    ''' Closes the segment opened by CreateNewGroup.
+    ''' Closes the segment and track opened by CreateNewGroup.
     ''' </summary>
     Private Function CreateGroupTail() As String
-        Return "</trkseg>"
+        Return "</trkseg>" & vbCrLf & "</trk>"
     End Function
 
     Private Function Get_ObservationCode(ByVal code As String) As String
