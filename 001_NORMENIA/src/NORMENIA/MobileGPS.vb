@@ -159,8 +159,8 @@ Namespace NORMENIA
             End If
             Dim val As Double = _gpsConnection.Course
             ' Returns the angle from the last movement, not the receiver's Course. It is 0 until
-            ' two distinct fixes arrive, and 450 to 810 after that.
-            Return Math.Round(_CourseAngle, 2)
+            ' two distinct fixes arrive, and between 0 and 360 after that.
+            Return Math.Round(_CourseAngle, 2) Mod 360.0
         End Function
         ''' <summary>
         ''' Easy access to know if the GPS is activated or desactivated
@@ -588,12 +588,10 @@ Namespace NORMENIA
                 Dim p1 As String = com.ToUpper
                 p1 = Replace(p1, "COM", "")
 
-                ' Names are reduced to "COM" plus a number. "COM3" stays "COM3", but a number
-                ' above 40 keeps only its first digit, so "COM45" becomes "COM4". Two ports can
-                ' therefore give the same name, and the list may hold duplicates that are each
-                ' tried.
+                ' Names are reduced to "COM" plus the number that Val reads, so "COM3" stays
+                ' "COM3" and "COM45" stays "COM45".
                 If Val(p1) > 40 Then
-                    p1 = p1.Substring(0, 1)
+                    p1 = Val(p1).ToString
                 End If
 
                 ' Val turns an empty or non-numeric remainder into 0, which gives "COM0".
@@ -621,7 +619,7 @@ Namespace NORMENIA
                 p1 = Replace(p1, "COM", "")
 
                 If Val(p1) > 40 Then
-                    p1 = p1.Substring(0, 1)
+                    p1 = Val(p1).ToString
                 End If
 
                 comList.Add("COM" & Val(p1).ToString)
@@ -832,7 +830,11 @@ Namespace NORMENIA
             ' display and that MobileGPSGoto receives.
             DisconnectGPS()
 
-            InitGPS()
+            If _gpsConnection IsNot Nothing AndAlso _gpsConnection.IsOpen Then
+                InitGPS()
+            Else
+                _GPSActive = False
+            End If
 
             'Create a fix timer to start monitoring
             GpsFixTimerStart()
