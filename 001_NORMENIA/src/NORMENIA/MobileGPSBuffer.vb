@@ -150,6 +150,7 @@ Public Class MobileGPSBuffer
                 _map = Nothing
 
                 _mobileCache = Nothing
+                _emptyBrush.Dispose()
 
             End If
 
