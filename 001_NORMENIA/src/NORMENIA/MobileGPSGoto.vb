@@ -88,7 +88,9 @@ Public Class MobileGPSGoto : Implements IDisposable
         pathPoints.Add(_notepc_point)
         pathPoints.Add(_target_coor)
 
-        e.MapSurface.DrawPolyline(New Pen(_pencolor, _lineWidth), New ESRI.ArcGIS.Mobile.Geometries.Polyline(pathPoints))
+        Using pathPen As New Pen(_pencolor, _lineWidth)
+            e.MapSurface.DrawPolyline(pathPen, New ESRI.ArcGIS.Mobile.Geometries.Polyline(pathPoints))
+        End Using
         Dim g As Graphics = e.Graphics
         g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
         g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
@@ -119,7 +121,9 @@ Public Class MobileGPSGoto : Implements IDisposable
             g.ResetTransform()
             ' The bearing sits 120 px above the map's bottom edge. The distance label sits 150 px
             ' plus the font setting above it.
-            g.DrawString(bearing.ToString(Support.ResourceStrings.GetString(46928)) & Support.ResourceStrings.GetString(93048), _drawFont, New SolidBrush(_fontcolor), 30, _map.Height - 120)
+            Using bearingBrush As New SolidBrush(_fontcolor)
+                g.DrawString(bearing.ToString(Support.ResourceStrings.GetString(46928)) & Support.ResourceStrings.GetString(93048), _drawFont, bearingBrush, 30, _map.Height - 120)
+            End Using
             g.ResetTransform()
             Dim sLabel As String = distance.ToString(_labelFormat) & Support.ResourceStrings.GetString(11477) & _unit.ToString()
             sLabel = sLabel.Replace(Support.ResourceStrings.GetString(93051), Support.ResourceStrings.GetString(93060))
@@ -127,7 +131,9 @@ Public Class MobileGPSGoto : Implements IDisposable
             sLabel = sLabel.Replace(Support.ResourceStrings.GetString(93089), Support.ResourceStrings.GetString(93098))
             sLabel = sLabel.Replace(Support.ResourceStrings.GetString(93109), Support.ResourceStrings.GetString(93109))
             sLabel = sLabel.Replace(Support.ResourceStrings.GetString(93132), Support.ResourceStrings.GetString(93145))
-            g.DrawString(sLabel, _drawFont, New SolidBrush(_fontcolor), 30, _map.Height - 150 - Support.SettingsModule.Settings.CaractereAff)
+            Using labelBrush As New SolidBrush(_fontcolor)
+                g.DrawString(sLabel, _drawFont, labelBrush, 30, _map.Height - 150 - Support.SettingsModule.Settings.CaractereAff)
+            End Using
 
         Catch ex As Exception
         End Try
@@ -334,7 +340,7 @@ Public Class MobileGPSGoto : Implements IDisposable
                     ElseIf unitTo Is ESRI.ArcGIS.Mobile.SpatialReferences.Unit.Millimeter Then
                         Return value * 304.8
                     ElseIf unitTo Is ESRI.ArcGIS.Mobile.SpatialReferences.Unit.Yard Then
-                        Return value * 0.0333333333
+                        Return value * 0.333333333
                     ElseIf unitTo Is ESRI.ArcGIS.Mobile.SpatialReferences.Unit.NauticalMile Then
                         Return value * 0.000164578834
                     End If
