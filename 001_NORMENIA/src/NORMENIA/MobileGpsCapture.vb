@@ -111,18 +111,21 @@ Public Class MobileGPSTrail
               Dim GpsTrailPolyline As New ESRI.ArcGIS.Mobile.Geometries.Polyline(New ESRI.ArcGIS.Mobile.Geometries.CoordinateCollection(_coordinateCollection))
 
               Dim Lint_Result As Boolean = AddToCache(GpsTrailPolyline, Settings.TransfertColor)
-              Dim FirstPoint = _coordinateCollection.First.Value
-              _coordinateCollection.Clear()
-              ' Keeps the newest point, so the next saved trail starts where this one ended.
-              AddFirstPoint(FirstPoint)
-              _map.Refresh()
+              If Lint_Result Then
+                Dim FirstPoint = _coordinateCollection.First.Value
+                _coordinateCollection.Clear()
+                ' Keeps the newest point, so the next saved trail starts where this one ended.
+                AddFirstPoint(FirstPoint)
+                _map.Refresh()
 
-              ' Reset only after a save, so with a single point the check repeats on every event.
-              _counter = 0
+                ' Reset only after a save, so with a single point the check repeats on every event.
+                _counter = 0
+              End If
             End If
           End If
         End If
       Catch ex As Exception
+        System.Diagnostics.Trace.WriteLine(ex.ToString())
       End Try
     End If
   End Sub
@@ -207,6 +210,7 @@ Public Class MobileGPSTrail
         _mapGraphic = New ESRI.ArcGIS.Mobile.WinForms.MapGraphic()
         _map = Nothing
         _mobileCache = Nothing
+        _distanceBetweenPointsSolidBrush.Dispose()
       End If
       ' Cleared whether or not disposing is true.
       _gpsConnection = Nothing
@@ -263,8 +267,8 @@ Public MustInherit Class MobileGpsCapture
     _timer.Stop()
     ' internally the GPS interval is milliseconds
     _timer.Interval = _captureInterval * 1000
-    ' Restarts only while capturing, so changing the interval never starts the timer by itself.
-    If _isCapturing Then
+    ' Restarts only while capturing and not paused, so changing the interval never starts the timer by itself.
+    If _isCapturing AndAlso Not _paused Then
       _timer.Start()
     End If
   End Sub
