@@ -179,10 +179,9 @@ Public Class MobilePointCapture
             End If
 
             Dim NamaFile As String = System.IO.Path.GetFileName(_featureDataTable.FeatureSource.MobileCache.StoragePath)
-            ' This is the creation time of the cache storage, in UTC, formatted with 12-hour "hh"
-            ' and no AM/PM marker.
+            ' This is the creation time of the cache storage, in UTC, formatted with 24-hour "HH".
             Dim createT As DateTime = System.IO.File.GetCreationTime(_featureDataTable.FeatureSource.MobileCache.StoragePath).ToUniversalTime
-            record("gta_namafile") = NamaFile + " Created Dates : " + createT.ToString("MM/dd/yyyy hh:mm:ss")
+            record("gta_namafile") = NamaFile + " Created Dates : " + createT.ToString("MM/dd/yyyy HH:mm:ss")
 
             Me._featureDataTable.Rows.Add(record)
             Dim point As New Point()
