@@ -68,7 +68,7 @@ Public Class Panier
         End Get
     End Property
 
-    Private Shared Function GetDatabaseConnection() As Object
+    Private Shared Function GetDatabaseConnection() As System.Data.SQLite.SQLiteConnection
         ' The first connection creates the file and its schema, so callers never see a missing
         ' database.
         If Not IO.File.Exists(DatabasePath) Then
@@ -111,12 +111,13 @@ Public Class Panier
             Dim newId = GetNewIds(connection)
             ' Every entry in this call shares one GPS time and one position, read once. A
             ' Frm_NORMENIA must be open, or First throws before anything is written.
-            Dim dateTimeUTC = Linq.Enumerable.First(Of Frm_NORMENIA)(Linq.Enumerable.OfType(Of Frm_NORMENIA)(Application.OpenForms))._valvobexMobileMap.MobileGPS().GetDateTime().ToUniversalTime()
+            Dim gpsDateTime = Linq.Enumerable.First(Of Frm_NORMENIA)(Linq.Enumerable.OfType(Of Frm_NORMENIA)(Application.OpenForms))._valvobexMobileMap.MobileGPS().GetDateTime()
             ' Date.MinValue is taken as "no GPS fix". Throwing here happens before any insert, so
             ' nothing is stored for the batch.
-            If dateTimeUTC = Date.MinValue Then
+            If gpsDateTime = Date.MinValue Then
                 Throw New ApplicationException(LocalizedStrings.AucunePositionGPSImpossibleDAjouterLePanier)
             End If
+            Dim dateTimeUTC = gpsDateTime.ToUniversalTime()
             Dim coord As Geometries.Coordinate = Linq.Enumerable.First(Of Frm_NORMENIA)(Linq.Enumerable.OfType(Of Frm_NORMENIA)(Application.OpenForms))._valvobexMobileMap.MobileGPS().GetWGS84Coordinate()
             ' A missing coordinate or a NaN axis means no usable position, so the whole batch is
             ' refused.
