@@ -6,7 +6,7 @@ Namespace NORMENIA
 
   Public Class ProximityDetector
     Private Delegate Sub LabelTextSetter(ByVal value As String)
-    Private Declare Function PlaySound Lib "winmm.dll" Alias "PlaySoundA" (ByVal lpszName As String, ByVal hModule As Long, ByVal dwFlags As Long) As Long
+    Private Declare Function PlaySound Lib "winmm.dll" Alias "PlaySoundA" (ByVal lpszName As String, ByVal hModule As IntPtr, ByVal dwFlags As Integer) As Integer
     Private Const SND_APPLICATION As Integer = 128
     Private Const SND_ALIAS As Integer = 65536
     Private Const SND_ALIAS_ID As Integer = 1114112
@@ -52,11 +52,12 @@ Namespace NORMENIA
             _mapGraphicLayer.Graphics.Add(_pointBufferGraphic)
           ElseIf value = False Or My.Settings.proximityShowBuffer = False Then
             Dim test = _map.MapGraphicLayers.Remove(_mapGraphicLayer)
+            _mapGraphicLayer = Nothing
           End If
         End If
-        ' The flag is true if either the value or the setting is true. The graphic above is
-        ' created only when both are true.
-        If value Or My.Settings.proximityShowBuffer Then
+        ' The flag is true only if both the value and the setting are true, matching when the
+        ' graphic above is created.
+        If value And My.Settings.proximityShowBuffer Then
           _showBuffer = True
         Else
           _showBuffer = False
@@ -107,6 +108,10 @@ Namespace NORMENIA
 
     Public Shared Sub Start()
       _isStarted = True
+      If _mapGraphicLayer IsNot Nothing AndAlso _pointBufferGraphic IsNot Nothing Then
+        _mapGraphicLayer.Graphics.Clear()
+        _mapGraphicLayer.Graphics.Add(_pointBufferGraphic)
+      End If
     End Sub
 
     Public Shared Sub [Stop]()
@@ -199,7 +204,7 @@ Namespace NORMENIA
                 If _cursorx4 = CInt(My.Settings.FreqBeep) Then
                   Try
                     Dim soundFilePath As String = Application.StartupPath & "\Resources\longbeep.wav"
-                    PlaySound(soundFilePath, 0, SND_NODEFAULT Or SND_ASYNC)
+                    PlaySound(soundFilePath, IntPtr.Zero, SND_NODEFAULT Or SND_ASYNC)
                   Catch ex As Exception
                     Beep()
                   End Try
@@ -283,10 +288,13 @@ Namespace NORMENIA
         If geometry.GeometryType = Geometries.GeometryType.Polyline Then
           Dim hightlightPen As New System.Drawing.Pen(Brushes.Aqua, 3)
           e.MapSurface.DrawPolyline(hightlightPen, CType(geometry, Geometries.Polyline))
+          hightlightPen.Dispose()
         Else
           Dim hightlightPen2 As New System.Drawing.Pen(Brushes.Aqua, 3)
           e.MapSurface.DrawPolygon(hightlightPen2, hightlightBrush, CType(geometry, Geometries.Polygon))
+          hightlightPen2.Dispose()
         End If
+        hightlightBrush.Dispose()
       Next
       _lock.ExitReadLock()
     End Sub
