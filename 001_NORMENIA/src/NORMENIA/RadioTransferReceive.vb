@@ -26,6 +26,7 @@ Public Class RadioTransferReceive
     Private Shared _machineID As String
     Private Shared _isRunning As Boolean
     Private Shared backBuffer As String = ""
+    Private Shared ReadOnly backBufferLock As New Object
 
 
     Private Shared _locations As New List(Of Location)
@@ -66,14 +67,18 @@ Public Class RadioTransferReceive
 
         Dim splitted() As String = backBuffer.Split(vbLf)
         For Each splittedLocation In splitted.Take(splitted.Length - 1)
-            messages.Add(splittedLocation)
+            messages.Add(splittedLocation.TrimEnd(ControlChars.Cr))
         Next
         ' The last piece is an unfinished line, or empty if the data ended with a line feed. It is
         ' kept so the next chunk can complete it.
         backBuffer = splitted.Last
 
         For Each message In messages
-            ParseLocationData(message)
+            Try
+                ParseLocationData(message)
+            Catch ex As Exception
+                RaiseEvent OnError(ex.Message)
+            End Try
         Next
     End Sub
 
@@ -86,6 +91,7 @@ Public Class RadioTransferReceive
             While (_isRunning)
                 Threading.Thread.Sleep(1000)
             End While
+            serverTCP.Stop()
 
 
         Else
@@ -126,11 +132,21 @@ Public Class RadioTransferReceive
     Private Shared Sub OnNewConnection(ByVal sender As TcpBase, ByVal state As Object)
         Dim incomingBuffer(8191) As Byte
         Dim received As Dart.Sockets.Data
+        ' Only whole lines go on to the shared buffer, so the chunks of connections that are open
+        ' at the same time do not mix; an unfinished line left at the disconnect is dropped.
+        Dim pending As New List(Of Byte)
         Do
             received = sender.Read(incomingBuffer)
 
             If received IsNot Nothing Then
-                _backgroundWorkerUDP.ReportProgress(0, received.Buffer.Skip(received.Offset).Take(received.Count).ToArray)
+                pending.AddRange(received.Buffer.Skip(received.Offset).Take(received.Count))
+                Dim lineEnd As Integer = pending.LastIndexOf(10)
+                If lineEnd >= 0 Then
+                    _backgroundWorkerUDP.ReportProgress(0, pending.GetRange(0, lineEnd + 1).ToArray)
+                    pending.RemoveRange(0, lineEnd + 1)
+                ElseIf pending.Count > 8192 Then
+                    pending.Clear()
+                End If
             End If
 
         Loop While sender.State = Dart.Sockets.ConnectionState.Connected
@@ -139,10 +155,12 @@ Public Class RadioTransferReceive
     Private Shared Sub _backgroundWorkerUDP_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles _backgroundWorkerUDP.ProgressChanged
         Try
             Dim buffer() As Byte = CType(e.UserState, Byte())
-            SerialPort_DataReceived(buffer)
+            SyncLock backBufferLock
+                SerialPort_DataReceived(buffer)
+            End SyncLock
 
         Catch ex As Exception
-
+            RaiseEvent OnError(ex.Message)
         End Try
     End Sub
 
