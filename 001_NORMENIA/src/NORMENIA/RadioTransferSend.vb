@@ -40,8 +40,6 @@ Public Class RadioTransferSend
     End Sub
 
     Public Shared Sub Start()
-        _isRunning = True
-
         'validations
         If SettingsModule.Settings.RadioTransferIp = "" Then
             Throw New ApplicationException("No Radio Ip Address")
@@ -50,6 +48,8 @@ Public Class RadioTransferSend
         If Not IPAddress.TryParse(SettingsModule.Settings.RadioTransferIp, _ipEndPoint) Then
             Throw New ApplicationException("Radio Ip Address format not valid: " & SettingsModule.Settings.RadioTransferIp)
         End If
+
+        _isRunning = True
 
         ' Throws if the worker is already running, so call Start only once per run.
         _backgroundWorker.RunWorkerAsync()
