@@ -211,10 +211,18 @@ Public Class SacrificatorSensor
                         ' takes over.
                         [Stop]()
                         Threading.Thread.Sleep(1000)
-                        Start(Settings.BluetoothSensorPort)
+                        NoSignalLabel.Invoke(New ActionHandler(Sub() Start(Settings.BluetoothSensorPort)))
                         SystemHelper.RetryCount += 1
                     End If
                 Catch ex As Exception
+                    If DirectCast(sender, System.ComponentModel.BackgroundWorker).CancellationPending AndAlso (_readBackgroudWorker Is sender OrElse Not _readBackgroudWorker.IsBusy) Then
+                        NoSignalLabel.Invoke(New ActionHandler(Sub()
+                                                                   _readBackgroudWorker = New System.ComponentModel.BackgroundWorker
+                                                                   _readBackgroudWorker.WorkerReportsProgress = True
+                                                                   _readBackgroudWorker.WorkerSupportsCancellation = True
+                                                                   _readBackgroudWorker.RunWorkerAsync()
+                                                               End Sub))
+                    End If
 
                 Finally
                     ' Counters are cleared even when the restart throws, so the next attempt waits
