@@ -112,11 +112,15 @@ namespace InTheHand.Net.Sockets
         }
     }
 
-    public class BluetoothClient
+    public class BluetoothClient : IDisposable
     {
         public BluetoothDeviceInfo[] DiscoverDevices()
         {
             return new BluetoothDeviceInfo[0];
+        }
+
+        public void Dispose()
+        {
         }
     }
 }

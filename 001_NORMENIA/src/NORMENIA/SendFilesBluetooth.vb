@@ -83,7 +83,7 @@ Public Class SendFilesBluetooth
 
     '//Buscar un dispositivo identificándolo por su nombre
     Private Function FindDevice() As BluetoothDeviceInfo
-        Dim btclient As New BluetoothClient
+        Using btclient As New BluetoothClient
         ' Discovery blocks for the whole inquiry, which is why it runs on the worker thread.
         For Each device As BluetoothDeviceInfo In btclient.DiscoverDevices
             device.Update()
@@ -97,6 +97,7 @@ Public Class SendFilesBluetooth
                 End If
             End If
         Next
+        End Using
         Return Nothing
     End Function
 
@@ -105,14 +106,15 @@ Public Class SendFilesBluetooth
     ''' discovery.
     ''' </summary>
     Public Function FindListDevice() As ArrayList
-        Dim btclient As New BluetoothClient
         Dim lista As New ArrayList
+        Using btclient As New BluetoothClient
         For Each device As BluetoothDeviceInfo In btclient.DiscoverDevices
             device.Update()
             device.Refresh()
             device.SetServiceState(BluetoothService.ObexFileTransfer, True)
             lista.Add(device.DeviceName)
         Next
+        End Using
         Return lista
     End Function
 
@@ -149,7 +151,7 @@ Public Class SendFilesBluetooth
     End Enum
 
     Private Sub discoverDevicesWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _discoverDevicesWorker.RunWorkerCompleted
-        If e.Result Is Nothing Then
+        If e.Error IsNot Nothing OrElse e.Result Is Nothing Then
             RaiseEvent OnFinish(SendFilesBluetooth.TransferResult.CANNOT_FIND_DEVICE)
         Else
             Dim btClient As BluetoothDeviceInfo = e.Result
@@ -174,6 +176,7 @@ Public Class SendFilesBluetooth
             btClient.Refresh()
             btClient.SetServiceState(BluetoothService.ObexObjectPush, True)
             If Not btClient.Authenticated Then
+                e.Result = SendFilesBluetooth.TransferResult.TRANSMISSION_ERROR
                 Return
             End If
             Dim i As Integer = 0
@@ -183,7 +186,7 @@ Public Class SendFilesBluetooth
             ' The first failing file stops the rest, and the final 100 is never reported.
             For Each item As String In _files
                 worker.ReportProgress(i, Path.GetFileName(item))
-                Dim fileUri As New Uri("obex://" & btClient.DeviceAddress.ToString() & "/" & item)
+                Dim fileUri As New Uri("obex://" & btClient.DeviceAddress.ToString() & "/" & Path.GetFileName(item))
                 Dim request As New ObexWebRequest(fileUri)
                 request.ReadFile(item)
                 Dim response As ObexWebResponse = request.GetResponse
