@@ -66,6 +66,11 @@ Public Class SerialTransfer
         _serialClient = New wclSerialClient()
         _serialClient.DeviceName = serialPortName
         Dim connect = _serialClient.Connect()
+        If connect <> 0 Then
+            _isRunning = False
+            RaiseEvent OnError("Serial port " + serialPortName + " could not be opened: 0x" + connect.ToString("X8"))
+            Exit Sub
+        End If
         Dim readBufferSize = _serialClient.SetReadBufferSize(4096)
         If Not _writeBackgroudWorker.IsBusy Then
             _writeBackgroudWorker.RunWorkerAsync()
@@ -141,13 +146,18 @@ Public Class SerialTransfer
             Try
 
                 ' A location is only peeked before sending and dequeued afterwards, so if
-                ' SendLocation throws it stays at the head and is tried again on the next pass.
+                ' the write throws it stays at the head and is tried again on the next pass; a
+                ' location that cannot be parsed is dropped.
                 While _toSendLocation.Count > 0
                     Dim location As String
                     SyncLock _toSendLocation
                         location = _toSendLocation.Peek()
                     End SyncLock
-                    SendLocation(location)
+                    Try
+                        SendLocation(location)
+                    Catch exParse As Exception When TypeOf exParse Is FormatException OrElse TypeOf exParse Is OverflowException
+                        Console.WriteLine(exParse.Message)
+                    End Try
                     SyncLock _toSendLocation
                         _toSendLocation.Dequeue()
                     End SyncLock
@@ -380,7 +390,11 @@ Public Class SerialTransfer
         While dataToSend > 0
             Dim sent As Integer = 0
             Dim writeResult As Integer = _serialClient.Write(byteData, sent)
+            If writeResult <> 0 OrElse sent <= 0 Then
+                Throw New IO.IOException("Serial write failed: 0x" + writeResult.ToString("X8"))
+            End If
             dataToSend -= sent
+            byteData = byteData.Skip(sent).ToArray()
         End While
         _writeBackgroudWorker.ReportProgress(0, Nothing)
     End Sub
@@ -423,7 +437,11 @@ Public Class SerialTransfer
         While dataToSend > 0
             Dim sent As Integer = 0
             Dim writeResult As Integer = _serialClient.Write(byteData, sent)
+            If writeResult <> 0 OrElse sent <= 0 Then
+                Throw New IO.IOException("Serial write failed: 0x" + writeResult.ToString("X8"))
+            End If
             dataToSend -= sent
+            byteData = byteData.Skip(sent).ToArray()
         End While
     End Sub
 
@@ -439,7 +457,11 @@ Public Class SerialTransfer
         While dataToSend > 0
             Dim sent As Integer = 0
             Dim writeResult As Integer = _serialClient.Write(byteData, sent)
+            If writeResult <> 0 OrElse sent <= 0 Then
+                Throw New IO.IOException("Serial write failed: 0x" + writeResult.ToString("X8"))
+            End If
             dataToSend -= sent
+            byteData = byteData.Skip(sent).ToArray()
         End While
     End Sub
 
