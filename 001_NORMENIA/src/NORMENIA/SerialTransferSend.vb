@@ -121,7 +121,10 @@ Public Class SerialTransferSend
         ' but 10 bytes before the line ending.
         While Count > 0
             Dim BytesWritten As Integer = 0
-            Res = Comm.Write(Data, BytesWritten)
+            Dim Pending(Count - 1) As Byte
+            Array.Copy(Data, Data.Length - Count, Pending, 0, Count)
+            Res = Comm.Write(Pending, BytesWritten)
+            If BytesWritten <= 0 Then Exit While
             Count -= BytesWritten
         End While
         Res = Comm.Disconnect
