@@ -27,13 +27,14 @@ Public Class UscDownloadProject
     Private _Url As String
 
     Public Event btnDownloadProjetClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private _ProjectDownloaded As Boolean
     Public Property ProjectDownloaded As Boolean
         Get
-            ' The label's visibility is the only store for this flag, so this reads False while
-            ' the control or a parent is hidden, even after setting True.
-            Return lblProjetTelecharge.Visible
+            ' The flag is kept in its own field; the label only shows it.
+            Return _ProjectDownloaded
         End Get
         Set(value As Boolean)
+            _ProjectDownloaded = value
             lblProjetTelecharge.Visible = value
         End Set
     End Property
