@@ -9,8 +9,7 @@ Public Class Wifi
     Public Shared Function ConnectToNormeNiaWifi() As Boolean
 
         Using proc As Process = NewProcess()
-            Dim tempfile As String = System.IO.Path.GetTempFileName()
-            proc.StartInfo.Arguments = "netsh wlan show network"
+            proc.StartInfo.Arguments = "/c netsh wlan show network"
             proc.StartInfo.RedirectStandardOutput = True
             Dim output As String
             Using listProcess As Process = Process.Start(proc.StartInfo)
@@ -44,7 +43,7 @@ Public Class Wifi
             End If
 
             ' netsh connects by name to a saved profile of that name.
-            proc.StartInfo.Arguments = "netsh wlan connect name=" & wifiName
+            proc.StartInfo.Arguments = "/c netsh wlan connect name=" & wifiName
             Using connectProcess As Process = Process.Start(proc.StartInfo)
                 connectProcess.WaitForExit()
             End Using
@@ -87,6 +86,7 @@ Public Class Wifi
         Dim wifiClient As New wclWiFi.wclWiFiClient()
         ' open the WiFi client
         Dim Res = wifiClient.Open()
+        Try
         Dim ifList As wclWiFi.wclWiFiInterfaceData() = Nothing
         ' enumerate WiFi interfaces
         Res = wifiClient.EnumInterfaces(ifList)
@@ -106,6 +106,7 @@ Public Class Wifi
             Dim Networks As wclWiFi.wclWiFiAvailableNetwork() = Nothing
             ' enumerate available networks
             Res = wifiClient.EnumAvailableNetworks(wifiIf.Id, wclWiFi.wclWiFiAvailableNetworkFilter.afNone, Networks)
+            If Networks IsNot Nothing Then
             For Each n As wclWiFi.wclWiFiAvailableNetwork In Networks
                 ' Any nonzero flag value counts, and the first such network in the enumeration
                 ' wins.
@@ -113,9 +114,13 @@ Public Class Wifi
                     Return n.SignalQuality
                 End If
             Next
+            End If
         End If
 
         Return -1
+        Finally
+            wifiClient.Close()
+        End Try
     End Function
 
 End Class
