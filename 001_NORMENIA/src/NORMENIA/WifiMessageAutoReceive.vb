@@ -19,7 +19,9 @@ Public Class WifiMessageAutoReceive
 
     Public Shared Sub Start()
         m_isRunning = True
-        _backgroudWorker.RunWorkerAsync()
+        If Not _backgroudWorker.IsBusy Then
+            _backgroudWorker.RunWorkerAsync()
+        End If
     End Sub
 
     Public Shared Sub [Stop]()
@@ -134,11 +136,13 @@ Public Class WifiMessageAutoReceive
         Dim receivedBytes As Integer = 0
         Dim startTime = Date.Now
         Dim sb As New System.Text.StringBuilder
+        Dim decoder As System.Text.Decoder = System.Text.Encoding.UTF8.GetDecoder()
+        Dim chars As Char() = New Char(System.Text.Encoding.UTF8.GetMaxCharCount(buffer.Length) - 1) {}
         Do
             receivedBytes = socket.Receive(buffer, 0, Math.Min(remainingBytes, WifiTransfer.FILE_CONTENT_BUFFER_SIZE), SocketFlags.None)
             remainingBytes -= receivedBytes
-            sb.Append(System.Text.Encoding.UTF8.GetString(buffer, 0, receivedBytes))
-            If Not socket.Connected Then
+            sb.Append(chars, 0, decoder.GetChars(buffer, 0, receivedBytes, chars, 0))
+            If Not socket.Connected OrElse (receivedBytes = 0 AndAlso remainingBytes > 0) Then
                 Throw New Exception
             End If
         Loop Until remainingBytes = 0
@@ -151,7 +155,8 @@ Public Class WifiMessageAutoReceive
         Dim remainingBytes As Integer = WifiTransfer.FILE_SIZE_LENGTH
         Dim size As Byte() = New Byte(WifiTransfer.FILE_SIZE_LENGTH - 1) {}
         Do Until remainingBytes = 0
-            receivedBytes = socket.Receive(size, remainingBytes, SocketFlags.None)
+            receivedBytes = socket.Receive(size, WifiTransfer.FILE_SIZE_LENGTH - remainingBytes, remainingBytes, SocketFlags.None)
+            If receivedBytes = 0 Then Throw New Exception
             remainingBytes -= receivedBytes
         Loop
         If BitConverter.IsLittleEndian Then
