@@ -154,7 +154,7 @@ Public Class WifiTransferAutoReceive
     End Function
 
     Private Sub ReceiveFiles(sockWait As Socket)
-        While _closeSignal And ReceiveNextFile(sockWait)
+        While _closeSignal AndAlso ReceiveNextFile(sockWait)
         End While
     End Sub
 
@@ -178,6 +178,7 @@ Public Class WifiTransferAutoReceive
 
         While remaining <> 0
             byteCount = sockWait.Receive(bytes, 8 - remaining, remaining, SocketFlags.None)
+            If byteCount = 0 Then Throw New Exception
             remaining -= byteCount
         End While
 
@@ -196,6 +197,7 @@ Public Class WifiTransferAutoReceive
 
         While remaining <> 0
             byteCount = sockWait.Receive(bytes, 256 - remaining, remaining, SocketFlags.None)
+            If byteCount = 0 Then Throw New Exception
             remaining -= byteCount
         End While
 
