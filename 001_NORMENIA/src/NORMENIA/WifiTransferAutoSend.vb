@@ -40,6 +40,7 @@ Public Class WifiTransferAutoSend
             dirWifi = SettingsModule.Settings.ArchDir
             While Not Directory.Exists(dirWifi) OrElse Directory.GetFiles(dirWifi).Length = 0
                 Threading.Thread.Sleep(5000)
+                If Not _doRun Then Exit Sub
             End While
 
             Dim ipAddress = WaitPushApplication()
@@ -51,6 +52,7 @@ Public Class WifiTransferAutoSend
                     CloseConnexion(cxConnexion.Socket)
                 End Using
 
+                If Not _doRun Then Exit Sub
                 Dim files = Directory.GetFiles(SettingsModule.Settings.ArchDir, ResourceStrings.GetString(68652))
                 For Each fileName In files
                     File.Delete(fileName)
@@ -122,11 +124,12 @@ Public Class WifiTransferAutoSend
             End If
         End While
         Try
-            If asyncFiles.IsCompleted Then
-                socketFiles.EndConnect(asyncFiles)
+            If asyncFiles.IsCompleted AndAlso TryEndConnect(socketFiles, asyncFiles) Then
+                socketLogicChannel.Close()
                 Return New TransferConnection(socketFiles, TransferApplication.Local)
-            ElseIf asyncLogicChannel.IsCompleted Then
+            ElseIf asyncLogicChannel.IsCompleted OrElse asyncFiles.IsCompleted Then
                 socketLogicChannel.EndConnect(asyncLogicChannel)
+                socketFiles.Close()
                 Return New TransferConnection(socketLogicChannel, TransferApplication.Ftp)
             Else
                 Throw New NotSupportedException
@@ -138,6 +141,15 @@ Public Class WifiTransferAutoSend
             Catch ex1 As Exception
             End Try
             Throw ex
+        End Try
+    End Function
+
+    Private Function TryEndConnect(socket As Socket, asyncResult As IAsyncResult) As Boolean
+        Try
+            socket.EndConnect(asyncResult)
+            Return True
+        Catch ex As SocketException
+            Return False
         End Try
     End Function
 
