@@ -101,7 +101,12 @@ Public Class WifiTransferSend
     Private Function CreateSocketAndConntectToTcpServer(tcpServer As IPAddress) As Socket
         Const tcpServerPort As Integer = 62310
         Dim tcpServerSocket As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
-        tcpServerSocket.Connect(tcpServer, tcpServerPort)
+        Try
+            tcpServerSocket.Connect(tcpServer, tcpServerPort)
+        Catch
+            tcpServerSocket.Close()
+            Throw
+        End Try
         Return tcpServerSocket
     End Function
 
