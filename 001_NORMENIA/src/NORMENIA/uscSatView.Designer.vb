@@ -40,7 +40,7 @@ Partial Class uscSatView
         '
         Me.lblHdop.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.lblHdop.BackColor = System.Drawing.Color.Transparent
-        Me.lblHdop.Font = New System.Drawing.Font(My.Resources.Culture.TextInfo.ANSICodePage, 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblHdop.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblHdop.Location = New System.Drawing.Point(255, 23)
         Me.lblHdop.Name = "lblHdop"
         Me.lblHdop.Size = New System.Drawing.Size(43, 19)
@@ -52,7 +52,7 @@ Partial Class uscSatView
         Me.Label5.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Label5.AutoSize = True
         Me.Label5.BackColor = System.Drawing.Color.Transparent
-        Me.Label5.Font = New System.Drawing.Font(My.Resources.Culture.TextInfo.ANSICodePage, 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label5.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label5.Location = New System.Drawing.Point(259, 3)
         Me.Label5.Name = "Label5"
         Me.Label5.Size = New System.Drawing.Size(37, 19)
@@ -64,7 +64,7 @@ Partial Class uscSatView
         '
         Me.lblNbSat.AutoSize = True
         Me.lblNbSat.BackColor = System.Drawing.Color.Transparent
-        Me.lblNbSat.Font = New System.Drawing.Font(My.Resources.Culture.TextInfo.ANSICodePage, 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblNbSat.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblNbSat.Location = New System.Drawing.Point(4, 24)
         Me.lblNbSat.Name = "lblNbSat"
         Me.lblNbSat.Size = New System.Drawing.Size(0, 19)
@@ -74,7 +74,7 @@ Partial Class uscSatView
         '
         Me.Label3.AutoSize = True
         Me.Label3.BackColor = System.Drawing.Color.Transparent
-        Me.Label3.Font = New System.Drawing.Font(My.Resources.Culture.TextInfo.ANSICodePage, 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label3.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label3.Location = New System.Drawing.Point(3, 4)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(60, 19)
