@@ -52,6 +52,7 @@ namespace ESRI.ArcGIS.Mobile.Gps
         public GpsFixStatus FixStatus { get; protected set; }
         public int FixSatelliteCount { get; protected set; }
         public double PositionDilutionOfPrecision { get; protected set; } = double.NaN;
+        public double HorizontalDilutionOfPrecision { get; protected set; } = double.NaN;
         public GpsChangeType GpsChangeType { get; protected set; }
         public List<Satellite> SatellitesInView { get; } = new List<Satellite>();
         public List<Satellite> SatellitesUsedInFix { get; } = new List<Satellite>();
@@ -208,6 +209,7 @@ namespace ESRI.ArcGIS.Mobile.Gps
                         _used.Clear();
                         for (int i = 3; i <= 14 && i < f.Length; i++) if (Int(f, i) > 0) _used.Add(Int(f, i));
                         if (Dbl(f, 15) is double pdop) PositionDilutionOfPrecision = pdop;
+                        if (Dbl(f, 16) is double hdop) HorizontalDilutionOfPrecision = hdop;
                         UpdateSatellites();
                         break;
                     }

@@ -40,7 +40,7 @@ namespace ZylSoft.Gps
         private volatile bool _running;
 
         // What the sentences said so far (touched only by the reading thread, and by Position under _lock).
-        private double _latitude, _longitude, _pdop = -1, _speed = double.NaN, _course = double.NaN;
+        private double _latitude, _longitude, _pdop = -1, _hdop = -1, _speed = double.NaN, _course = double.NaN;
         private bool _hasPosition, _idle;
         private DateTime _date = DateTime.MinValue;
         private TimeSpan _time;
@@ -291,6 +291,7 @@ namespace ZylSoft.Gps
             lock (_lock)
             {
                 _pdop = double.TryParse(f[15], NumberStyles.Float, CultureInfo.InvariantCulture, out double pdop) ? pdop : -1;
+                _hdop = f.Length > 16 && double.TryParse(f[16], NumberStyles.Float, CultureInfo.InvariantCulture, out double hdop) ? hdop : -1;
             }
         }
 
@@ -348,7 +349,7 @@ namespace ZylSoft.Gps
         {
             DateTime date = _date == DateTime.MinValue ? DateTime.UtcNow.Date : _date;
             var sats = _satellites.Values.SelectMany(s => s).ToList();
-            return new DmsPosition(_latitude, _longitude, _pdop, DateTime.SpecifyKind(date + _time, DateTimeKind.Utc), sats.AsReadOnly(), _satelliteCount);
+            return new DmsPosition(_latitude, _longitude, _pdop, _hdop, DateTime.SpecifyKind(date + _time, DateTimeKind.Utc), sats.AsReadOnly(), _satelliteCount);
         }
 
         private void Time(string hhmmss)

@@ -53,11 +53,12 @@ namespace ZylSoft.Gps
     /// <summary>A snapshot of what the receiver knows: position, fix time, dilution, satellites.</summary>
     public class DmsPosition
     {
-        internal DmsPosition(double latitude, double longitude, double pdop, DateTime utcDateTime, IList<Satellite> satellites, int satelliteCount)
+        internal DmsPosition(double latitude, double longitude, double pdop, double hdop, DateTime utcDateTime, IList<Satellite> satellites, int satelliteCount)
         {
             LatitudeAsDecimalDegrees = latitude;
             LongitudeAsDecimalDegrees = longitude;
             Pdop = pdop;
+            Hdop = hdop;
             UtcDateTime = utcDateTime;
             Satellites = satellites;
             SatelliteCount = satelliteCount;
@@ -69,6 +70,8 @@ namespace ZylSoft.Gps
         public double LongitudeAsDecimalDegrees { get; }
         /// <summary>Position dilution of precision from GSA; -1 when not known.</summary>
         public double Pdop { get; }
+        /// <summary>Horizontal dilution of precision from GSA; -1 when not known.</summary>
+        public double Hdop { get; }
         /// <summary>Satellites in view (GSV).</summary>
         public IList<Satellite> Satellites { get; }
         /// <summary>Satellites used in the fix (GGA).</summary>

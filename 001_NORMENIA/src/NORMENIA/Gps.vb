@@ -182,8 +182,9 @@ Public Class Gps
     Private Sub OnPosition2DChanged(ByVal sender As Object, ByVal e As ZylSoft.Gps.DmsPositionEventArgs) Handles _gpsReceiver.Position2DChanged
         Me.Latitude = e.Position.LatitudeAsDecimalDegrees
         Me.Longitude = e.Position.LongitudeAsDecimalDegrees
-        ' A Pdop of -1 is reported as NaN.
+        ' A Pdop or Hdop of -1 is reported as NaN.
         Me.PositionDilutionOfPrecision = If(e.Position.Pdop <> -1.0, e.Position.Pdop, Double.NaN)
+        Me.HorizontalDilutionOfPrecision = If(e.Position.Hdop <> -1.0, e.Position.Hdop, Double.NaN)
         Me.DateTime = e.Position.GetLocalDateTime
 
         ' Each 2D position marks the fix as valid; only Idle and Disconnected set it back to

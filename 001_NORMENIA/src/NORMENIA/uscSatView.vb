@@ -41,7 +41,7 @@ Public Class uscSatView
             ' is Nothing.
             SatList.Clear()
             If Connection.SatellitesInView IsNot Nothing Then
-                SatList.AddRange(Connection.SatellitesUsedInFix)
+                SatList.AddRange(Connection.SatellitesInView)
             End If
         End SyncLock
     End Sub
@@ -63,7 +63,7 @@ Public Class uscSatView
                 Next
             End SyncLock
 
-            HDOP = Connection.PositionDilutionOfPrecision
+            HDOP = Connection.HorizontalDilutionOfPrecision
 
             lblNbSat.Text = CountedSatList.Where(Function(s) s.SignalStrength > 0).Count.ToString()
             ' Invariant culture keeps the dot as decimal separator, so 1.26 shows as "1.3".
