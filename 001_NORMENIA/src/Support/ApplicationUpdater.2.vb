@@ -164,7 +164,8 @@ Partial Module ApplicationUpdater
                         Application.DoEvents()
                     End While
                 Catch ex As Exception
-
+                    Dim answer = MsgBox(ex.Message)
+                    Return False
                 Finally
                     exporter = Nothing
                     ' The exporter is dropped and collected before the next step, which runs
@@ -211,7 +212,8 @@ Partial Module ApplicationUpdater
                         Application.DoEvents()
                     End While
                 Catch ex As Exception
-
+                    Dim answer = MsgBox(ex.Message)
+                    Return False
                 Finally
                     exporter = Nothing
                     GC.Collect()
