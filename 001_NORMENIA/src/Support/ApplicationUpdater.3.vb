@@ -109,6 +109,7 @@ Partial Module ApplicationUpdater
             Dim startInfo = New ProcessStartInfo(execName) With {.FileName = execName, .Arguments = ResourceStrings.GetString(71476) & dirBase & ResourceStrings.GetString(118357) & dirTemp & ResourceStrings.GetString(118364) & nomBase, .Verb = ResourceStrings.GetString(33433), .UseShellExecute = False, .RedirectStandardOutput = True, .CreateNoWindow = True}
             app.StartInfo = startInfo
             Dim processStarted As Boolean = app.Start()
+            app.BeginOutputReadLine()
             progressBar.Visible = True
             progressBar.Maximum = 200
             Dim incr As Int32 = 0
@@ -136,10 +137,12 @@ Partial Module ApplicationUpdater
 
         Catch ex As Exception
             Dim aa = MsgBox(ex.Message)
+            Return False
         Finally
             ' Hidden in Finally so the bar disappears whether the utility finished or failed to
             ' start.
             progressBar.Visible = False
+            app.Dispose()
         End Try
 
         Return True
@@ -200,7 +203,7 @@ Partial Module ApplicationUpdater
             ' Row 0 of the grid is its fixed header row, so a count above 1 means at least one
             ' data row came back.
             If grid.Rows.Count > 1 Then
-
+                result = True
                 Dim displayed As Boolean = UpdateProgressDisplay(startDate, endDate, statusLabel, totalArea, progress)
             Else
                 If SettingsModule.Settings.UseFrench Then
@@ -217,7 +220,7 @@ Partial Module ApplicationUpdater
 
     Friend Function BuildStatSummary(ByVal startDate As String, ByVal endDate As String) As String
         If Not ValidateDateRange(startDate, endDate) Then
-            Return False
+            Return Nothing
         End If
         Dim Res As String = ""
         Dim dt As DataTable
@@ -245,7 +248,7 @@ Partial Module ApplicationUpdater
                 Dim drDate As DataRow = dt.Rows(0)
                 Res = ResourceStrings.GetString(118749) & drDate(ResourceStrings.GetString(118758)).ToString & ResourceStrings.GetString(118763) & drDate(ResourceStrings.GetString(112720)).ToString & ResourceStrings.GetString(118776) & drDate(ResourceStrings.GetString(83299)).ToString
                 Res &= ResourceStrings.GetString(118791) & drDate(ResourceStrings.GetString(118816)).ToString
-                TotalSubArea = drDate(ResourceStrings.GetString(112720))
+                If Not IsDBNull(drDate(ResourceStrings.GetString(112720))) Then TotalSubArea = drDate(ResourceStrings.GetString(112720))
             End If
             SettingsModule.Settings.DateStatH = startDate
             SettingsModule.Settings.Save()
