@@ -110,6 +110,13 @@ Partial Module ApplicationUpdater
         Dim SuccesImport As Boolean = False
         Dim dtResultGerm As DataTable = LoadCsvTable(tempoutputfile, True, pb, StrLastImportDate)
 
+        Try
+            If File.Exists(tempoutputfile) Then File.Delete(tempoutputfile)
+        Catch ex As Exception
+        End Try
+
+        If dtResultGerm Is Nothing Then Return False
+
         pb.Refresh()
         pb.Value = 0
         pb.Maximum = 100
@@ -204,7 +211,7 @@ Partial Module ApplicationUpdater
                     Cnx.Open()
                 End If
             Catch ex As Exception
-
+                Throw
             End Try
 
             Using cmd As New SQLiteCommand(strSQL, Cnx)
@@ -214,11 +221,13 @@ Partial Module ApplicationUpdater
             Cnx.Close()
         End Using
 
+        Return True
 
     End Function
 
     Friend Function LoadCsvTable(ByVal Path_Csharp_File As String, ByVal appendData As Boolean, ByRef pb As ProgressBar, ByVal strProjection As String) As DataTable
 
+        Dim Sr As StreamReader = Nothing
         Try
             Dim DictFields As New ArrayList
             Dim DictFieldNames As New ArrayList
@@ -249,7 +258,6 @@ Partial Module ApplicationUpdater
             Dim indxName10 As Integer = DictFieldNames.Add(GetString(82119))
             Dim indxName11 As Integer = DictFieldNames.Add(GetString(82156))
 
-            Dim Sr As New StreamReader(Path_Csharp_File)
             Sr = New StreamReader(Path_Csharp_File)
             Dim s As String = Sr.ReadLine
             ' The first line is the header. An empty file leaves s as Nothing, so Split throws and
@@ -381,7 +389,7 @@ Partial Module ApplicationUpdater
         Catch ex As Exception
             Dim Mg = MsgBox(ex.Message & GetString(119707), MsgBoxStyle.OkOnly)
         Finally
-
+            If Sr IsNot Nothing Then Sr.Close()
         End Try
 
     End Function
