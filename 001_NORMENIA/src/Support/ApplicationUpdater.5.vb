@@ -250,14 +250,17 @@ Partial Module ApplicationUpdater
                 End If
             End If
 
+            LoadGridFromQuery = True
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, SettingsModule.Settings.NORMENIA_Version)
+            Return False
         Finally
             dtTreeMonthlyStats = Nothing
             GC.Collect()
 
         End Try
-        ' This runs after the Try, so the month is saved even when loading the grid failed. CDate
-        ' throws if MonthStr is not a date.
+        ' This runs after the Try, so the month is saved only when loading the grid did not
+        ' throw. CDate throws if MonthStr is not a date.
         SettingsModule.Settings.DateStatH = CDate(MonthStr)
         SettingsModule.Settings.Save()
 
@@ -354,6 +357,7 @@ Partial Module ApplicationUpdater
                             End While
                         Catch ex As Exception
                             MsgBox(ex.Message)
+                            Return False
                         End Try
                     Else
                         Return False
