@@ -198,6 +198,7 @@ Partial Module ApplicationUpdater
 
         Try
             Dim ggg As Boolean = ExecuteCommandWithProgress(databasePath, Sql, progress)
+            Return ggg
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -260,6 +261,7 @@ Partial Module ApplicationUpdater
 
                     statusLabel.Text = ResourceStrings.GetString(121886) & Name & ResourceStrings.GetString(121901) & NumOp & ResourceStrings.GetString(83329) & DureeT.ToString & ResourceStrings.GetString(83350)
                     statusLabel.Text &= LibCodeOp & ResourceStrings.GetString(121926) & Rendement_horaire_m_h.ToString & ResourceStrings.GetString(121959) & (Math.Round(((Productivite_tronconneuses / DureeT)), 2) * 100).ToString & ResourceStrings.GetString(111875)
+                    Return True
 
                 Else
 
