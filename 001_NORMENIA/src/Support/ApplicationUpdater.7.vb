@@ -121,6 +121,8 @@ Namespace Support
                     End If
                 End If
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Information, SettingsModule.Settings.NORMENIA_Version)
+                Exit Sub
             Finally
                 ' Only the local reference is dropped; the grid still holds the table as its
                 ' DataSource.
@@ -128,8 +130,8 @@ Namespace Support
                 System.GC.Collect()
             End Try
 
-            ' This runs after the Try block, so the date is saved whether or not loading
-            ' succeeded.
+            ' This runs after the Try block, so the date is saved only when loading did not
+            ' throw.
             SettingsModule.Settings.DateStatH = dateFrom
             SettingsModule.Settings.Save()
         End Sub
@@ -282,6 +284,7 @@ Namespace Support
                         MsgBox(ResourceStrings.GetString(123772), MsgBoxStyle.Information, SettingsModule.Settings.NORMENIA_Version)
                     End If
                 End If
+                Return True
             Catch ex As Exception
                 ' Errors are shown to the user, and the grid keeps whatever DataSource was
                 ' assigned before the failure.
