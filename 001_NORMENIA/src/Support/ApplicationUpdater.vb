@@ -193,7 +193,7 @@ Partial Module ApplicationUpdater
 
     ''' <summary>
     ''' If DATESYNCRONIZE is empty or its max is NULL, the result is today at midnight. The
-    ''' dd/MM/yyyy text is converted back to a Date under the current culture.
+    ''' value is returned as a Date with no text conversion.
     ''' </summary>
     Private Function GetLastRecordedDate() As DateTime
         Dim query As String = "SELECT max(DATE_DEBUT) FROM DATESYNCRONIZE"
@@ -209,7 +209,7 @@ Partial Module ApplicationUpdater
             Dim today As Date
             today = Now
 
-            Return (today.ToString("dd/MM/yyyy"))
+            Return today.Date
         End If
     End Function
 
@@ -275,7 +275,7 @@ Partial Module ApplicationUpdater
                         ' shows whole percents. For example, 36 billed over 48 elapsed gives 0.75,
                         ' shown as 75 %. Zero elapsed hours gives Infinity or NaN, because Double
                         ' division does not throw.
-                        summaryLabel.Text = "FACTURE A CE JOUR : " & rotationId & " ROTATION: " & agency & " HEURE(S) DEPUIS LE DEMARRAGE: " & elapsedHours.ToString() & " RDMT (HEURE) : " & productivity.ToString() & " UTILISATION: " & ((Math.Round((billedHours / elapsedHours), 2) * 100)).ToString & " %"
+                        summaryLabel.Text = "FACTURE A CE JOUR : " & billedHours.ToString() & " ROTATION: " & rotationId & " AGENCE: " & agency & " HEURE(S) DEPUIS LE DEMARRAGE: " & elapsedHours.ToString() & " RDMT (HEURE) : " & productivity.ToString() & " UTILISATION: " & ((Math.Round((billedHours / elapsedHours), 2) * 100)).ToString & " %"
 
 
                     Case Else
