@@ -156,7 +156,7 @@ Module CscNativeApi
     Public Declare Function CscIsConnected Lib "CSC32.DLL" Alias "cscIsConnected" (ByVal nSocket As Integer) As Integer
     Public Declare Function CscLaunch Lib "CSC32.DLL" Alias "cscLaunch" (ByVal sBrowser As String, ByVal sUrl As String) As Integer
     Public Declare Function CscMakeDotted Lib "CSC32.DLL" Alias "cscMakeDotted" (ByVal nAddress As Integer, ByVal sBuf As String, ByVal nLen As Integer) As Integer
-    Public Declare Function CscMakeDotted4 Lib "CSC32.DLL" Alias "cscMakeDotted4" (ByVal nAddr1 As Integer, ByVal nAddr2 As Integer, ByVal nAddr3 As Integer, ByVal nAddr4 As Integer, ByVal sBuf As String, ByVal nLen As Long) As Integer
+    Public Declare Function CscMakeDotted4 Lib "CSC32.DLL" Alias "cscMakeDotted4" (ByVal nAddr1 As Integer, ByVal nAddr2 As Integer, ByVal nAddr3 As Integer, ByVal nAddr4 As Integer, ByVal sBuf As String, ByVal nLen As Integer) As Integer
     Public Declare Function CscMulticast Lib "CSC32.DLL" Alias "cscMulticast" (ByVal nSocket As Integer, ByVal nValue As Integer) As Integer
     ''' <summary>
     ''' The 16-bit value travels in a 32-bit Integer on both sides of this call.
