@@ -1,11 +1,14 @@
 Namespace Support
 Module OnScreenNumpadHelper
     Private frmOnScreenNumpad As NORMENIA.frmOnScreenNumpad
+    Private numpadTarget As TextBox
 
     Public Sub ShowNumpadFor(ByVal txtBox As TextBox, Optional ByVal Par As Object = Nothing)
-        ' The form is built once, bound to the first text box. Later calls only reposition it.
-        If frmOnScreenNumpad Is Nothing Then
+        ' The form is bound to one text box; it is rebuilt when a different box is requested, otherwise only repositioned.
+        If frmOnScreenNumpad Is Nothing OrElse numpadTarget IsNot txtBox Then
+            If frmOnScreenNumpad IsNot Nothing Then frmOnScreenNumpad.Dispose()
             frmOnScreenNumpad = New NORMENIA.frmOnScreenNumpad(txtBox)
+            numpadTarget = txtBox
         End If
         If Not Par Is Nothing Then
             SetParent(frmOnScreenNumpad.Handle, Par.HWnd)
