@@ -39,8 +39,10 @@ Module SystemHelper
 
 
             Dim status As Boolean = Wow64EnableWow64FsRedirection(prev)
+            Return p IsNot Nothing
         End If
         Dim p1 As Process = Process.Start(ProcessPath)
+        Return p1 IsNot Nothing
 
     End Function
 
