@@ -33,6 +33,8 @@ Namespace Global.System.Diagnostics.Eventing.Reader
     ''' One entry of the log.
     ''' </summary>
     Friend Class EventRecord
+        Implements IDisposable
+
         Private ReadOnly _message As String
 
         Friend Sub New(entry As EventLogEntry)
@@ -47,6 +49,9 @@ Namespace Global.System.Diagnostics.Eventing.Reader
         Public Function FormatDescription() As String
             Return _message
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     ''' <summary>

@@ -10,8 +10,10 @@ Public Class Form1
 
         ' With AutoScaleMode off, the font is shrunk as DPI rises so text keeps the same pixel
         ' height. At 96 DPI it is 14 points; at 144 DPI it is 96*14/144 ≈ 9.3 points.
-        Font = New Font(Font.Name, 96 * 14 / CreateGraphics.DpiX,
-            Font.Style, Font.Unit, Font.GdiCharSet, Font.GdiVerticalFont)
+        Using g = CreateGraphics()
+            Font = New Font(Font.Name, 96 * 14 / g.DpiX,
+                Font.Style, Font.Unit, Font.GdiCharSet, Font.GdiVerticalFont)
+        End Using
         InitializeComponent()
     End Sub
 
@@ -63,6 +65,9 @@ Public Class Form1
         For Each record In files.OrderByDescending(Function(e) e.TimeCreated).Take(10)
             eventStrings.Add(record.LevelDisplayName + ": " + record.TimeCreated.ToString() + ": " + record.FormatDescription())
         Next
+        For Each record In files
+            record.Dispose()
+        Next
 
         ' Si réellement différent, remplacer contenu
         If ListBox1.Items.OfType(Of String).SequenceEqual(eventStrings) Then
@@ -82,10 +87,12 @@ Public Class Form1
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' CreateSubKey creates the key when it is absent. Opening HKLM\SOFTWARE for writing needs
         ' administrator rights.
-        txtDatabase.Text = My.Computer.Registry.LocalMachine.OpenSubKey(“SOFTWARE”, True).CreateSubKey(“VALVOBEX”).CreateSubKey(“ACCELEROMETER”).GetValue("databasePath")
-        ' The stored value must fit the control's 0 to 10000000 range, or setting Value throws.
-        NumericUpDown1.Value = My.Computer.Registry.LocalMachine.OpenSubKey(“SOFTWARE”, True).CreateSubKey(“VALVOBEX”).CreateSubKey(“ACCELEROMETER”).GetValue("interval", 10000)
-        txtMachineName.Text = My.Computer.Registry.LocalMachine.OpenSubKey(“SOFTWARE”, True).CreateSubKey(“VALVOBEX”).CreateSubKey(“ACCELEROMETER”).GetValue("machine", "machine1")
+        Using software = My.Computer.Registry.LocalMachine.OpenSubKey(“SOFTWARE”, True), valvobex = software.CreateSubKey(“VALVOBEX”), key = valvobex.CreateSubKey(“ACCELEROMETER”)
+            txtDatabase.Text = key.GetValue("databasePath")
+            ' The stored value must fit the control's 0 to 10000000 range, or setting Value throws.
+            NumericUpDown1.Value = key.GetValue("interval", 10000)
+            txtMachineName.Text = key.GetValue("machine", "machine1")
+        End Using
         ShowCurrentStatus()
         Me.Hide()
     End Sub
@@ -170,9 +177,11 @@ Public Class Form1
     End Sub
 
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
-        My.Computer.Registry.LocalMachine.OpenSubKey(“SOFTWARE”, True).CreateSubKey(“VALVOBEX”).CreateSubKey(“ACCELEROMETER”).SetValue("interval", NumericUpDown1.Value, Microsoft.Win32.RegistryValueKind.DWord)
-        My.Computer.Registry.LocalMachine.OpenSubKey(“SOFTWARE”, True).CreateSubKey(“VALVOBEX”).CreateSubKey(“ACCELEROMETER”).SetValue("databasePath", txtDatabase.Text, Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.LocalMachine.OpenSubKey(“SOFTWARE”, True).CreateSubKey(“VALVOBEX”).CreateSubKey(“ACCELEROMETER”).SetValue("machine", txtMachineName.Text, Microsoft.Win32.RegistryValueKind.String)
+        Using software = My.Computer.Registry.LocalMachine.OpenSubKey(“SOFTWARE”, True), valvobex = software.CreateSubKey(“VALVOBEX”), key = valvobex.CreateSubKey(“ACCELEROMETER”)
+            key.SetValue("interval", NumericUpDown1.Value, Microsoft.Win32.RegistryValueKind.DWord)
+            key.SetValue("databasePath", txtDatabase.Text, Microsoft.Win32.RegistryValueKind.String)
+            key.SetValue("machine", txtMachineName.Text, Microsoft.Win32.RegistryValueKind.String)
+        End Using
         MsgBox("Paramètres enregistrés.")
     End Sub
 
