@@ -473,7 +473,7 @@ EndRows:
         If dt.Rows.Count <= 0 Then
             moyf = 150
         Else
-            moyf = CInt(Math.Round(SomFreq / dt.Rows.Count, 0))
+            moyf = Math.Max(1, CInt(Math.Round(SomFreq / dt.Rows.Count, 0)))
         End If
         Dim pausem As Double = TempPauseVersusFreq(moyf)
         ' Converts the configured pause length into a number of rows at the average sampling
@@ -1098,7 +1098,7 @@ EndRows:
 
         Dim theta As Double = lon1 - lon2
         Dim dist As Double = Math.Sin(deg2rad(lat1)) * Math.Sin(deg2rad(lat2)) + Math.Cos(deg2rad(lat1)) * Math.Cos(deg2rad(lat2)) * Math.Cos(deg2rad(theta))
-        dist = Math.Acos(dist)
+        dist = Math.Acos(Math.Min(1.0, Math.Max(-1.0, dist)))
         dist = rad2deg(dist)
         ' Degrees of arc times 60 gives nautical miles, and times 1.1515 gives statute miles. For
         ' example, 1 degree gives 69.09 miles.
