@@ -175,6 +175,51 @@ Public Class DialogsTests
     End Sub
 
     <Fact>
+    Public Sub PositionsFromTwoConnectionsAtOnceAreNotMixed()
+        Dim port As Integer = FreePort()
+        With SettingsModule.Settings
+            .PathProjet = NewFolder()
+            .UseMachTranfert = True
+            .SendByRadio = False
+            .SendByIP = True
+            .IpTransferTcp = True
+            .RadioTransferIp = "127.0.0.1"
+            .RadioTransferPort = port
+        End With
+        WaitUntilTheTransfersHaveStopped()
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            Dim pollUntil = Sub(count As String, seconds As Integer)
+                                Dim until As Date = Date.Now.AddSeconds(seconds)
+                                While Date.Now < until AndAlso main.ButTReceiveWifi.Text <> count
+                                    Application.DoEvents()
+                                End While
+                            End Sub
+            Dim send = Sub(client As TcpClient, text As String)
+                           Dim bytes As Byte() = Encoding.ASCII.GetBytes(text)
+                           client.GetStream().Write(bytes, 0, bytes.Length)
+                       End Sub
+            ' A line cut in two by the first machine, with a whole line of a second machine between.
+            Using first As TcpClient = ConnectWhenListening(port), second As TcpClient = ConnectWhenListening(port)
+                send(first, "VE2|3|4612.5|")
+                pollUntil("", 1)
+                send(second, "VE3|1|4613.0|00616.0" & vbLf)
+                pollUntil("1", 5)
+                send(first, "00615.0" & vbLf)
+                pollUntil("2", 5)
+            End Using
+            Assert.Equal("2", main.ButTReceiveWifi.Text)
+        Finally
+            main.Close()
+            StopReceivePolling(main)
+            SettingsModule.Settings.UseMachTranfert = False
+            SettingsModule.Settings.SendByIP = False
+            WaitUntilTheTransfersHaveStopped()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AboutShowsTheProductCodeAndRefusesAWrongKey()
         Dim dialogCode As String = "", aboutCode As String = ""
         Dim openAfterWrongKey As Boolean, keypad As Boolean
