@@ -160,6 +160,19 @@ Public Class FrmConfigGPSTests
     End Sub
 
     <Fact>
+    Public Sub RadioPortThatIsNotANumberKeepsTheSavedPort()
+        ArrangeSettings()
+        SettingsModule.Settings.RadioTransferPort = 5050
+        OpenAsTheMainWindowDoes(
+            Sub(f)
+                f.txtRadioIpTransferPort.Text = "50a"
+                f.btnEnregistrer.PerformClick()
+            End Sub).Dispose()
+
+        Assert.Equal(5050, SettingsModule.Settings.RadioTransferPort)
+    End Sub
+
+    <Fact>
     Public Sub NbLineAcceptsDigitsOnly()
         Using frm As New FrmConfigGPS
             Dim digit As New KeyPressEventArgs("7"c)
