@@ -12,6 +12,7 @@ Imports Nts = NetTopologySuite.Geometries
 ''' template opened in the main window.
 ''' </summary>
 Public Class ImportExportTests
+    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
     ''' <summary>
     ''' Starts the main window and opens a new project from the template the way
@@ -87,6 +88,62 @@ Public Class ImportExportTests
         Finally
             main.Close()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ShapefilesAddedOneAtATimeAreAllListed()
+        Dim main As Frm_NORMENIA = MainWindowWithProject()
+        Try
+            Dim folder As String = NewFolder()
+            Dim wkt As String = main.MobileCache1.SpatialReference.CoordinateSystemString
+            Dim factory As New Nts.GeometryFactory()
+            Dim files As String() = {
+                WriteShapefile(folder, "bornes", ShapeType.Point, wkt, {factory.CreatePoint(New Nts.Coordinate(651234.5, 6862345.25))}),
+                WriteShapefile(folder, "reperes", ShapeType.Point, wkt, {factory.CreatePoint(New Nts.Coordinate(652000, 6863000))})}
+            Using fi As FrmImportData = ImportWindow(main)
+                fi.TabControl1.SelectedIndex = 2
+                ' Each file is picked in the file dialog of its own click on ButaddSHP.
+                For Each file As String In files
+                    AnswerDialogsDuring(Sub() fi.ButaddSHP.PerformClick(),
+                                        Sub(dialog)
+                                            Dim fileDialog As Object = dialog.GetType().GetField("owner", Flags).GetValue(dialog)
+                                            CType(GetType(FileDialog).GetField("fileNameComboBox", Flags).GetValue(fileDialog), ComboBox).Text = file
+                                            CType(GetType(FileDialog).GetField("openSaveButton", Flags).GetValue(fileDialog), Button).PerformClick()
+                                        End Sub)
+                Next
+                Assert.Equal(3, fi.GrdShpToImp.Rows.Count)
+                Assert.Equal(files, {CStr(fi.GrdShpToImp(1, 1)), CStr(fi.GrdShpToImp(2, 1))})
+            End Using
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GpxExportOfALineWritesItsPointsWithTheirHemispheres()
+        Dim project As String = NewProject()
+        Dim folder As String = NewFolder()
+        Using cache As New MobileCache(project)
+            cache.Open()
+            Dim table As FeatureDataTable = cache.FeatureSources("Traces").GetDataTable()
+            Dim row As FeatureDataRow = table.NewRow()
+            table.Rows.Add(row)
+            row.Geometry = New Polyline(New CoordinateCollection({New Coordinate(650000, 6860000), New Coordinate(650100, 6860000)}))
+            table.SaveInFeatureSource()
+            Using bar As New ProgressBar
+                Dim exporter As New MobileExporter(cache, MobileExporter.ExportType.GPX)
+                exporter.ExportLayerToFolder(folder, cache.FeatureSources("Traces"), True, True, "", bar)
+            End Using
+        End Using
+
+        ' Near Paris: north latitude, east longitude.
+        Dim gpx As XDocument = XDocument.Load(Directory.GetFiles(folder, "*.gpx").Single())
+        Dim points = gpx.Descendants(XName.Get("trkpt", "http://www.topografix.com/GPX/1/1")).ToList()
+        Assert.Equal(2, points.Count)
+        For Each point As XElement In points
+            Assert.InRange(Double.Parse(point.Attribute("lat").Value, Globalization.CultureInfo.InvariantCulture), 48, 49)
+            Assert.InRange(Double.Parse(point.Attribute("lon").Value, Globalization.CultureInfo.InvariantCulture), 2, 3)
+        Next
     End Sub
 
     ''' <summary>
