@@ -228,6 +228,20 @@ Public Class MapAndGpsTests
     End Sub
 
     <Fact>
+    Public Sub CancelledLineDialogDropsTheLine()
+        Dim project As String = NewProject()
+        Using main As New Frm_NORMENIA
+            main.Show()
+            OpenProjectBehindLicenceCheck(main, project)
+            ' What the line tool asks once a line is drawn; the user cancels the dialog.
+            Dim args As New MobilePolylineCapture.SetValuesEventArgs
+            AnswerDialogsDuring(Sub() main.SetValuesPolylineHandler(Nothing, args), Sub(f) ClickButton(f, "ButCancel"))
+            Assert.True(args.cancel)
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MeasuresADistanceAndAnAreaFromTaps()
         Dim project As String = NewProject()
         Using main As New Frm_NORMENIA
