@@ -126,6 +126,24 @@ Public Class MainWindowJobsTests
     End Sub
 
     <Fact>
+    Public Sub NumpadTypesIntoTheBoxItWasLastOpenedFor()
+        Support.SettingsModule.Settings.PathProjet = NewFolder()
+        Using check As New FrmVerifLong
+            check.Show()
+            Try
+                check.ButtextMMach.PerformClick()
+                check.ButTextMR.PerformClick()
+                Dim pad As frmOnScreenNumpad = Application.OpenForms.OfType(Of frmOnScreenNumpad)().Single(Function(f) Not f.IsDisposed)
+                pad.btn1.PerformClick()
+                Assert.Equal("", check.TxtMMachine.Text)
+                Assert.Equal("1", check.TxtMesure.Text)
+            Finally
+                Support.OnScreenNumpadHelper.DisposeNumpad()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BufferOptionsAreSavedAndDrawnAroundTheFix()
         With Support.SettingsModule.Settings
             .Buffer1 = 10
