@@ -141,4 +141,33 @@ Public Class OperatorAndActivityTests
             Assert.InRange(Double.Parse(cell(5)), 0.0, 1.0)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OldWeeksFilesGoToTheArchiveWhenWorkIsLogged()
+        Settings.PathProjet = NewFolder()
+        Settings.ArchDir = NewFolder()
+        Settings.LastOpen = ""
+        Settings.Operateur = "/Alice"
+        Settings.OperateurEnCours = "Alice"
+        Settings.Travaux = "Abattage;Débardage"
+        For Each week As String In {"20250106", "20250113", "20250120"}
+            File.WriteAllText(Path.Combine(Settings.ArchDir, week & "_" & Settings.IdMAchine & "_Suivi_Travail.xls"), "")
+        Next
+        Dim main As New Frm_NORMENIA
+        main.Show()
+        AnswerDialogsDuring(Sub() main.ButInfOpe_TR.PerformClick(),
+                            Sub(form)
+                                Dim dialog As FrmOpera_Trav = TryCast(form, FrmOpera_Trav)
+                                If dialog Is Nothing Then Return
+                                dialog.Cbodomt.Text = "Débardage"
+                                dialog.btnSave.PerformClick()
+                            End Sub)
+        CloseDialogsDuring(Sub() main.Close())
+
+        ' Each entry zips the oldest weeks until two files are left, this week's among them.
+        Dim kept As String() = Directory.GetFiles(Settings.ArchDir, "*_Suivi_Travail.xls").Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray()
+        Assert.Equal(2, kept.Length)
+        Assert.Equal("20250120_" & Settings.IdMAchine & "_Suivi_Travail.xls", kept(0))
+        Assert.NotEmpty(Directory.GetFiles(Path.Combine(Settings.ArchDir, "ARCHIVE"), "*.zip"))
+    End Sub
 End Class
