@@ -56,4 +56,25 @@ Public Class GpxControlTests
         CloseDialogsDuring(Sub() result = GpxControl.GpxControl.GetAllGpxPoint(path, 0, "00-0000-000-0"))
         Assert.Null(result)
     End Sub
+
+    <Fact>
+    Public Sub MergeGPXTracksGivesAStandstillZeroDistanceAndAPause()
+        ' Two points at one position a second apart: the average interval rounds to 0 s, and the
+        ' cosine sum of the distance comes out a hair above 1 at this latitude.
+        Dim path As String = IO.Path.Combine(NewFolder(), "arret.gpx")
+        File.WriteAllText(path,
+            "<?xml version=""1.0"" encoding=""UTF-8""?>" &
+            "<gpx version=""1.1"" creator=""test"" xmlns=""http://www.topografix.com/GPX/1/1"">" &
+            "<trk><name>Arret</name><trkseg>" &
+            "<trkpt lat=""40.0032"" lon=""6.26""><time>2026-05-01T08:00:00Z</time></trkpt>" &
+            "<trkpt lat=""40.0032"" lon=""6.26""><time>2026-05-01T08:00:01Z</time></trkpt>" &
+            "</trkseg></trk></gpx>")
+
+        Dim merged As ArrayList = GpxControl.GpxControl.MergeGPXTracks(New ArrayList From {path}, SerialNumber)
+        Dim rows As DataTable = CType(Assert.Single(merged), DataTable)
+        Assert.Equal(2, rows.Rows.Count)
+        Assert.Equal(0.0, CDbl(rows.Rows(1)("distance")))
+        Assert.Equal(0.0, CDbl(rows.Rows(1)("Speed")))
+        Assert.Equal("X", CStr(rows.Rows(1)("Pause")))
+    End Sub
 End Class
