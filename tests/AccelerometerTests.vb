@@ -104,6 +104,24 @@ Public Class AccelerometerTests
         Assert.Equal({"VE2"}, ReadRows(Path.Combine(folder, "VE2.accelerometer")).Rows.Cast(Of DataRow)().Select(Function(row) CStr(row("machine"))))
     End Sub
 
+    <Fact>
+    Public Sub ServiceStartFailsWhenItsDatabaseFolderIsMissing()
+        Using key As RegistryKey = ServiceKey()
+            key.SetValue("databasePath", Path.Combine(NewFolder(), "absent"))
+            key.SetValue("machine", "VE3")
+        End Using
+        Dim service As AppDomain = AppDomain.CreateDomain("service", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Try
+            Assert.ThrowsAny(Of Exception)(Sub() service.DoCallBack(AddressOf StartService))
+        Finally
+            AppDomain.Unload(service)
+        End Try
+    End Sub
+
+    Private Shared Sub StartService()
+        GetType(Service.AccelerometerService).GetMethod("OnStart", Flags).Invoke(New Service.AccelerometerService(), {New String() {}})
+    End Sub
+
     Private Shared Sub StartServiceAndTick()
         GetType(Service.AccelerometerService).GetMethod("OnStart", Flags).Invoke(New Service.AccelerometerService(), {New String() {}})
         Tick()
