@@ -231,4 +231,25 @@ Public Class MainWindowJobsTests
             main.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub VolumeFollowUpRefusesARowWithoutItsState()
+        Dim project As String = NewProject(lastOpen:=True)
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            Dim refused As List(Of String) = Nothing
+            AnswerDuring(Of FrmSuiviVolume)(
+                Sub(volume)
+                    volume.ButAddVol.PerformClick()
+                    volume.GrdSuivieVol.Item(volume.GrdSuivieVol.Rows.Count - 1, "Remarque") = "RAS"
+                    refused = CloseDialogsDuring(Sub() volume.btnEnregistrer.PerformClick())
+                    volume.Close()
+                End Sub, Sub() CallPrivate(main, "OpenVolumeMonitor"))
+            Assert.Equal(1, refused.Count)
+            Assert.False(IO.File.Exists(Path.Combine(project, "Suivie.grdxml")), "Suivie.grdxml")
+        Finally
+            main.Close()
+        End Try
+    End Sub
 End Class
