@@ -244,4 +244,18 @@ Public Class ImportExportTests
             Support.SettingsModule.Settings.UseAccelerometer = False
         End Try
     End Sub
+
+    <Fact>
+    Public Sub OperatorCodesAreImportedWithoutTheirQuotes()
+        Support.SettingsModule.Settings.PathProjet = NewFolder()
+        Dim json As String = Path.Combine(Support.SettingsModule.Settings.PathProjet, "GSF_NAV_Current_CodeUtil.json")
+        File.WriteAllText(json, "{" & vbCrLf & "  ""Codes"": [" & vbCrLf & "    ""12""," & vbCrLf & "    ""34""" & vbCrLf & "  ]," & vbCrLf &
+                          "  ""Noms"": [" & vbCrLf & "    ""Martin""," & vbCrLf & "    ""Durand""" & vbCrLf & "  ]" & vbCrLf & "}")
+        Using stats As New FrmStatHData
+            Assert.True(stats.ImportRegexRecords(json))
+        End Using
+        Dim rows As DataTable = VALVOBEX.SQLiteEditor.ExecuteQuery(Path.Combine(Support.SettingsModule.Settings.PathProjet, ViewPoints.TPDA_DB),
+            "SELECT ROULEUR, NomUtil FROM CodeUtil ORDER BY NumUtil", "ExtData", Support.SystemHelper.ConfigFileName)
+        Assert.Equal({"12 Martin", "34 Durand"}, rows.Rows.Cast(Of DataRow)().Select(Function(r) r(0) & " " & r(1)))
+    End Sub
 End Class
