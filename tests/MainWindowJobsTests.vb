@@ -126,6 +126,24 @@ Public Class MainWindowJobsTests
     End Sub
 
     <Fact>
+    Public Sub NumpadTypesIntoTheBoxItWasLastOpenedFor()
+        Support.SettingsModule.Settings.PathProjet = NewFolder()
+        Using check As New FrmVerifLong
+            check.Show()
+            Try
+                check.ButtextMMach.PerformClick()
+                check.ButTextMR.PerformClick()
+                Dim pad As frmOnScreenNumpad = Application.OpenForms.OfType(Of frmOnScreenNumpad)().Single(Function(f) Not f.IsDisposed)
+                pad.btn1.PerformClick()
+                Assert.Equal("", check.TxtMMachine.Text)
+                Assert.Equal("1", check.TxtMesure.Text)
+            Finally
+                Support.OnScreenNumpadHelper.DisposeNumpad()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BufferOptionsAreSavedAndDrawnAroundTheFix()
         With Support.SettingsModule.Settings
             .Buffer1 = 10
@@ -209,6 +227,27 @@ Public Class MainWindowJobsTests
                 End Sub, Sub() CallPrivate(main, "OpenVolumeMonitor"))
             Assert.Equal("Martin", operators)
             Assert.Equal("120 -30", difference)
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub VolumeFollowUpRefusesARowWithoutItsState()
+        Dim project As String = NewProject(lastOpen:=True)
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            Dim refused As List(Of String) = Nothing
+            AnswerDuring(Of FrmSuiviVolume)(
+                Sub(volume)
+                    volume.ButAddVol.PerformClick()
+                    volume.GrdSuivieVol.Item(volume.GrdSuivieVol.Rows.Count - 1, "Remarque") = "RAS"
+                    refused = CloseDialogsDuring(Sub() volume.btnEnregistrer.PerformClick())
+                    volume.Close()
+                End Sub, Sub() CallPrivate(main, "OpenVolumeMonitor"))
+            Assert.Equal(1, refused.Count)
+            Assert.False(IO.File.Exists(Path.Combine(project, "Suivie.grdxml")), "Suivie.grdxml")
         Finally
             main.Close()
         End Try
