@@ -7,7 +7,7 @@ namespace FenvaRix
 {
     using System.Runtime.InteropServices;
 
-    // IID from the bytes in __RenvaliaCRWrapper_EventProvider.Init (Interop.FenvaRix.2.cs).
+    // IID from the bytes in __RenvaliaCRWrapper_EventProvider.Init (__RenvaliaCRWrapper_EventProvider.cs).
     [ComImport, Guid("9C3131FC-8B72-11D5-BB8B-CC4DE7D0DE76"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType((short)4240)]
     public interface __RenvaliaCRWrapper
     {

@@ -32,12 +32,12 @@ namespace Spire.PdfViewer.Forms
 
 namespace Spire.Pdf
 {
-    // Only imported by ApplicationUpdater.5.vb; no type of it is used.
+    // Only imported by ApplicationUpdater.ProjectImport.vb; no type of it is used.
     internal static class NamespaceMarker { }
 }
 
 namespace Spire.Pdf.Graphics
 {
-    // Only imported by ApplicationUpdater.5.vb; no type of it is used.
+    // Only imported by ApplicationUpdater.ProjectImport.vb; no type of it is used.
     internal static class NamespaceMarker { }
 }

@@ -1,6 +1,6 @@
 Namespace NORMENIA
     ''' <summary>
-    ''' Names and formats used by the automatic deletion of old reports (Frm_NORMENIA.13.vb), which
+    ''' Names and formats used by the automatic deletion of old reports (Frm_NORMENIA.ArchiveTimer.vb), which
     ''' imports this module.
     ''' </summary>
     Public Module Enum_def

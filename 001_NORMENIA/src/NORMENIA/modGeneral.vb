@@ -16,19 +16,19 @@ Namespace NORMENIA
 
         ''' <summary>Layers of a project; 3 is the layer of lines (FrmDelLineorPoint).</summary>
         Public ReadOnly All_Layer_Name As String() = {"wpts", "Waypoints", "Layer_Polygon", "Traces", "TR"}
-        ''' <summary>Layers of the delete-line and transfer-status tools, and the title separator (Frm_NORMENIA.7.vb).</summary>
+        ''' <summary>Layers of the delete-line and transfer-status tools, and the title separator (Frm_NORMENIA.WaypointsAndOpenProject.vb).</summary>
         Public Const CircuitChar As String = "Traces"
         Public Const ptstbchar As String = "wpts"
         Public Const GSSV As String = " - "
 
-        ' Columns of the work grid Grdtravaux (Frm_NORMENIA.18.vb); column 0 is the row header.
+        ' Columns of the work grid Grdtravaux (Frm_NORMENIA.WorksLog.vb); column 0 is the row header.
         Public Const HeadStart As Integer = 1
         Public Const HeaderEnd As Integer = 2
         Public Const Activit As Integer = 3
         Public Const [Operator] As Integer = 4
         Public Const Duree As Integer = 5
         Public Const DureeString As Integer = 6
-        ' Columns of the table of photos to archive (Frm_NORMENIA.18.vb).
+        ' Columns of the table of photos to archive (Frm_NORMENIA.WorksLog.vb).
         Public Const FullPath As String = "FullPath"
         Public Const CreatDt As String = "CreatDt"
 
