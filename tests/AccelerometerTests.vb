@@ -8,7 +8,7 @@ Imports AccelerometerManager
 Imports Service = AccelerometerWindowsService
 
 ''' <summary>
-''' The accelerometer service (008) and its manager (007). Both use the key
+''' The accelerometer service (AccelerometerWindowsService) and its manager (AccelerometerManager). Both use the key
 ''' HKLM\SOFTWARE\VALVOBEX\ACCELEROMETER; under Mono the registry is kept in files, and writing
 ''' LocalMachine needs root.
 ''' </summary>
@@ -84,7 +84,7 @@ Public Class AccelerometerTests
         Using key As RegistryKey = ServiceKey()
             key.SetValue("databasePath", folder)
             key.SetValue("machine", "VE1")
-            ' The longest interval 007 offers: the timer doesn't fire during the test.
+            ' The longest interval AccelerometerManager offers: the timer doesn't fire during the test.
             key.SetValue("interval", 10000000)
         End Using
         ' The service runs in a domain of its own, as in its own process: Mono's registry cache

@@ -1,7 +1,7 @@
 // Stand-in for AForge.NET (AForge.Video, AForge.Video.DirectShow, AForge.Controls): webcam capture
 // through DirectShow, which is not here. One plain camera is listed; while it runs, each frame is
 // a blank image of its frame size (no real capture); VideoSourcePlayer is a plain Control that
-// draws nothing. Written from the callers in 001_NORMENIA.
+// draws nothing. Written from the callers in NORMENIA.
 using System;
 using System.Collections;
 using System.Drawing;

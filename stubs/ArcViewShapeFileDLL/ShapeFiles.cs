@@ -1,5 +1,5 @@
 // Stand-in for ArcViewShapeFileDLL (namespace ArcViewShapeFileDLL): ShapeFiles, ShapeField and the
-// collections they return. Written from the callers in 001_NORMENIA (MobileExporter.ExportArcViewShp and
+// collections they return. Written from the callers in NORMENIA (MobileExporter.ExportArcViewShp and
 // CreateSchema write shapefiles; FrmImportData.importSHP1 reads them). Shapefiles are read and written for
 // real by NetTopologySuite.IO.Esri.Shapefile. The callers never close a file, so every CreateShape
 // rewrites the whole file set (.shp, .shx, .dbf) and it is complete after each record.

@@ -1,5 +1,5 @@
 // Stand-in for ComponentOne C1Zip (C1.C1Zip): C1ZipFile writes real zip archives (optionally
-// password-protected, classic zip encryption) through SharpZipLib. Written from the callers in 001_NORMENIA.
+// password-protected, classic zip encryption) through SharpZipLib. Written from the callers in NORMENIA.
 using System;
 using System.IO;
 using ICSharpCode.SharpZipLib.Zip;

@@ -1,6 +1,6 @@
 // Stand-in for ComponentOne C1FlexGrid (C1.Win.C1FlexGrid.C1FlexGrid): a grid control that keeps its cells
 // (values, check boxes, styles), rows and columns for real, binds a DataTable, and shows them in a
-// DataGridView (virtual mode) inside. Written from the callers in 001_NORMENIA.
+// DataGridView (virtual mode) inside. Written from the callers in NORMENIA.
 //
 // A new grid has 10 columns and 1 row. Rows.Fixed rows (default 1) are headers: row 0 shows the column captions, and Item(0, c) is Cols(c).Caption.
 // Cols.Fixed columns (default 1) are grey header columns on the left. A DataTable given to DataSource

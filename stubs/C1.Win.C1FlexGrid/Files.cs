@@ -1,6 +1,6 @@
 // Stand-in for ComponentOne C1FlexGrid (C1.Win.C1FlexGrid.C1FlexGrid): SaveExcel (a real .xls workbook,
 // written with NPOI's HSSF), WriteXml/ReadXml (the grid's columns, rows and cells in an XML file of this
-// stand-in's own layout, read back by ReadXml) and the ColumnInfo/StyleInfo texts. Written from the callers in 001_NORMENIA.
+// stand-in's own layout, read back by ReadXml) and the ColumnInfo/StyleInfo texts. Written from the callers in NORMENIA.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;

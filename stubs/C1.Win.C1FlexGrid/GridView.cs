@@ -1,5 +1,5 @@
 // Stand-in for ComponentOne C1FlexGrid (C1.Win.C1FlexGrid): the DataGridView (virtual mode) that shows the
-// grid's cells, with check boxes, cell buttons, choice lists and header filters. Written from the callers in 001_NORMENIA.
+// grid's cells, with check boxes, cell buttons, choice lists and header filters. Written from the callers in NORMENIA.
 using System;
 using System.Collections.Generic;
 using System.Drawing;

@@ -1,5 +1,5 @@
 // Stand-in for ComponentOne C1FlexGrid (C1.Win.C1FlexGrid): rows, columns, cell styles, ranges, event
-// arguments and the enums that the callers name. Written from the callers in 001_NORMENIA.
+// arguments and the enums that the callers name. Written from the callers in NORMENIA.
 using System;
 using System.Collections;
 using System.Collections.Generic;

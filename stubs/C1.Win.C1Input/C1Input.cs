@@ -1,5 +1,5 @@
 // Stand-in for ComponentOne C1Input (C1.Win.C1Input): the C1TextBox and C1DateEdit boxes, the option
-// objects that the designers set (plain properties) and their enums. Written from the callers in 001_NORMENIA.
+// objects that the designers set (plain properties) and their enums. Written from the callers in NORMENIA.
 // C1DateEdit keeps a real date in Value, shows it in Text with CustomFormat (or DisplayFormat.CustomFormat,
 // else the short date), parses typed text back on leaving, and drops down a month calendar in DropDownForm.
 using System;

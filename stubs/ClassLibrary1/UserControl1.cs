@@ -1,6 +1,6 @@
 // Stand-in for ClassLibrary1 (an in-house converter of harvester files whose formats the code does not
 // show): both converters report that they converted nothing (False) and write no file. Written from the
-// callers in 001_NORMENIA.
+// callers in NORMENIA.
 namespace ClassLibrary1
 {
     public class UserControl1

@@ -1,6 +1,6 @@
 // Stand-in for Dart PowerTCP Sockets (Dart.Sockets): real TCP and UDP over System.Net.Sockets.
-// Only the types and members that 001_NORMENIA calls (RadioTransferSend.vb, RadioTransferReceive.vb).
-// Written from the callers in 001_NORMENIA.
+// Only the types and members that NORMENIA calls (RadioTransferSend.vb, RadioTransferReceive.vb).
+// Written from the callers in NORMENIA.
 using System;
 using System.ComponentModel;
 using System.Diagnostics;

@@ -1,5 +1,5 @@
 // Stand-in for the ArcGIS Mobile library (ESRI.ArcGIS.Mobile.CatalogServices): the catalog of an
-// online ArcGIS server. Written from the callers in 001_NORMENIA. No online server can be reached
+// online ArcGIS server. Written from the callers in NORMENIA. No online server can be reached
 // by this stand-in: every request completes with an error (a WebException), which the callers
 // handle.
 using System;

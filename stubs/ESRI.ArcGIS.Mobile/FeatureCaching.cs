@@ -1,6 +1,6 @@
 // Stand-in for the ArcGIS Mobile library (ESRI.ArcGIS.Mobile.FeatureCaching): the mobile cache of
 // feature sources, its data tables and rows, query filters and symbols. Written from the callers
-// in 001_NORMENIA.
+// in NORMENIA.
 //
 // A cache lives in its StoragePath folder. The folder holds MobileCache.xml (text schema: the
 // spatial reference, its extent (with the features', the map's full extent) and, per feature

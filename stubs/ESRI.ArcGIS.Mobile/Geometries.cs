@@ -1,5 +1,5 @@
 // Stand-in for the ArcGIS Mobile library (ESRI.ArcGIS.Mobile.Geometries): coordinates, points,
-// polylines, polygons and envelopes. Written from the callers in 001_NORMENIA. Lengths, areas,
+// polylines, polygons and envelopes. Written from the callers in NORMENIA. Lengths, areas,
 // buffers and spatial relations are handed on to NetTopologySuite; ImportFromEsriShape and
 // ExportToEsriShape read and write the Esri shapefile record layout (little-endian).
 using System;

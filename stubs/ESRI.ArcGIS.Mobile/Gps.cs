@@ -1,5 +1,5 @@
 // Stand-in for the ArcGIS Mobile library (ESRI.ArcGIS.Mobile.Gps): GPS connections and the GPS
-// display layer. Written from the callers in 001_NORMENIA. SerialPortGpsConnection reads NMEA 0183
+// display layer. Written from the callers in NORMENIA. SerialPortGpsConnection reads NMEA 0183
 // sentences (GGA, RMC, GSA, GSV) from the serial port named by PortName (System.IO.Ports; under
 // Mono a pseudo-terminal works) and raises GpsChanged with position, course, speed, fix status and
 // satellites. Events are raised on the thread that called Open when it has a synchronization

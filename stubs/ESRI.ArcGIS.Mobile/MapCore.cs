@@ -1,5 +1,5 @@
 // Stand-in for the ArcGIS Mobile library (ESRI.ArcGIS.Mobile): MapLayer, MapSurface and
-// MapMouseEventArgs. Written from the callers in 001_NORMENIA. A renderer cannot be had: layers
+// MapMouseEventArgs. Written from the callers in NORMENIA. A renderer cannot be had: layers
 // draw only what they draw themselves (the program's own layers and graphics) on the map's
 // Graphics through MapSurface.
 using System;

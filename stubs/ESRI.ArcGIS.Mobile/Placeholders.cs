@@ -1,6 +1,6 @@
-// Stand-in for the ArcGIS Mobile library: namespaces that 001_NORMENIA imports but from which it
+// Stand-in for the ArcGIS Mobile library: namespaces that NORMENIA imports but from which it
 // uses no type. Each holds an internal placeholder so that the Imports resolve. Written from the
-// callers in 001_NORMENIA.
+// callers in NORMENIA.
 namespace ESRI.ArcGIS { internal static class NamespacePlaceholder { } }
 namespace ESRI.ArcGIS.Mobile.Geodatabase { internal static class NamespacePlaceholder { } }
 namespace ESRI.ArcGIS.Mobile.Geometries.Utility { internal static class NamespacePlaceholder { } }

@@ -1,5 +1,5 @@
 // Stand-in for the ArcGIS Mobile library (ESRI.ArcGIS.Mobile.DataProducts.RasterData): tile map
-// layers. Written from the callers in 001_NORMENIA. Reading and drawing Esri tile caches needs the
+// layers. Written from the callers in NORMENIA. Reading and drawing Esri tile caches needs the
 // library's renderer, which cannot be had: Open reports that the cache cannot be read.
 using System;
 using System.IO;

@@ -1,5 +1,5 @@
 // Stand-in for the ArcGIS Mobile library (ESRI.ArcGIS.Mobile.SpatialReferences): spatial
-// references and units. Written from the callers in 001_NORMENIA. The projection maths is handed
+// references and units. Written from the callers in NORMENIA. The projection maths is handed
 // on to ProjNET; a reference is made from WKT (Create(String), the cache schema) or from a known
 // factory code (4326, 2154, 27572, 3857 and the WGS 84 UTM zones 32601-32660 / 32701-32760).
 using System;

@@ -1,5 +1,5 @@
 // Stand-in for the ArcGIS Mobile library (ESRI.ArcGIS.Mobile.WinForms): the Map control, map
-// actions, graphic layers. Written from the callers in 001_NORMENIA. The Map keeps the state the
+// actions, graphic layers. Written from the callers in NORMENIA. The Map keeps the state the
 // program reads and writes (layers, extent, scale, rotation, action, spatial reference), converts
 // between screen and map coordinates, raises ExtentChanged, MapPaint and MapMouseDoubleClick and
 // hands mouse and key events to the active MapAction. It does not render the cache's features (no

@@ -1,6 +1,6 @@
 // Stand-in for ExifLibrary (ExifLibNet, namespace ExifLibrary): ImageFile reads a JPEG, keeps all of
 // its segments and re-writes its EXIF block (APP1, TIFF IFD0/Exif/Interop/GPS/IFD1 with thumbnail)
-// with the properties set. Written from the callers in 001_NORMENIA; the layout follows the JPEG and
+// with the properties set. Written from the callers in NORMENIA; the layout follows the JPEG and
 // EXIF 2.2 standards. Offsets inside maker notes are copied as they are.
 using System;
 using System.Collections.Generic;

@@ -1,6 +1,6 @@
 // Stand-in for ExifLibrary (ExifLibNet, namespace ExifLibrary): the tags and property types that
 // Frm_NORMENIA.PhotoExifAndArchiving.vb writes into a JPEG (GPS position, altitude, date). Written from the callers in
-// 001_NORMENIA; tag numbers and value types follow the EXIF 2.2 standard.
+// NORMENIA; tag numbers and value types follow the EXIF 2.2 standard.
 using System;
 using System.Collections.Generic;
 using System.Text;

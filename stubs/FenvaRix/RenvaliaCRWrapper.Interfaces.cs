@@ -1,8 +1,8 @@
 // Stand-in for the interop interfaces that tlbimp would generate for the ActiveX control
-// {9C3131FB-8B72-11D5-BB8B-CC4DE7D0DE76} and that 003_FenvaRix lacks: the source dispinterface
+// {9C3131FB-8B72-11D5-BB8B-CC4DE7D0DE76} and that FenvaRix lacks: the source dispinterface
 // __RenvaliaCRWrapper, its event interface __RenvaliaCRWrapper_Event and the coclass interface
-// RenvaliaCRWrapper. Written from the callers in 002_AxFenvaRix and 003_FenvaRix. Plain: the source
-// interface has no events (002's multicaster and 003's sink helper implement none); the control is not here.
+// RenvaliaCRWrapper. Written from the callers in AxFenvaRix and FenvaRix. Plain: the source
+// interface has no events (AxFenvaRix's multicaster and FenvaRix's sink helper implement none); the control is not here.
 namespace FenvaRix
 {
     using System.Runtime.InteropServices;

@@ -1,8 +1,8 @@
 // Stand-in for the 31 properties of the interop interface FenvaRix._RenvaliaCRWrapper (and its coclass
 // RenvaliaCRWrapperClass) that tlbimp would generate from the type library of the ActiveX control
-// {9C3131FB-8B72-11D5-BB8B-CC4DE7D0DE76}. Written from the callers in 002_AxFenvaRix (names, types and
+// {9C3131FB-8B72-11D5-BB8B-CC4DE7D0DE76}. Written from the callers in AxFenvaRix (names, types and
 // DispIds as AxInterop.FenvaRix.cs forwards them; AxRenvaliaCRWrapper.CtlBottom reads Bottom). Plain: the
-// control is not here, so nothing behind these declarations runs; they only let 002 and 003 compile.
+// control is not here, so nothing behind these declarations runs; they only let AxFenvaRix and FenvaRix compile.
 namespace FenvaRix
 {
     using System.Runtime.CompilerServices;

@@ -1,5 +1,5 @@
 // Stand-in for TMS FlexCel (FlexCel.Core): the range and option types that FrmStatHData passes to
-// XlsFile. Written from the callers in 001_NORMENIA.
+// XlsFile. Written from the callers in NORMENIA.
 using NPOI.SS.Util;
 
 namespace FlexCel.Core

@@ -1,7 +1,7 @@
 // Stand-in for TMS FlexCel (FlexCel.XlsAdapter.XlsFile): opens a workbook, sets cells, inserts
 // copies of and deletes row ranges and saves, for real, through NPOI (.xls and .xlsx; saving an .xls
 // template as .xlsx converts values, formulas, styles, column widths and merged cells). Written from
-// the callers in 001_NORMENIA.
+// the callers in NORMENIA.
 using System;
 using System.Collections.Generic;
 using System.IO;

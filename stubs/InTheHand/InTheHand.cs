@@ -1,6 +1,6 @@
 // Stand-in for 32feet.NET (InTheHand.Net, InTheHand.Net.Bluetooth, InTheHand.Net.Sockets,
 // InTheHand.Windows.Forms): Bluetooth discovery, device information and OBEX push. Written from the
-// callers in 001_NORMENIA (SendFilesBluetooth.vb).
+// callers in NORMENIA (SendFilesBluetooth.vb).
 // Plain: a Bluetooth radio is a device this stand-in does not drive. As on a machine without a
 // radio, discovery finds no device, a device looked up by address is unknown and not
 // authenticated, the device dialog shows nothing and returns Cancel, and an OBEX request fails

@@ -1,5 +1,5 @@
 // Stand-in for the MapWinGIS COM library (namespace MapWinGIS): GeoProjection. Written from the callers
-// in 001_NORMENIA (ImportFromAutoDetect and ImportFromESRI get the map cache's CoordinateSystemString, a
+// in NORMENIA (ImportFromAutoDetect and ImportFromESRI get the map cache's CoordinateSystemString, a
 // WKT). The WKT is parsed by ProjNET, which Shapefile.Reproject then uses for real.
 namespace MapWinGIS
 {

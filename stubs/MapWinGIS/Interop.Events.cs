@@ -1,9 +1,9 @@
-// Stand-in for the interop types of the MapWinGIS COM library (namespace MapWinGIS) that part 005's
+// Stand-in for the interop types of the MapWinGIS COM library (namespace MapWinGIS) that part MapWinGIS's
 // fragments (VectorClass, the _DMapEvents and _ITableEvents sink helpers and event providers) need to
 // compile: IVector, Vector, _DMapEvents, _DMapEvents_Event, the 33 _DMapEvents_*EventHandler delegates,
 // _ITableEvents, _ITableEvents_Event, _ITableEvents_OnUpdateJoinEventHandler, Table and the tk* enums.
-// Written from the callers in 005_MapWinGIS (signatures as its sink helpers declare them). Plain: no map
-// control or table raises these events here, and nothing in 001 uses them.
+// Written from the callers in MapWinGIS (signatures as its sink helpers declare them). Plain: no map
+// control or table raises these events here, and nothing in NORMENIA uses them.
 namespace MapWinGIS
 {
     using System.Runtime.InteropServices;

@@ -1,5 +1,5 @@
 // Stand-in for the MapWinGIS COM library (namespace MapWinGIS): Shape, Point and the shape types.
-// Written from the callers in 001_NORMENIA (FrmImportData.importSHP/ImportShape, MobileExporter.ExportShp).
+// Written from the callers in NORMENIA (FrmImportData.importSHP/ImportShape, MobileExporter.ExportShp).
 // A Shape holds one NetTopologySuite geometry; its Esri shape binary (ExportToBinary/ImportFromBinary) is
 // written and read by NetTopologySuite.IO.Esri.Shapefile.
 namespace MapWinGIS

@@ -1,5 +1,5 @@
 // Stand-in for the MapWinGIS COM library (namespace MapWinGIS): Shapefile, Field and FieldType. Written
-// from the callers in 001_NORMENIA (FrmImportData.importSHP/ImportShape read and reproject shapefiles;
+// from the callers in NORMENIA (FrmImportData.importSHP/ImportShape read and reproject shapefiles;
 // MobileExporter.ExportShp writes them). Shapefiles are read and written for real by
 // NetTopologySuite.IO.Esri.Shapefile (.shp, .shx, .dbf, .prj); Reproject transforms for real with ProjNET.
 // The whole file is held in memory between Open/CreateNew and Save.

@@ -1,5 +1,5 @@
 // Stand-in for the Task Scheduler managed wrapper (namespace Microsoft.Win32.TaskScheduler), written
-// from its caller in 001_NORMENIA (FrmOpenMap.vb: CreateTaskOpenAtLogon, DeleteTask). The served
+// from its caller in NORMENIA (FrmOpenMap.vb: CreateTaskOpenAtLogon, DeleteTask). The served
 // package (TaskScheduler 2.12.2) drives the Windows Task Scheduler, which is not here: under Mono its
 // TaskService constructor fails and the half-built object's finalizer then ends the process. This
 // stand-in refuses the same way, in the constructor, without that finalizer, so the caller follows

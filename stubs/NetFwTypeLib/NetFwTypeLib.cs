@@ -1,6 +1,6 @@
 // Stand-in for the Windows Firewall COM library (NetFwTypeLib, ProgID HNetCfg.FwMgr): there is no
 // Windows Firewall here, so the manager answers that the firewall is off. Written from the callers in
-// 001_NORMENIA.
+// NORMENIA.
 using System.Runtime.InteropServices;
 
 namespace NetFwTypeLib

@@ -2,7 +2,7 @@
 // decoders read the frame sizes from the file headers (no pixel decoding), and a TIFF frame's
 // BitmapMetadata answers "/ifd/{ushort=N}" queries with the values of the file's own tags
 // (e.g. GeoTIFF ModelPixelScale 33550 and ModelTiepoint 33922 as Double()). Written from the callers
-// in 001_NORMENIA (NORMENIA/RasterLayer.vb).
+// in NORMENIA (NORMENIA/RasterLayer.vb).
 using System;
 using System.Collections;
 using System.Collections.Generic;

@@ -2,7 +2,7 @@
 // BitmapImage decodes a file (TIFF, PNG, JPEG, whatever GDI+ reads) for real with System.Drawing
 // (libgdiplus under Mono), optionally scaled to DecodePixelWidth/Height, and CopyPixels gives the
 // pixels as Bgr24 (opaque sources) or Bgra32 (sources with alpha). Written from the callers in
-// 001_NORMENIA (NORMENIA/RasterLayer.vb).
+// NORMENIA (NORMENIA/RasterLayer.vb).
 using System;
 using System.ComponentModel;
 using System.Drawing;

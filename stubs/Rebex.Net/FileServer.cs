@@ -1,6 +1,6 @@
 // Stand-in for Rebex File Server (Rebex.Net.Servers.FileServer, FileServerProtocol): PLAIN. No served package
 // provides an SFTP server, so Start serves nothing: it writes a trace warning and returns; peers then find no
-// SFTP server of this program on the bound port. Written from the callers in 001_NORMENIA (FtpTransferAuto.vb FtpServer).
+// SFTP server of this program on the bound port. Written from the callers in NORMENIA (FtpTransferAuto.vb FtpServer).
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;

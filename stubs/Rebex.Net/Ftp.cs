@@ -1,5 +1,5 @@
 // Stand-in for Rebex FTP (Rebex.Net.Ftp): a real FTP client that hands on to FluentFTP.
-// Only the members that 001_NORMENIA calls (Ftp.vb SendFile_FTP). Written from the callers in 001_NORMENIA.
+// Only the members that NORMENIA calls (Ftp.vb SendFile_FTP). Written from the callers in NORMENIA.
 using System;
 using System.IO;
 using FluentFTP;

@@ -1,6 +1,6 @@
 // Stand-in for Rebex Time (Rebex.Net.Ntp): a real SNTP (RFC 4330) client over UDP.
-// 001_NORMENIA only constructs it (Ftp.vb NTP_Connect); GetTime is the one query that makes it a client.
-// Written from the callers in 001_NORMENIA.
+// NORMENIA only constructs it (Ftp.vb NTP_Connect); GetTime is the one query that makes it a client.
+// Written from the callers in NORMENIA.
 using System;
 using System.Net;
 using System.Net.Sockets;

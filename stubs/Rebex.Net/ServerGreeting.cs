@@ -1,4 +1,4 @@
-// Stand-in for Rebex (Rebex.Net): helper of the Ftp and Sftp stand-ins. Written from the callers in 001_NORMENIA.
+// Stand-in for Rebex (Rebex.Net): helper of the Ftp and Sftp stand-ins. Written from the callers in NORMENIA.
 using System;
 using System.IO;
 using System.Net;

@@ -1,6 +1,6 @@
 // Stand-in for Rebex SFTP (Rebex.Net.Sftp, SftpItem, SftpItemCollection, SshHostKeyAlgorithm, SshPrivateKey):
-// a real SFTP client that hands on to SSH.NET (Renci.SshNet). Only the members that 001_NORMENIA calls
-// (Ftp.vb, FtpTransferAuto.vb). Written from the callers in 001_NORMENIA.
+// a real SFTP client that hands on to SSH.NET (Renci.SshNet). Only the members that NORMENIA calls
+// (Ftp.vb, FtpTransferAuto.vb). Written from the callers in NORMENIA.
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;

@@ -2,7 +2,7 @@
 // the members FrmOpenMap.vb uses to read the target of a shortcut (.lnk): Shell.NameSpace, Folder.Items,
 // FolderItem.GetLink, IShellLinkDual2.Target.Path. The .lnk file is read for real (MS-SHLLINK layout:
 // header, LinkTargetIDList skipped, LinkInfo local/network path, else the relative path). Written from
-// the callers in 001_NORMENIA.
+// the callers in NORMENIA.
 using System;
 using System.IO;
 using System.Text;

@@ -1,7 +1,7 @@
 // Stand-in for Spire.PDFViewer (Spire.PdfViewer.Forms) and Spire.PDF (Spire.Pdf, Spire.Pdf.Graphics):
 // a PDF renderer, which is not here. PdfDocumentViewer is a plain UserControl that accepts a file and
 // draws nothing; Spire.Pdf and Spire.Pdf.Graphics are only declared so that their Imports resolve.
-// Written from the callers in 001_NORMENIA.
+// Written from the callers in NORMENIA.
 using System.IO;
 using System.Windows.Forms;
 

@@ -1,5 +1,5 @@
 /* Stand-in for the Windows system libraries (user32, kernel32, shell32, winmm, netapi32) whose
- * functions part 001 declares with Declare/DllImport. The host operating system is not Windows:
+ * functions part NORMENIA declares with Declare/DllImport. The host operating system is not Windows:
  * each function answers what Windows answers when it finds nothing or fails (no window, no drive,
  * no firmware table, no time server), so that the program's own lines run as written. Built by
  * App.vbproj into libwin32.so; NORMENIA.exe.config maps the DLL names to it. */

@@ -1,7 +1,7 @@
 // Stand-in for ZylGpsReceiver (ZylSoft.Gps.BaseGpsReceiver, GpsReceiver): reads NMEA 0183 sentences
 // (GGA, RMC, GSA, GSV, with checksum) from a serial port for real through System.IO.Ports.SerialPort (see PortReader) and raises
 // the position, speed, course and satellite events. DetectAllGps is PLAIN: it probes nothing and lists the
-// serial ports present (see DetectAllGps). Written from the callers in 001_NORMENIA (Gps.vb).
+// serial ports present (see DetectAllGps). Written from the callers in NORMENIA (Gps.vb).
 using System;
 using System.Collections;
 using System.Collections.Generic;

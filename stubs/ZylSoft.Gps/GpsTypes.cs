@@ -1,5 +1,5 @@
 // Stand-in for ZylGpsReceiver (ZylSoft.Gps): enums, event arguments and position data used by Gps.vb.
-// Written from the callers in 001_NORMENIA.
+// Written from the callers in NORMENIA.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;

@@ -1,5 +1,5 @@
 // Stand-in for ZylGpsReceiver (ZylSoft.Gps): the serial port reading under GpsReceiver.
-// Written from the callers in 001_NORMENIA.
+// Written from the callers in NORMENIA.
 using System;
 using System.IO;
 using System.IO.Ports;

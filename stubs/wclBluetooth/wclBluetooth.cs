@@ -1,5 +1,5 @@
 // Stand-in for the wcl Bluetooth library (wclBluetooth): manager, radio, discovery, pairing and
-// virtual COM ports. Written from the callers in 001_NORMENIA (Frm_find_BlueT.vb).
+// virtual COM ports. Written from the callers in NORMENIA (Frm_find_BlueT.vb).
 // Plain: a Bluetooth radio is a device this stand-in does not drive. It reports what a machine
 // without a radio reports, the way Frm_find_BlueT handles it: Open succeeds but the manager stays
 // inactive and holds no radio ("You don't have any Bluetooth equipment"); no event is raised.

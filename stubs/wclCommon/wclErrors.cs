@@ -1,4 +1,4 @@
-// Stand-in for part of the wcl Common library (wclCommon): the result codes that 013's
+// Stand-in for part of the wcl Common library (wclCommon): the result codes that wclCommon's
 // wclMessageBroadcaster.cs and wclPowerEventsMonitor.cs return. Written from those callers; the
 // values are this stand-in's own (0 is success; the callers only compare with the names).
 

@@ -1,6 +1,6 @@
 // Stand-in for part of the wcl Common library (wclCommon): the messages and the message receiver
-// that 013's wclMessageBroadcaster.cs and wclPowerEventsMonitor.cs use. Written from those callers.
-// The receiver subscribes to wclMessageBroadcaster (013's own code) and hands each posted message
+// that wclCommon's wclMessageBroadcaster.cs and wclPowerEventsMonitor.cs use. Written from those callers.
+// The receiver subscribes to wclMessageBroadcaster (wclCommon's own code) and hands each posted message
 // to OnMessage, through the SynchronizationContext of the thread that opened it when there is one.
 
 using System;

@@ -1,4 +1,4 @@
-// Stand-in for part of the wcl Common library (wclCommon): the Windows version check used by 013's
+// Stand-in for part of the wcl Common library (wclCommon): the Windows version check used by wclCommon's
 // wclPowerEventsMonitor.cs and wclMessageBroadcaster.cs. Written from those callers.
 // OsVersion is (major << 8) | minor of Windows, and 0 on any other system: there are no Windows
 // power events there, so wclPowerEventsMonitor.Open reports WCL_E_POWERMONITOR_OS_NOTSUPPORT.

@@ -1,5 +1,5 @@
 // Stand-in for part of the wcl Common library (wclCommon): the Windows API wrappers wclWinAPI,
-// wclUser32, wclSetupApi, wclCfgMgr and wclHelpers that 013's wclMessageBroadcaster.cs calls.
+// wclUser32, wclSetupApi, wclCfgMgr and wclHelpers that wclCommon's wclMessageBroadcaster.cs calls.
 // Written from that caller. Plain: there are no kernel objects, windows, device notifications or
 // power notifications here, so every call reports failure (zero handle, false, WAIT_FAILED, a
 // nonzero CONFIGRET) and wclMessageBroadcaster returns its own error codes without throwing.

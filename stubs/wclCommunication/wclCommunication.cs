@@ -1,5 +1,5 @@
 // Stand-in for the wcl Communication library (wclCommunication): the client states and the
-// control characters shared by the wcl clients. Written from the callers in 001_NORMENIA
+// control characters shared by the wcl clients. Written from the callers in NORMENIA
 // (SerialTransfer.vb, SacrificatorSensor.vb).
 
 namespace wclCommunication

@@ -1,5 +1,5 @@
 // Stand-in for the wcl Serial library (wclSerial): wclSerial.wclCommConst. Written from the callers
-// in 001_NORMENIA (SerialTransfer.vb).
+// in NORMENIA (SerialTransfer.vb).
 // SerialTransfer.vb names wclSerial.wclCommConst.CR and, with both wclSerial and wclCommunication
 // imported, the unqualified wclCommConst.CR/STX. A second type wclSerial.wclCommConst would make the
 // unqualified name ambiguous in VB, so this one is nested in a VB standard module: VB finds it by

@@ -1,6 +1,6 @@
 // Stand-in for the wcl Serial library (wclSerial): wclSerialClient is a real serial client over
 // System.IO.Ports.SerialPort (any device name the OS opens: /dev/ttyS0, /dev/ttyUSB0, a pty such
-// as /dev/pts/3, or COMn on Windows). Written from the callers in 001_NORMENIA (SerialTransfer.vb,
+// as /dev/pts/3, or COMn on Windows). Written from the callers in NORMENIA (SerialTransfer.vb,
 // SerialTransferSend.vb, SacrificatorSensor.vb).
 //
 // Behaviour, as those callers use it:

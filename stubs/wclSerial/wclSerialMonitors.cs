@@ -1,5 +1,5 @@
 // Stand-in for the wcl Serial library (wclSerial): the serial and USB device monitors. Written from
-// the callers in 001_NORMENIA (FrmChoixGPS.vb, SacrificatorSensor.vb).
+// the callers in NORMENIA (FrmChoixGPS.vb, SacrificatorSensor.vb).
 // wclSerialMonitor lists the serial ports the OS reports (System.IO.Ports.SerialPort.GetPortNames);
 // there are no friendly names here, so FriendlyName is the port name. wclUsbMonitor is plain: no
 // USB device enumeration or enabling/disabling is available, so it lists no devices.

@@ -1,5 +1,5 @@
 // Stand-in for the wcl WiFi library (wclWiFi): Wi-Fi client, interfaces, hosted network and SoftAP.
-// Written from the callers in 001_NORMENIA (AdHocTransfer.vb, Wifi.vb).
+// Written from the callers in NORMENIA (AdHocTransfer.vb, Wifi.vb).
 // Plain: a Wi-Fi radio is a device this stand-in does not drive. It reports what a machine without
 // a Wi-Fi adapter reports: the client opens and lists no interfaces, the hosted network and the
 // SoftAP cannot start (nonzero result codes, no events raised). Nothing throws.

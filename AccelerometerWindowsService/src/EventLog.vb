@@ -1,13 +1,13 @@
 ' The service's log: writes to the Windows Application event log under the source that
-' 007_AccelerometerManager reads ("VALVOBEX Accéléromètre"). Written from the callers in
-' 008_AccelerometerWindowsService (AccelerometerService.vb, Logging.vb).
+' AccelerometerManager reads ("VALVOBEX Accéléromètre"). Written from the callers in
+' AccelerometerWindowsService (AccelerometerService.vb, Logging.vb).
 
 ''' <summary>
 ''' Shared only. The source is created in the Application log on first use.
 ''' </summary>
 Public Class EventLog
 
-    ' Must match the provider name in 007_AccelerometerManager's event query (Form1.vb).
+    ' Must match the provider name in AccelerometerManager's event query (Form1.vb).
     Private Const Source As String = "VALVOBEX Accéléromètre"
 
     Public Shared Sub LogInfo(message As String)

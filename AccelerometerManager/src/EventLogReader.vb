@@ -3,7 +3,7 @@
 ' this program's own source, these types take the place of System.Core's. They read the log
 ' through System.Diagnostics.EventLog (Mono keeps it in files when MONO_EVENTLOG_TYPE is
 ' local:<folder>; with no log there are no events). Written from the callers in
-' 007_AccelerometerManager (Form1.vb, UpdateEvents).
+' AccelerometerManager (Form1.vb, UpdateEvents).
 
 Imports System.Text.RegularExpressions
 

@@ -1,6 +1,6 @@
 ' Stand-in for the accelerometer device part of the service: there is no accelerometer on this
 ' machine, so no shake is ever counted and every interval reads zero. Written from the callers in
-' 008_AccelerometerWindowsService (AccelerometerService.vb, Logging.vb).
+' AccelerometerWindowsService (AccelerometerService.vb, Logging.vb).
 
 ''' <summary>
 ''' Shared state only: the shakes counted since the last read. Without a device nothing adds to

@@ -1,6 +1,6 @@
 ' Stand-in for the GPS receiver part of the service: there is no receiver on this machine, so
 ' there is never a fix and CurrentLocation stays Nothing (rows get no position). Written from the
-' callers in 008_AccelerometerWindowsService (AccelerometerService.vb, Logging.vb).
+' callers in AccelerometerWindowsService (AccelerometerService.vb, Logging.vb).
 
 ''' <summary>
 ''' One position fix; the shared members hold the newest fix of the receiver.
