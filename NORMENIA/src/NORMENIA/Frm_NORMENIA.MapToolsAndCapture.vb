@@ -488,7 +488,7 @@ Partial Public Class Frm_NORMENIA
     End Sub
 #End Region
 #Region "Zoom GPS Control"
-    Private Sub ZoomOutMap(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSingleZoomIn.Click
+    Private Sub ZoomInMap(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSingleZoomIn.Click
         Try
             Dim extentZoomOut As ESRI.ArcGIS.Mobile.Geometries.Envelope = Map1.Extent
             Dim ExtentZoomIn As ESRI.ArcGIS.Mobile.Geometries.Envelope = extentZoomOut.Resize(0.6)
@@ -496,11 +496,11 @@ Partial Public Class Frm_NORMENIA
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub ZoomInMap(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSingleZoomOut.Click
+    Private Sub ZoomOutMap(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSingleZoomOut.Click
         Try
-            Dim extentZoomOut As ESRI.ArcGIS.Mobile.Geometries.Envelope = Map1.Extent
-            Dim ExtentZoomIn As ESRI.ArcGIS.Mobile.Geometries.Envelope = extentZoomOut.Resize(1.4)
-            Map1.Extent = ExtentZoomIn
+            Dim extentZoomIn As ESRI.ArcGIS.Mobile.Geometries.Envelope = Map1.Extent
+            Dim ExtentZoomOut As ESRI.ArcGIS.Mobile.Geometries.Envelope = extentZoomIn.Resize(1.4)
+            Map1.Extent = ExtentZoomOut
         Catch ex As Exception
         End Try
     End Sub
