@@ -25,24 +25,24 @@ Partial Public Class Frm_NORMENIA
     Private WithEvents _deleteLineMapAction As New SelectionMapAction With {.SelectionType = CType(2, SelectionType), .GeometricRelationship = CType(1, GeometricRelationshipType)}
     Private WithEvents _changeTransfertPointStatusMapAction As New SelectionMapAction With {.SelectionType = CType(2, SelectionType), .GeometricRelationship = CType(1, GeometricRelationshipType)}
 
-    Private _currentFilePath As String = ""
-    Private _currentFolderPath As String = ""
+    Private _currentWork As String = ""
+    Private _currentOperator As String = ""
     Private _cameraEnabled As Boolean = False
-    Private _retryLimit As Integer = 25
+    Private _brightness As Integer = 25
 
-    Private _pendingItems As New ArrayList
+    Private _rotationPoints As New ArrayList
     ''' <summary>
     ''' Holds the handle FindWindow returns, which is zero when no matching window exists. Field
     ''' initializers run before the constructor body, so this lookup happens before the culture
     ''' setting is applied.
     ''' </summary>
-    Private _lineCount As Integer = FindWindow(Support.ResourceStrings.GetString(78138), "")
+    Private _windowHandle As Integer = FindWindow(Support.ResourceStrings.GetString(78138), "")
     Private _archiveCounter As Integer = 0
 
     Private WithEvents _zip As C1.C1Zip.C1ZipFile = New C1.C1Zip.C1ZipFile
 
-    Private _lineCount2 As Integer = 0
-    Private _importResult As Integer = 0
+    Private _radioSendCount As Integer = 0
+    Private _receivedLocationCount As Integer = 0
 
     Private WithEvents _timerTransfertIP As New System.Windows.Forms.Timer
 

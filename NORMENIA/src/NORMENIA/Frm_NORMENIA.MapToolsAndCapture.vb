@@ -54,15 +54,15 @@ Partial Public Class Frm_NORMENIA
                 ' points collected so far. With FreqRotation 5 the first turn uses four points and
                 ' later turns use five.
                 If _rotationState >= SettingsModule.Settings.FreqRotation Then
-                    Dim Angle As Double = ComputeMeanHeading(_pendingItems, Map1.RotationAngle)
+                    Dim Angle As Double = ComputeMeanHeading(_rotationPoints, Map1.RotationAngle)
                     Map1.RotationAngle = Angle
                     _rotationState = 0
-                    _pendingItems.Clear()
-                    _pendingItems = New ArrayList
+                    _rotationPoints.Clear()
+                    _rotationPoints = New ArrayList
                 End If
                 ' The point added here is the first point of the next batch. This happens after
                 ' the reset, so consecutive batches stay contiguous.
-                Dim inter As Integer = _pendingItems.Add(BuuMapPoint)
+                Dim inter As Integer = _rotationPoints.Add(BuuMapPoint)
             End If
         Catch ex As Exception
 
@@ -282,7 +282,7 @@ Partial Public Class Frm_NORMENIA
         'Implement acquisition of the necessary informations
         Try
             'maj IdOperateur
-            _currentFolderPath = SettingsModule.Settings.OperateurEnCours
+            _currentOperator = SettingsModule.Settings.OperateurEnCours
             Dim AeffCopy As ESRI.ArcGIS.Mobile.FeatureCaching.FeatureSource = _valvobexMobileMap.GetMobileLayer(My.Resources.Str_CoatingPTnAME).GetFeatureSource()
             ' The array is sized from the layer's columns, but slots 0 to 5 are filled by
             ' position. A layer with fewer than six columns throws, the error is caught, and
@@ -310,11 +310,11 @@ Partial Public Class Frm_NORMENIA
             If SettingsModule.Settings.WelrilinEpand Then
                 ' If Reserve is checked saving the Identification of the machine
                 'Else saving what is in resources
-                val(3) = _currentFilePath
+                val(3) = _currentWork
             Else
                 val(3) = SettingsModule.Settings.IdMAchine
             End If
-            val(4) = _currentFolderPath
+            val(4) = _currentOperator
             If SystemHelper.LaunchPending Then
                 val(5) = My.Resources.Str_Color
 
@@ -448,7 +448,7 @@ Partial Public Class Frm_NORMENIA
         Finally
             Try
                 If System.Environment.OSVersion.Version.ToString.StartsWith(My.Resources.Str_OsVerion) Then
-                    If SettingsModule.Settings.ModeFullScreen Then ShowWindow(_lineCount, 1)
+                    If SettingsModule.Settings.ModeFullScreen Then ShowWindow(_windowHandle, 1)
                 End If
             Catch ed As Exception
 

@@ -509,13 +509,13 @@ Partial Public Class Frm_NORMENIA
         ' Each click adds 10 and applies the result. On reaching 100, that value is applied and
         ' then 0 is applied at once, e.g. 90 -> 100 -> 0. CByte never overflows because the value
         ' stays at or below 100.
-        _retryLimit += 10
-        ButBrigthness.Text = _retryLimit.ToString
-        ChangeBrigthness(CByte(_retryLimit))
-        If Not (_retryLimit < 100) Then
-            _retryLimit = 0
-            ButBrigthness.Text = _retryLimit.ToString
-            ChangeBrigthness(CByte(_retryLimit))
+        _brightness += 10
+        ButBrigthness.Text = _brightness.ToString
+        ChangeBrigthness(CByte(_brightness))
+        If Not (_brightness < 100) Then
+            _brightness = 0
+            ButBrigthness.Text = _brightness.ToString
+            ChangeBrigthness(CByte(_brightness))
         End If
     End Sub
 

@@ -148,16 +148,16 @@ Partial Public Class Frm_NORMENIA
     End Sub
     Private Sub ShowOperationDialog()
         Dim frmTrav As New FrmOpera_Trav
-        ' _currentFolderPath carries the operator and _currentFilePath the work. An empty value
+        ' _currentOperator carries the operator and _currentWork the work. An empty value
         ' from the dialog keeps the previous one.
-        frmTrav._currentOperator = _currentFolderPath
-        frmTrav._currentWork = _currentFilePath
+        frmTrav._currentOperator = _currentOperator
+        frmTrav._currentWork = _currentWork
         Dim intResult = frmTrav.ShowDialog()
         If frmTrav._currentOperator <> "" Then
-            _currentFolderPath = frmTrav._currentOperator
+            _currentOperator = frmTrav._currentOperator
         End If
         If frmTrav._currentWork <> "" Then
-            _currentFilePath = frmTrav._currentWork
+            _currentWork = frmTrav._currentWork
             LabTravaux.Text = "Op. " & frmTrav._currentWork
             AppendTravauxEntry(SystemHelper.CachedValue = "", SystemHelper.CachedValue <> "", False, frmTrav._currentWork)
             SystemHelper.CachedValue = frmTrav._currentWork

@@ -321,7 +321,7 @@ Partial Public Class Frm_NORMENIA
             ' The line count and activity are reset only when not in manual mode.
             If Settings.RadioManuel = False Then
 
-                _lineCount2 = 0
+                _radioSendCount = 0
                 initActivity(False, 0)
             End If
         Catch ex As Exception

@@ -250,13 +250,13 @@ Partial Public Class Frm_NORMENIA
     Private Sub TargetOnLocationReceived(ByVal textLine As String, ByVal parse As [String], ByVal dataRate As [String])
         ' The counter is incremented with Interlocked because this handler is not assumed to run
         ' on the UI thread. The label update is posted to the form with BeginInvoke.
-        Dim c As Integer = Interlocked.Increment(_importResult)
+        Dim c As Integer = Interlocked.Increment(_receivedLocationCount)
         Dim asyncUpdateTextBoxesObject As IAsyncResult = Me.BeginInvoke(New ActionHandler(AddressOf UpdateWifiReceiveText))
         DebugLog.AddLine(dataRate.ToString & ResourceStrings.GetString(40528) & parse & ResourceStrings.GetString(40528) & textLine)
     End Sub
 
     Private Sub TargetOnLocationWGS84Received(ByVal x As Double, ByVal y As Double, ByVal parse As [String], ByVal dataRate As [String], ByVal gpsTime As Long)
-        Interlocked.Increment(_importResult)
+        Interlocked.Increment(_receivedLocationCount)
         Dim asyncUpdateTextBoxesObject As IAsyncResult = Me.BeginInvoke(New ActionHandler(AddressOf RefreshWifiReceiveText))
         ' Invariant culture keeps "." as the decimal separator whatever the UI language is. The
         ' order written is y first, then x.
@@ -309,8 +309,8 @@ Partial Public Class Frm_NORMENIA
             End If
             ' The button text shows the running total of received locations, not just the count
             ' from this poll.
-            _importResult += locations.Count
-            ButTReceiveWifi.Text = _importResult.ToString
+            _receivedLocationCount += locations.Count
+            ButTReceiveWifi.Text = _receivedLocationCount.ToString
             For Each locationReceive In locations
                 DebugLog.AddLine([locationReceive].machineID.ToString & ResourceStrings.GetString(40528) & [locationReceive].colorID & ResourceStrings.GetString(40528) & [locationReceive].Value)
             Next
@@ -355,7 +355,7 @@ Partial Public Class Frm_NORMENIA
         _ftpSending = True
         Try
             If MobileCache1.FeatureSources Is Nothing Then Exit Sub
-            _lineCount2 = 0
+            _radioSendCount = 0
             Dim frm As New Frm_Day_to_send
             ' This default is always overwritten by the dialog's Selection, whatever result the
             ' dialog returns.

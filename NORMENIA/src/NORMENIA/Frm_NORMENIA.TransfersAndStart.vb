@@ -9,15 +9,15 @@ Partial Public Class Frm_NORMENIA
     ''' <summary>
     ''' Carries the count of one OnLocationSent to the UI thread (LocationSent invokes
     ''' UpdateRadioCount there): it is added to the lines sent since the last send started
-    ''' (_lineCount2) and shown on ButSendRadio.
+    ''' (_radioSendCount) and shown on ButSendRadio.
     ''' </summary>
     Private Class RadioCounter
         Public Owner As Frm_NORMENIA
         Public Increment As Integer
 
         Public Sub UpdateRadioCount()
-            Owner._lineCount2 += Increment
-            Owner.ButSendRadio.Text = Owner._lineCount2.ToString
+            Owner._radioSendCount += Increment
+            Owner.ButSendRadio.Text = Owner._radioSendCount.ToString
         End Sub
     End Class
 
@@ -26,7 +26,7 @@ Partial Public Class Frm_NORMENIA
     ''' CheckTCPIN does.
     ''' </summary>
     Private Sub UpdateWifiReceiveText()
-        ButTReceiveWifi.Text = _importResult.ToString
+        ButTReceiveWifi.Text = _receivedLocationCount.ToString
     End Sub
 
     Private Sub RefreshWifiReceiveText()
@@ -87,7 +87,7 @@ Partial Public Class Frm_NORMENIA
 
         Try
             If System.Environment.OSVersion.Version.ToString.StartsWith(My.Resources.Str_OsVerion) Then
-                If SettingsModule.Settings.ModeFullScreen Then ShowWindow(_lineCount, 0)
+                If SettingsModule.Settings.ModeFullScreen Then ShowWindow(_windowHandle, 0)
             End If
         Catch ex As Exception
         End Try

@@ -313,7 +313,7 @@ Partial Public Class Frm_NORMENIA
 
             ' Set only on success. After an exception it keeps its previous value and the function
             ' returns False.
-            _importResult = 0
+            _receivedLocationCount = 0
 
 
             Return True
