@@ -25,10 +25,10 @@ Partial Public Class Frm_NORMENIA
 
     ''' <summary>
     ''' Returns "" when the archive folder holds one .gsf file or none. With two files it reads the
-    ''' one not equal to Lstserah. With more, it reads the first file that is neither Lstserah nor
+    ''' one not equal to dbPath. With more, it reads the first file that is neither dbPath nor
     ''' the newest archive, and returns the first 15 characters of that file's id.
     ''' </summary>
-    Private Function GetLatestArchiveName(ByVal Lstserah As String, ByVal bEnregNetrLoc As Boolean) As String
+    Private Function GetArchiveLastIdPrefix(ByVal dbPath As String, ByVal usePositionTable As Boolean) As String
         Dim flist As String() = IO.Directory.GetFiles(Settings.ArchDir, "*.gsf")
 
         Select Case flist.Length
@@ -36,8 +36,8 @@ Partial Public Class Frm_NORMENIA
                 Return ""
             Case Is = 2
                 For Each f As String In flist
-                    If Not f = Lstserah Then
-                        Lstserah = f
+                    If Not f = dbPath Then
+                        dbPath = f
                         Exit For
                     End If
                 Next
@@ -71,9 +71,9 @@ Partial Public Class Frm_NORMENIA
                 Next
 
                 For Each f As String In flist
-                    If Not f = Lstserah Then
+                    If Not f = dbPath Then
                         If Not f = strDerFich Then
-                            Lstserah = f
+                            dbPath = f
                             Exit For
                         End If
                     End If
@@ -83,13 +83,13 @@ Partial Public Class Frm_NORMENIA
 
         Dim numpos As String = ""
         Dim typetab As String = " "
-        If bEnregNetrLoc Then
+        If usePositionTable Then
             typetab = "tbl_map_position"
         Else
             typetab = "tbl_map_localisation"
         End If
 
-        Dim dtmaxid As DataTable = QueryDataTable(typetab, Lstserah)
+        Dim dtmaxid As DataTable = QueryDataTable(typetab, dbPath)
 
 
         If dtmaxid.Rows.Count > 0 Then
@@ -115,13 +115,13 @@ Partial Public Class Frm_NORMENIA
 
 
     ''' <summary>
-    ''' Same query as GetLatestArchiveName, but returns the full id of the last row. Returns "" when
+    ''' Same query as GetArchiveLastIdPrefix, but returns the full id of the last row. Returns "" when
     ''' there are no rows or the last id is null.
     ''' </summary>
-    Private Function GetTableValue(ByVal Lstserah As String, ByVal bEnregNetrLoc As Boolean) As String
+    Private Function GetLastId(ByVal dbPath As String, ByVal usePositionTable As Boolean) As String
         Dim colonnum As String = ""
         Dim typetab As String = " "
-        If bEnregNetrLoc Then
+        If usePositionTable Then
             typetab = "tbl_map_position"
         Else
             typetab = "tbl_map_localisation"
@@ -129,7 +129,7 @@ Partial Public Class Frm_NORMENIA
 
 
 
-        Dim dtserat As DataTable = QueryDataTable(typetab, Lstserah)
+        Dim dtserat As DataTable = QueryDataTable(typetab, dbPath)
 
 
         If dtserat.Rows.Count > 0 Then

@@ -213,7 +213,7 @@ Partial Public Class Frm_NORMENIA
             sql &= ResourceStrings.GetString(68727)
             If fromArchive Then
                 sql &= BuildSensorQuery(False)
-                lastValue = GetLatestArchiveName(dbPath, True)
+                lastValue = GetArchiveLastIdPrefix(dbPath, True)
                 sql &= BuildImportQuery(ResourceStrings.GetString(38413) & tableName & ResourceStrings.GetString(14608), False, lastValue, dbPath, fromArchive)
             Else
                 If My.Settings.UseBluetoothSensor Then
@@ -224,7 +224,7 @@ Partial Public Class Frm_NORMENIA
                 EnsureDeviceColumn(dbPath)
                 EnsureAccelerometerColumns(dbPath)
                 EnsureTableColumn(dbPath)
-                lastValue = GetTableValue(dbPath, True)
+                lastValue = GetLastId(dbPath, True)
                 sql &= BuildImportQuery(ResourceStrings.GetString(38413) & tableName & ResourceStrings.GetString(14608), False, lastValue, dbPath, fromArchive)
             End If
             Dim machineSerial As String = SystemHelper.GetMachineSerial()
