@@ -9,7 +9,7 @@ Namespace NORMENIA
 Partial Public Class Frm_NORMENIA
     Inherits System.Windows.Forms.Form
 
-    Private Sub HandleFormLoad(sender As System.Object, e As System.EventArgs) Handles Timer1.Tick
+    Private Sub OnTimer1Tick(sender As System.Object, e As System.EventArgs) Handles Timer1.Tick
     End Sub
 
     Private Sub DetectDatabaseLayout(SqliteFile As String, ByRef t1 As String, ByRef t2 As String)
@@ -333,7 +333,7 @@ Partial Public Class Frm_NORMENIA
 
     End Sub
 
-    Private Sub OnWaypointCheckChanged(sender As System.Object, e As System.EventArgs) Handles ButCaptGeom.Click
+    Private Sub OnCaptureGeometryClick(sender As System.Object, e As System.EventArgs) Handles ButCaptGeom.Click
         If _valvobexMobileMap Is Nothing Then Exit Sub
 
         Dim location As MobileGPS = _valvobexMobileMap.MobileGPS
