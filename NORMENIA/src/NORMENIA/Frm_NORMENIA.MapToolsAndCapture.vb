@@ -177,7 +177,7 @@ Partial Public Class Frm_NORMENIA
     End Sub
 #End Region
 #Region "Map Actions"
-    Private Sub SyncWaypointCheckImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButPan.CheckStateChanged
+    Private Sub OnPanCheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButPan.CheckStateChanged
         Try
             ' A checked tool button shows the image of CreateWaypointsCheckBox, and an unchecked
             ' one has no image. sender is late-bound, so a sender without Checked throws and the
@@ -213,7 +213,7 @@ Partial Public Class Frm_NORMENIA
         End Try
     End Sub
 
-    Private Sub SyncWaypointCheckImageOnPause(ByVal sender As Object, ByVal e As System.EventArgs) Handles But_Area.CheckStateChanged
+    Private Sub OnAreaCheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles But_Area.CheckStateChanged
         Try
             If sender.Checked Then
                 System.Windows.Forms.Application.DoEvents()
@@ -526,7 +526,7 @@ Partial Public Class Frm_NORMENIA
 
     End Sub
 #End Region
-    Private Sub SyncWaypointCheckImageLate(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCaptureWaypoint.CheckStateChanged
+    Private Sub OnCaptureWaypointCheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCaptureWaypoint.CheckStateChanged
         Try
             If sender.Checked Then
                 System.Windows.Forms.Application.DoEvents()

@@ -65,7 +65,7 @@ Partial Public Class Frm_NORMENIA
         End Try
     End Sub
 
-    Private Sub ToggleWaypointCreationImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles But_Mesure.CheckStateChanged
+    Private Sub OnMesureCheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles But_Mesure.CheckStateChanged
         Try
             ' sender is typed as Object, so Checked and BackgroundImage are resolved by late
             ' binding at run time.

@@ -137,7 +137,7 @@ Partial Public Class Frm_NORMENIA
 
     End Sub
 
-    Private Sub UpdateWaypointCheckImage(ByVal sender As Object, ByVal e As EventArgs) Handles ButAddLineAbat.CheckedChanged
+    Private Sub OnAddLineAbatCheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ButAddLineAbat.CheckedChanged
         Try
             ' Tag is read late-bound as a Boolean. A Tag of Nothing counts as False, and a Tag
             ' that cannot be converted throws and is ignored.
