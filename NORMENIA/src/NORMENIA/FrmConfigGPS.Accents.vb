@@ -10,7 +10,7 @@ Partial Public Class FrmConfigGPS
     ''' to plain characters. Other characters are kept, and a text already plain comes back the
     ''' same, so the TextChanged handler that calls this settles at once.
     ''' </summary>
-    Private Function RemapCharsForward(ByVal text As String) As String
+    Private Function RemoveAccents(ByVal text As String) As String
         Dim result As New StringBuilder
         For Each c As Char In text.Normalize(NormalizationForm.FormD)
             If CharUnicodeInfo.GetUnicodeCategory(c) <> UnicodeCategory.NonSpacingMark Then result.Append(c)

@@ -88,7 +88,7 @@ Partial Public Class FrmConfigGPS
     ''' remapped first, then spaces become underscores: "AB 12" ends as "AB_12".
     ''' </summary>
     Private Sub NormalizeAbatId(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtIdAbat.Validated
-        TxtIdAbat.Text = RemapCharsForward(TxtIdAbat.Text)
+        TxtIdAbat.Text = RemoveAccents(TxtIdAbat.Text)
         TxtIdAbat.Text = Replace(TxtIdAbat.Text, " ", "_")
 
     End Sub
@@ -100,7 +100,7 @@ Partial Public Class FrmConfigGPS
     ''' Replace answers Nothing, which Mono's TextBox takes as a change, raising this without end).
     ''' </summary>
     Private Sub NormalizeTranspId(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtIdTransp.TextChanged
-        TxtIdTransp.Text = RemapCharsForward(TxtIdTransp.Text)
+        TxtIdTransp.Text = RemoveAccents(TxtIdTransp.Text)
         TxtIdTransp.Text = TxtIdTransp.Text.Replace(" ", "_")
 
     End Sub
