@@ -21,7 +21,7 @@ Partial Module ApplicationUpdater
         If (SettingsModule.Settings.UseWaratha Or forceWaratah) Then
             ' The Waratah import starts at dateFrom only; dateTo applies later, to the statistics
             ' and the grid query.
-            If (ImportWaratahDatabase2(dateFrom) = False) Then
+            If (ImportWaratahTimesheet(dateFrom) = False) Then
                 Dim message As String = ResourceStrings.GetString(112212)
                 If (SettingsModule.Settings.UseFrench = False) Then
                     message = ResourceStrings.GetString(112368)

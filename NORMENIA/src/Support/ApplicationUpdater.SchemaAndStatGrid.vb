@@ -228,7 +228,7 @@ Partial Module ApplicationUpdater
         ' The harvester data is imported and the statistics rebuilt before they are read, so the
         ' summary reflects the chosen period.
         If SettingsModule.Settings.UseWaratha Then
-            Dim abc As Boolean = ImportWaratahDatabase2(startDate)
+            Dim abc As Boolean = ImportWaratahTimesheet(startDate)
         ElseIf SettingsModule.Settings.UseLogMax Then
             Dim abc As Boolean = ImportLogMateData(startDate, New ProgressBar)
         End If

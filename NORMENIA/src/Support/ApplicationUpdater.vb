@@ -14,7 +14,7 @@ Partial Module ApplicationUpdater
     ''' Imports TIMESHEET rows from the Waratah Firebird file into the SURVEILLANCE table of
     ''' surveillance.sqlite. Returns False when the file is missing or any step throws.
     ''' </summary>
-    Private Function ImportWaratahDatabase2(ByVal startDate As String) As Boolean
+    Private Function ImportWaratahTimesheet(ByVal startDate As String) As Boolean
         Dim useServerType As Boolean = False
         Dim query As String
         If IO.File.Exists(My.Settings.WaratahDbase) Then
@@ -374,7 +374,7 @@ Partial Module ApplicationUpdater
         If My.Settings.UseWaratha Then
 
             ' A failed Waratah import stops here, and no summary is built.
-            If ImportWaratahDatabase2(lastDate) = False Then
+            If ImportWaratahTimesheet(lastDate) = False Then
                 Return
             End If
 
