@@ -465,7 +465,7 @@ Partial Public Class Frm_NORMENIA
             _deleteLineMapAction.SelectionFeatureSources.Clear()
             _deleteLineMapAction.SelectionFeatureSources.Add(_valvobexMobileMap.GetFeatureSourceByName(CircuitChar))
             _changeTransfertPointStatusMapAction.SelectionFeatureSources.Clear()
-            _changeTransfertPointStatusMapAction.SelectionFeatureSources.Add(_valvobexMobileMap.GetFeatureSourceByName(ptstbchar))
+            _changeTransfertPointStatusMapAction.SelectionFeatureSources.Add(_valvobexMobileMap.GetFeatureSourceByName(WaypointLayerName))
 
             Map1.UseBuiltInNavigation = True
 

@@ -18,7 +18,7 @@ Namespace NORMENIA
         Public ReadOnly All_Layer_Name As String() = {"wpts", "Waypoints", "Layer_Polygon", "Traces", "TR"}
         ''' <summary>Layers of the delete-line and transfer-status tools, and the title separator (Frm_NORMENIA.WaypointsAndOpenProject.vb).</summary>
         Public Const CircuitChar As String = "Traces"
-        Public Const ptstbchar As String = "wpts"
+        Public Const WaypointLayerName As String = "wpts"
         Public Const GSSV As String = " - "
 
         ' Columns of the work grid Grdtravaux (Frm_NORMENIA.WorksLog.vb); column 0 is the row header.
