@@ -28,7 +28,7 @@ namespace GpsPowerControl
 		
 		public static void TurnGpsOn()
 		{
-			IntPtr foo;
+			IntPtr procAddress;
 			
 			// IntPtr.Size picks the WinIo build because a process can only load a DLL of its own
 			// bitness.
@@ -48,10 +48,10 @@ namespace GpsPowerControl
 			if(hMod == IntPtr.Zero)
 				throw new Exception("Can't find WinIo dll.\nMake sure the WinIo library files are located in the same directory as your executable file.");
 			
-			foo = GetProcAddress(hMod, "InitializeWinIo");
+			procAddress = GetProcAddress(hMod, "InitializeWinIo");
 			// The delegate is only invoked when the export was found, and the driver must be
 			// initialized before any physical memory access.
-			if(foo == IntPtr.Zero || !((InitializeWinIoType)Marshal.GetDelegateForFunctionPointer(foo, typeof(InitializeWinIoType)))())
+			if(procAddress == IntPtr.Zero || !((InitializeWinIoType)Marshal.GetDelegateForFunctionPointer(procAddress, typeof(InitializeWinIoType)))())
 			{
 			    // Release the library before throwing so the failed load does not keep the module
 			    // mapped.
@@ -64,12 +64,12 @@ namespace GpsPowerControl
 			physicalAddress = "FED0D048";
 			try
 			{
-			foo = GetProcAddress(hMod, "SetPhysLong");
-			if(foo != IntPtr.Zero)
+			procAddress = GetProcAddress(hMod, "SetPhysLong");
+			if(procAddress != IntPtr.Zero)
 			{
 				// The hex text parses to 0xFED0D048, which fits in a 32-bit UIntPtr as well.
 				UIntPtr addr = (UIntPtr)ulong.Parse(physicalAddress, NumberStyles.HexNumber);
-				SetPhysLongType setValue = (SetPhysLongType)Marshal.GetDelegateForFunctionPointer(foo, typeof(SetPhysLongType));
+				SetPhysLongType setValue = (SetPhysLongType)Marshal.GetDelegateForFunctionPointer(procAddress, typeof(SetPhysLongType));
 				
 				// The register is written as one 32-bit word with value 1.
 				uint val = 1;
