@@ -233,7 +233,7 @@ Partial Public Class Frm_NORMENIA
         GC.Collect()
     End Sub
 
-    Private Sub HandleNoOp(ByVal sender As Object, ByVal e As EventArgs) Handles CboZoom.Click
+    Private Sub OnZoomComboClick(ByVal sender As Object, ByVal e As EventArgs) Handles CboZoom.Click
     End Sub
 
     ''' <summary>
