@@ -28,7 +28,7 @@ namespace FenvaRix {
                    ref tmp, out pPoint
             );
 
-            m_ConnectionPoint = (ComTypes.IConnectionPoint)pPoint;
+            m_ConnectionPoint = pPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
 

@@ -29,7 +29,7 @@ Partial Public Class Frm_NORMENIA
                 .FileName = LinkFile
                 .WindowStyle = ProcessWindowStyle.Hidden
             End With
-            Dim P As Process = Process.Start(W)
+            Process.Start(W)
 
         Catch ex As Exception
 

@@ -93,22 +93,20 @@ Partial Public Class Frm_NORMENIA
         Dim Tab As New ArrayList
 
         If NameStr Then
-            Dim A0 As Integer
 
-            A0 = Tab.Add("libelle")
-            A0 = Tab.Add("type")
+            Tab.Add("libelle")
+            Tab.Add("type")
             Tab.Add("color")
-            A0 = Tab.Add("RefExt")
+            Tab.Add("RefExt")
             Tab.Add("RaC")
-            A0 = Tab.Add("Lati")
+            Tab.Add("Lati")
             Tab.Add("Longi")
         Else
 
-            Dim A0 As Integer
-            A0 = Tab.Add("idcp")
+            Tab.Add("idcp")
             Tab.Add("libelle")
             Tab.Add("type")
-            A0 = Tab.Add("color")
+            Tab.Add("color")
             Tab.Add("refext")
         End If
         Return Tab
@@ -121,7 +119,7 @@ Partial Public Class Frm_NORMENIA
             Dim dt As New DataTable()
             da = New SQLiteDataAdapter(File, constr)
 
-            Dim da2 As Integer = da.Fill(dt)
+            da.Fill(dt)
             Return dt
         Catch ex As Exception
             da.Dispose()

@@ -129,9 +129,9 @@ Partial Module ApplicationUpdater
             Loop
 
             If SettingsModule.Settings.UseFrench Then
-                Dim abc As MsgBoxResult = MsgBox(ResourceStrings.GetString(81080), vbOKOnly)
+                MsgBox(ResourceStrings.GetString(81080), vbOKOnly)
             Else
-                Dim abc As MsgBoxResult = MsgBox(ResourceStrings.GetString(81097), vbOKOnly)
+                MsgBox(ResourceStrings.GetString(81097), vbOKOnly)
             End If
 
 
@@ -207,9 +207,9 @@ Partial Module ApplicationUpdater
                 Dim displayed As Boolean = UpdateProgressDisplay(startDate, endDate, statusLabel, totalArea, progress)
             Else
                 If SettingsModule.Settings.UseFrench Then
-                    Dim abc As MsgBoxResult = MsgBox(ResourceStrings.GetString(111882), MsgBoxStyle.Information, SettingsModule.Settings.NORMENIA_Version)
+                    MsgBox(ResourceStrings.GetString(111882), MsgBoxStyle.Information, SettingsModule.Settings.NORMENIA_Version)
                 Else
-                    Dim abc As MsgBoxResult = MsgBox(ResourceStrings.GetString(81127), MsgBoxStyle.Information, SettingsModule.Settings.NORMENIA_Version)
+                    MsgBox(ResourceStrings.GetString(81127), MsgBoxStyle.Information, SettingsModule.Settings.NORMENIA_Version)
                 End If
             End If
         Catch ex As Exception
@@ -228,9 +228,9 @@ Partial Module ApplicationUpdater
         ' The harvester data is imported and the statistics rebuilt before they are read, so the
         ' summary reflects the chosen period.
         If SettingsModule.Settings.UseWaratha Then
-            Dim abc As Boolean = ImportWaratahTimesheet(startDate)
+            ImportWaratahTimesheet(startDate)
         ElseIf SettingsModule.Settings.UseLogMax Then
-            Dim abc As Boolean = ImportLogMateData(startDate, New ProgressBar)
+            ImportLogMateData(startDate, New ProgressBar)
         End If
 
         Dim dirTemp As String = IO.Path.Combine(SettingsModule.Settings.PathProjet, ResourceStrings.GetString(58466))
@@ -260,7 +260,7 @@ Partial Module ApplicationUpdater
 
             Exit Function
         Catch ex As Exception
-            Dim abc As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.Information, SettingsModule.Settings.NORMENIA_Version)
+            MsgBox(ex.Message, MsgBoxStyle.Information, SettingsModule.Settings.NORMENIA_Version)
             Exit Function
         End Try
     End Function

@@ -276,7 +276,7 @@ Partial Module ApplicationUpdater
             End If
 
         Catch ex As Exception
-            Dim lllll As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
 
         Finally
             Datatable = Nothing
