@@ -258,8 +258,6 @@ Partial Public Class FrmConfigGPS
         End Try
     End Sub
 
-    Private Declare Function Wow64RevertWow64FsRedirection Lib "kernel32" (ByVal oldvalue As IntPtr) As Boolean
-
     Private Sub OnOpenHelpClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowKeyboard.Click
         Try
             Try
@@ -273,7 +271,7 @@ Partial Public Class FrmConfigGPS
                 Try
                     Dim prs As Process = Process.Start(value)
                 Finally
-                    If isDisabled Then Wow64RevertWow64FsRedirection(New IntPtr(OldValue))
+                    If isDisabled Then RevertFsRedirection(OldValue)
                 End Try
 
             Catch ex As Exception

@@ -34,7 +34,7 @@ Public Class FrmNewMap
                 Try
                     Process.Start(fileName)
                 Finally
-                    If clebonne Then Wow64RevertWow64FsRedirection(If(IntPtr.Size = 4, New IntPtr(BitConverter.ToInt32(BitConverter.GetBytes(retour), 0)), New IntPtr(retour)))
+                    If clebonne Then RevertFsRedirection(retour)
                 End Try
             Catch ex As Exception
                 ' If the keyboard program cannot start, Explorer is opened instead, and any
@@ -58,8 +58,6 @@ Public Class FrmNewMap
         End Try
 
     End Sub
-
-    Private Declare Function Wow64RevertWow64FsRedirection Lib "kernel32" (ByVal oldValue As IntPtr) As Boolean
 
     Private Sub btnAnnuler_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAnnuler.Click
         _Annuler = True

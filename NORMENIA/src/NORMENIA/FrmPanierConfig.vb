@@ -30,16 +30,6 @@ Public Class FrmPanierConfig
 
     End Sub
 
-    Private Declare Function Wow64RevertWow64FsRedirection Lib "kernel32" (ByVal OldValue As IntPtr) As Boolean
-
-    Private Shared Sub RevertFsRedirection(ByVal oldValue As Long)
-        If IntPtr.Size = 4 Then
-            Wow64RevertWow64FsRedirection(New IntPtr(BitConverter.ToInt32(BitConverter.GetBytes(oldValue), 0)))
-        Else
-            Wow64RevertWow64FsRedirection(New IntPtr(oldValue))
-        End If
-    End Sub
-
     Private Sub btnShowKeyboard_Click(sender As System.Object, e As System.EventArgs) Handles btnShowKeyboard.Click
         Try
             Dim TouchScreenKeyboardPath As String = "C:\Windows\System32\osk.exe"

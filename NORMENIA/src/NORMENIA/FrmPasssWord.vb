@@ -7,8 +7,6 @@ Public Class FrmPasssWord
     Friend _passwordPending As Boolean = False
     Dim AskForNewPassword As Boolean = False
 
-    Private Declare Function Wow64RevertWow64FsRedirection Lib "kernel32" (ByVal OldValue As IntPtr) As Boolean
-
     Private Sub btnShowKeyboard_Click(sender As Object, e As EventArgs) Handles btnShowKeyboard.Click
         Try
             Dim l& = 0
@@ -25,7 +23,7 @@ Public Class FrmPasssWord
                 End Try
 
             Finally
-                If redirected Then Wow64RevertWow64FsRedirection(New IntPtr(l))
+                If redirected Then SystemHelper.RevertFsRedirection(l)
             End Try
 
             Call TxtPassWord.Focus()

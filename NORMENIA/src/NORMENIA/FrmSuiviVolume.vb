@@ -4,8 +4,6 @@ Imports Support
 Namespace NORMENIA
 Public Class FrmSuiviVolume
 
-    Private Declare Function Wow64RevertWow64FsRedirection Lib "kernel32" (ByVal OldValue As IntPtr) As Boolean
-
     Private Sub btnShowKeyboard_Click(sender As Object, e As EventArgs) Handles btnShowKeyboard.Click
         Try
             Dim ProcessID As Long = 0
@@ -25,7 +23,7 @@ Public Class FrmSuiviVolume
                 End Try
 
             Finally
-                If Result Then Wow64RevertWow64FsRedirection(New IntPtr(ProcessID))
+                If Result Then RevertFsRedirection(ProcessID)
             End Try
         Catch ex As Exception
             If SettingsModule.Settings.UseFrench Then

@@ -13,6 +13,22 @@ Module SystemHelper
       Lib "kernel32" Alias "Wow64EnableWow64FsRedirection" _
       (ByRef oldValue As Long) As Boolean
 
+    Private Declare Function Wow64RevertWow64FsRedirection _
+      Lib "kernel32" Alias "Wow64RevertWow64FsRedirection" _
+      (ByVal oldValue As IntPtr) As Boolean
+
+    ''' <summary>
+    ''' Turns back on the redirection that Wow64DisableWow64FsRedirection turned off, from the
+    ''' value it wrote; a 32-bit process reads only its low four bytes.
+    ''' </summary>
+    Public Sub RevertFsRedirection(ByVal oldValue As Long)
+        If IntPtr.Size = 4 Then
+            Wow64RevertWow64FsRedirection(New IntPtr(BitConverter.ToInt32(BitConverter.GetBytes(oldValue), 0)))
+        Else
+            Wow64RevertWow64FsRedirection(New IntPtr(oldValue))
+        End If
+    End Sub
+
     Declare Function GetSystemFirmwareTable Lib "kernel32.dll" Alias "GetSystemFirmwareTable" _
    (ByVal firmwareTableProviderSignature As Integer, _
    ByVal firmwareTableId As Integer, _
