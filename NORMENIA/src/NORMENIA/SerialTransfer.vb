@@ -386,6 +386,15 @@ Public Class SerialTransfer
             byteData = Text.Encoding.UTF8.GetBytes(location + vbCr)
         End If
 
+        WriteAll(byteData)
+        _writeBackgroudWorker.ReportProgress(0, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Writes every byte to the serial port, going on from where a partial write stopped; a
+    ''' failed or empty write throws.
+    ''' </summary>
+    Private Shared Sub WriteAll(ByVal byteData() As Byte)
         Dim dataToSend As Integer = byteData.Length
         While dataToSend > 0
             Dim sent As Integer = 0
@@ -396,7 +405,6 @@ Public Class SerialTransfer
             dataToSend -= sent
             byteData = byteData.Skip(sent).ToArray()
         End While
-        _writeBackgroudWorker.ReportProgress(0, Nothing)
     End Sub
 
     Private Shared Function GetCRC16Checksum(ByVal c As Byte()) As UInt16
@@ -433,16 +441,7 @@ Public Class SerialTransfer
         Dim msg = wclCommConst.STX + machine.ToString() + "#" + message
 
         Dim byteData() As Byte = Text.Encoding.UTF8.GetBytes(msg + wclCommConst.CR)
-        Dim dataToSend As Integer = byteData.Length
-        While dataToSend > 0
-            Dim sent As Integer = 0
-            Dim writeResult As Integer = _serialClient.Write(byteData, sent)
-            If writeResult <> 0 OrElse sent <= 0 Then
-                Throw New IO.IOException("Serial write failed: 0x" + writeResult.ToString("X8"))
-            End If
-            dataToSend -= sent
-            byteData = byteData.Skip(sent).ToArray()
-        End While
+        WriteAll(byteData)
     End Sub
 
     Private Shared Sub SendHData(ByVal message As String)
@@ -453,16 +452,7 @@ Public Class SerialTransfer
         ' The "HD" prefix is what NewMessageReceived checks to raise OnHDataReceived on the
         ' receiving side.
         Dim byteData() As Byte = Text.Encoding.UTF8.GetBytes("HD" + message + wclCommConst.CR)
-        Dim dataToSend As Integer = byteData.Length
-        While dataToSend > 0
-            Dim sent As Integer = 0
-            Dim writeResult As Integer = _serialClient.Write(byteData, sent)
-            If writeResult <> 0 OrElse sent <= 0 Then
-                Throw New IO.IOException("Serial write failed: 0x" + writeResult.ToString("X8"))
-            End If
-            dataToSend -= sent
-            byteData = byteData.Skip(sent).ToArray()
-        End While
+        WriteAll(byteData)
     End Sub
 
 End Class
