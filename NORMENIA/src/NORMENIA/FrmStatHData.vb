@@ -596,8 +596,6 @@ Public Class FrmStatHData
             ListNewCol.Add("Diesel")
             ListNewCol.Add("Temperature")
             Dim StrReader As System.IO.StreamReader = New System.IO.StreamReader(FileName)
-            StrReader.Close()
-            StrReader = New System.IO.StreamReader(FileName)
             Dim Line As String = StrReader.ReadLine()
             Dim Headers As String() = Line.Split(";"c)
             Dim MyTable As DataTable = New DataTable()
