@@ -49,6 +49,42 @@ Public Class DialogsTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' The main window shown while positions between machines are received by IP (TCP) on the
+    ''' given port of this machine.
+    ''' </summary>
+    Private Shared Function MainWindowReceivingByIp(port As Integer) As Frm_NORMENIA
+        With SettingsModule.Settings
+            .PathProjet = NewFolder()
+            .UseMachTranfert = True
+            .SendByRadio = False
+            .SendByIP = True
+            .IpTransferTcp = True
+            .RadioTransferIp = "127.0.0.1"
+            .RadioTransferPort = port
+        End With
+        WaitUntilTheTransfersHaveStopped()
+        Dim main As New Frm_NORMENIA
+        main.Show()
+        Return main
+    End Function
+
+    ''' <summary>Waits while the receive queue is polled, until the count shows or a time has passed.</summary>
+    Private Shared Sub PollUntil(main As Frm_NORMENIA, count As String, seconds As Integer)
+        Dim until As Date = Date.Now.AddSeconds(seconds)
+        While Date.Now < until AndAlso main.ButTReceiveWifi.Text <> count
+            Application.DoEvents()
+        End While
+    End Sub
+
+    Private Shared Sub StopReceivingByIp(main As Frm_NORMENIA)
+        main.Close()
+        StopReceivePolling(main)
+        SettingsModule.Settings.UseMachTranfert = False
+        SettingsModule.Settings.SendByIP = False
+        WaitUntilTheTransfersHaveStopped()
+    End Sub
+
     Private Shared Sub Choose(panel As TableLayoutPanel, tag As String)
         panel.Controls.OfType(Of RadioButton)().First(Function(b) CStr(b.Tag) = tag).PerformClick()
     End Sub
@@ -131,71 +167,32 @@ Public Class DialogsTests
     <Fact>
     Public Sub PositionsReceivedByIpAreCountedAndAMalformedLineIsRejected()
         Dim port As Integer = FreePort()
-        With SettingsModule.Settings
-            .PathProjet = NewFolder()
-            .UseMachTranfert = True
-            .SendByRadio = False
-            .SendByIP = True
-            .IpTransferTcp = True
-            .RadioTransferIp = "127.0.0.1"
-            .RadioTransferPort = port
-        End With
-        WaitUntilTheTransfersHaveStopped()
-        Dim main As New Frm_NORMENIA
+        Dim main As Frm_NORMENIA = MainWindowReceivingByIp(port)
         Try
-            main.Show()
-            ' Waits while the receive queue is polled, until the count shows or a time has passed.
-            Dim pollUntil = Sub(count As String, seconds As Integer)
-                                Dim until As Date = Date.Now.AddSeconds(seconds)
-                                While Date.Now < until AndAlso main.ButTReceiveWifi.Text <> count
-                                    Application.DoEvents()
-                                End While
-                            End Sub
             Using client As TcpClient = ConnectWhenListening(port)
                 Dim send = Sub(text As String)
                                Dim bytes As Byte() = Encoding.ASCII.GetBytes(text)
                                client.GetStream().Write(bytes, 0, bytes.Length)
                            End Sub
                 send("VE2|3|4612.5|00615.0" & vbLf)
-                pollUntil("1", 5)
+                PollUntil(main, "1", 5)
                 Assert.Equal("1", main.ButTReceiveWifi.Text)
                 send("VE2|3|4612.5" & vbLf & "VE3|1|4613.0|00616.0|12" & vbLf)
-                pollUntil("2", 5)
+                PollUntil(main, "2", 5)
                 ' One more poll: the malformed line stays out of the count.
-                pollUntil("", 1)
+                PollUntil(main, "", 1)
             End Using
             Assert.Equal("2", main.ButTReceiveWifi.Text)
         Finally
-            main.Close()
-            StopReceivePolling(main)
-            SettingsModule.Settings.UseMachTranfert = False
-            SettingsModule.Settings.SendByIP = False
-            WaitUntilTheTransfersHaveStopped()
+            StopReceivingByIp(main)
         End Try
     End Sub
 
     <Fact>
     Public Sub PositionsFromTwoConnectionsAtOnceAreNotMixed()
         Dim port As Integer = FreePort()
-        With SettingsModule.Settings
-            .PathProjet = NewFolder()
-            .UseMachTranfert = True
-            .SendByRadio = False
-            .SendByIP = True
-            .IpTransferTcp = True
-            .RadioTransferIp = "127.0.0.1"
-            .RadioTransferPort = port
-        End With
-        WaitUntilTheTransfersHaveStopped()
-        Dim main As New Frm_NORMENIA
+        Dim main As Frm_NORMENIA = MainWindowReceivingByIp(port)
         Try
-            main.Show()
-            Dim pollUntil = Sub(count As String, seconds As Integer)
-                                Dim until As Date = Date.Now.AddSeconds(seconds)
-                                While Date.Now < until AndAlso main.ButTReceiveWifi.Text <> count
-                                    Application.DoEvents()
-                                End While
-                            End Sub
             Dim send = Sub(client As TcpClient, text As String)
                            Dim bytes As Byte() = Encoding.ASCII.GetBytes(text)
                            client.GetStream().Write(bytes, 0, bytes.Length)
@@ -203,19 +200,15 @@ Public Class DialogsTests
             ' A line cut in two by the first machine, with a whole line of a second machine between.
             Using first As TcpClient = ConnectWhenListening(port), second As TcpClient = ConnectWhenListening(port)
                 send(first, "VE2|3|4612.5|")
-                pollUntil("", 1)
+                PollUntil(main, "", 1)
                 send(second, "VE3|1|4613.0|00616.0" & vbLf)
-                pollUntil("1", 5)
+                PollUntil(main, "1", 5)
                 send(first, "00615.0" & vbLf)
-                pollUntil("2", 5)
+                PollUntil(main, "2", 5)
             End Using
             Assert.Equal("2", main.ButTReceiveWifi.Text)
         Finally
-            main.Close()
-            StopReceivePolling(main)
-            SettingsModule.Settings.UseMachTranfert = False
-            SettingsModule.Settings.SendByIP = False
-            WaitUntilTheTransfersHaveStopped()
+            StopReceivingByIp(main)
         End Try
     End Sub
 
