@@ -251,15 +251,6 @@ Public Class AccelerometerTests
         Assert.InRange(difference.TotalSeconds, 0, 1)
     End Sub
 
-    Private Shared Sub Execute(database As String, sql As String)
-        Using connection As New SQLiteConnection("Data Source=" & database)
-            connection.Open()
-            Using command As New SQLiteCommand(sql, connection)
-                command.ExecuteNonQuery()
-            End Using
-        End Using
-    End Sub
-
     Private Shared Function ReadRows(database As String) As DataTable
         Dim table As New DataTable
         Using connection As New SQLiteConnection("Data Source=" & database)

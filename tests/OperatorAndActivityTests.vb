@@ -1,3 +1,4 @@
+Imports System.Data.SQLite
 Imports System.IO
 Imports NORMENIA
 Imports NPOI.HSSF.UserModel
@@ -64,6 +65,31 @@ Public Class OperatorAndActivityTests
             End Sub)
         Assert.Empty(errors)
         Assert.True(File.Exists(Path.Combine(Settings.PathProjet, "Pointage.sqlite")))
+    End Sub
+
+    ''' <summary>
+    ''' A project database made before the Operateur table: the operator window keeps it, and
+    ''' picking and saving an operator go on.
+    ''' </summary>
+    <Fact>
+    Public Sub OperatorWindowKeepsADatabaseWithoutItsOperateurTable()
+        Settings.PathProjet = NewFolder()
+        Settings.Operateur = "/Alice/Bob"
+        Dim database As String = Path.Combine(Settings.PathProjet, "Pointage.sqlite")
+        Execute(database, "CREATE TABLE colorpoint (""Name Colorpoint"" TEXT NOT NULL, PRIMARY KEY (""Name Colorpoint"")); INSERT INTO colorpoint VALUES ('Rouge')")
+        CloseDialogsDuring(
+            Sub()
+                Using window As New FrmOperateur
+                    window.Show()
+                    window.TabControl1.SelectedTab = window.TabPage2
+                    window.cboOperateur.SelectedItem = "Bob"
+                    window.btnSave.PerformClick()
+                End Using
+            End Sub)
+        Using connection As New SQLiteConnection("Data Source=" & database)
+            connection.Open()
+            Assert.Equal("Rouge", New SQLiteCommand("SELECT ""Name Colorpoint"" FROM colorpoint", connection).ExecuteScalar())
+        End Using
     End Sub
 
     <Fact>

@@ -1,3 +1,4 @@
+Imports System.Data.SQLite
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -139,6 +140,16 @@ Public Module TestFolder
         End While
         Return condition()
     End Function
+
+    ''' <summary>Runs SQL on an SQLite database file, made when missing.</summary>
+    Public Sub Execute(database As String, sql As String)
+        Using connection As New SQLiteConnection("Data Source=" & database)
+            connection.Open()
+            Using command As New SQLiteCommand(sql, connection)
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
 
     ''' <summary>A port of this machine that nothing listens on.</summary>
     Public Function FreePort() As Integer

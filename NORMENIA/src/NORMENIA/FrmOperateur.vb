@@ -49,7 +49,7 @@ Public Class FrmOperateur
         Dim pathPNDB As String = System.IO.Path.Combine(Settings.PathProjet, ConstNomBDPointage)
         Dim data As New DataTable
         data = GetDataFromSqlite(sqlSelect, pathPNDB)
-        If data.Rows.Count > 0 Then
+        If data IsNot Nothing AndAlso data.Rows.Count > 0 Then
             sqlSelect = "update operateur set colorTrack='" & EscapeSql(Settings.TrackColor) & "' where LibOperateur='" & EscapeSql(Settings.OperateurEnCours) & "'"
             ExecSQL(pathPNDB, sqlSelect)
         Else
@@ -128,7 +128,7 @@ Public Class FrmOperateur
             data = GetDataFromSqlite(sqlSelect, pathPNDB)
             Dim value As String = ""
             ' A stored database colour overrides the value taken from Settings.
-            If data.Rows.Count > 0 Then
+            If data IsNot Nothing AndAlso data.Rows.Count > 0 Then
                 value = data.Rows(0)("colorTrack").ToString
                 Me.Cbocolor.Text = value
             End If
@@ -153,7 +153,7 @@ Public Class FrmOperateur
         pathPNDB = System.IO.Path.Combine(Settings.PathProjet, ConstNomBDPointage)
         data = GetDataFromSqlite(sqlSelect, pathPNDB)
 
-        If data.Rows.Count > 0 Then
+        If data IsNot Nothing AndAlso data.Rows.Count > 0 Then
             value = data.Rows(0)("colorTrack").ToString
             Me.Cbocolor.Text = value
         End If
@@ -400,8 +400,8 @@ Public Class FrmOperateur
     End Function
 
     ''' <summary>
-    ''' On any query failure this deletes the database file at nameBD and returns Nothing;
-    ''' Fill_ColorPoint recreates the file on the next Load.
+    ''' On any query failure this returns Nothing. A file that SQLite does not read as a database
+    ''' is deleted; Fill_ColorPoint recreates it on the next Load.
     ''' </summary>
     Private Function GetDataFromSqlite(ByVal sql As String, ByVal nameBD As String) As DataTable
         Dim data_adapt As SQLiteDataAdapter = Nothing
@@ -416,7 +416,8 @@ Public Class FrmOperateur
         Catch ex As Exception
             data_adapt.Dispose()
             GC.Collect()
-            File.Delete(nameBD)
+            Dim code As SQLiteErrorCode = If(TypeOf ex Is SQLiteException, CType(ex, SQLiteException).ResultCode, SQLiteErrorCode.Ok)
+            If code = SQLiteErrorCode.NotADb OrElse code = SQLiteErrorCode.Corrupt Then File.Delete(nameBD)
             MsgBox(ex.Message & vbCrLf & "-- BadbaseFile" & vbCrLf & nameBD, MsgBoxStyle.Critical, "")
             Return Nothing
         Finally
@@ -441,7 +442,7 @@ Public Class FrmOperateur
                 Dim pathPNDB As String = System.IO.Path.Combine(Settings.PathProjet, ConstNomBDPointage)
                 dt = GetDataFromSqlite(sqlquery, pathPNDB)
                 Dim value As String = ""
-                If dt.Rows.Count > 0 Then
+                If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                     value = dt.Rows(0)("colorTrack").ToString
                     Me.Cbocolor.Text = value
                 End If
@@ -465,7 +466,7 @@ Public Class FrmOperateur
             Dim pathPNDB As String = System.IO.Path.Combine(Settings.PathProjet, ConstNomBDPointage)
             dt = GetDataFromSqlite(sqlquery, pathPNDB)
             value = ""
-            If dt.Rows.Count > 0 Then
+            If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 value = dt.Rows(0)("colorTrack").ToString
                 Me.Cbocolor.Text = value
             End If
