@@ -89,6 +89,34 @@ Public Class MainWindowJobsTests
         Assert.Equal(New String() {652000.13.ToString, 6862000.44.ToString}, IO.File.ReadAllLines(position))
     End Sub
 
+    ''' <summary>
+    ''' A localisation file in the Wi-Fi import folder whose import fails stays there, whole, for
+    ''' the next pass.
+    ''' </summary>
+    <Fact>
+    Public Sub WifiLocalisationFileThatFailsToImportIsKept()
+        Support.SettingsModule.Settings.PathProjet = NewFolder()
+        Support.SettingsModule.Settings.UseArchAuto = True
+        Dim inbox As String = Path.Combine(Support.SettingsModule.Settings.PathProjet, Support.SettingsModule.Settings.ImportWifi)
+        Directory.CreateDirectory(inbox)
+        Dim localisation As String = Path.Combine(inbox, "tbl_map_localisa.csv")
+        Execute(localisation, "CREATE TABLE tbl_map_localisation (id TEXT)")
+        Dim main As New Frm_NORMENIA
+        Try
+            main.Show()
+            ' The import folder is processed on the 8th tick.
+            CloseDialogsDuring(Sub()
+                                   For tick As Integer = 1 To 8
+                                       CallPrivate(main, "OnArchiveTick")
+                                   Next
+                               End Sub)
+        Finally
+            main.Close()
+            Support.SettingsModule.Settings.UseArchAuto = False
+        End Try
+        Assert.True(IO.File.Exists(localisation))
+    End Sub
+
     <Fact>
     Public Sub LengthCheckWritesItsValuesAndRefusesAnEmptyOne()
         Support.SettingsModule.Settings.ArchDir = NewFolder()

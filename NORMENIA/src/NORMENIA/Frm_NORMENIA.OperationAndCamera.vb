@@ -124,9 +124,10 @@ Partial Public Class Frm_NORMENIA
         Catch ex As Exception
             da.Dispose()
             GC.Collect()
-            ' Any query failure deletes the database file itself before the message is shown, so a
-            ' malformed or unreadable table costs the whole file, not just this result.
-            System.IO.File.Delete(SqliteFile)
+            ' Only a file that SQLite does not read as a database is deleted before the message is
+            ' shown; any other query failure leaves the file and its data in place.
+            Dim code As SQLiteErrorCode = If(TypeOf ex Is SQLiteException, CType(ex, SQLiteException).ResultCode, SQLiteErrorCode.Ok)
+            If code = SQLiteErrorCode.NotADb OrElse code = SQLiteErrorCode.Corrupt Then System.IO.File.Delete(SqliteFile)
             If Settings.UseFrench Then
                 Dim errAnswer As MsgBoxResult = MsgBox(ex.Message + "  Fichier Corrompu : " + SqliteFile, MsgBoxStyle.Critical, "")
             Else
@@ -456,7 +457,7 @@ Partial Public Class Frm_NORMENIA
 
             imag = New Bitmap(imfich)
             img = imag
-            im1fich = System.IO.Path.GetFileNameWithoutExtension(imfich) & ".jpg"
+            im1fich = System.IO.Path.GetFileNameWithoutExtension(imfich) & "1.jpg"
             im1fich = System.IO.Path.Combine(tempPath, im1fich)
             If System.IO.File.Exists(im1fich) Then
                 System.IO.File.Delete(im1fich)
