@@ -312,10 +312,6 @@ Partial Public Class Frm_NORMENIA
                             File.Delete(strPathimpwifi)
                         Catch ex As Exception
                         End Try
-                    Else
-                        ' After a failed import the file is still deleted, and an error from this
-                        ' delete is not caught here.
-                        File.Delete(strPathimpwifi)
                     End If
                 End If
 
