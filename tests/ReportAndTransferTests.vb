@@ -37,8 +37,8 @@ Public Class ReportAndTransferTests
     End Sub
 
     ''' <summary>
-    ''' Two points 100 m apart at noon today: the report opens on today's name (from 1 h, up to now)
-    ''' and counts them.
+    ''' Two points 100 m apart at noon today and a third 100 m on at 01:00:30: the report opens on
+    ''' today's name (from 1 h sharp, up to now) and counts them all.
     ''' </summary>
     <Fact>
     Public Sub ReportForTodaysNameCountsTodaysRows()
@@ -46,11 +46,11 @@ Public Class ReportAndTransferTests
         Dim cache As New MobileCache With {.StoragePath = project}
         cache.Open()
         Dim table As FeatureDataTable = cache.FeatureSources("plg_scar").GetDataTable()
-        For Each x As Double In {700000, 700100}
+        For Each x As Double In {700000, 700100, 700200}
             Dim row As FeatureDataRow = table.NewRow()
             table.Rows.Add(row)
             row.Geometry = New ESRI.ArcGIS.Mobile.Geometries.Point(New Coordinate(x, 6600000))
-            row("DATETIME") = Date.Today.AddHours(12).ToString("yyyy-MM-dd HH:mm:ss")
+            row("DATETIME") = Date.Today.AddHours(If(x = 700200, 1.0 + 30 / 3600, 12)).ToString("yyyy-MM-dd HH:mm:ss")
             row("Longitude") = x
             row("Latitude") = 6600000
         Next
@@ -60,10 +60,26 @@ Public Class ReportAndTransferTests
             report.Show()
             Dim today As String = New CultureInfo("fr-FR").DateTimeFormat.GetDayName(Date.Today.DayOfWeek)
             Assert.Equal(today, report.CboDebut.Text, ignoreCase:=True)
-            report.btnCalculate.PerformClick()
-            Assert.Equal((100.0).ToString("n02") & " m", report.lblLength.Text)
+            CloseDialogsDuring(Sub() report.btnCalculate.PerformClick())
+            Assert.Equal((200.0).ToString("n02") & " m", report.lblLength.Text)
         End Using
         cache.Close()
+    End Sub
+
+    ''' <summary>The automatic FTP transfer's worker ends when it is stopped.</summary>
+    <Fact>
+    Public Sub AutomaticFtpTransferEndsWhenStopped()
+        Support.SettingsModule.Settings.UseFTPTansfer = True
+        Support.SettingsModule.Settings.LastSendFTP = Date.Now
+        Support.SettingsModule.Settings.FreqSendFTP = "24"
+        Try
+            FtpTransferAuto.Start()
+            Dim worker As ComponentModel.BackgroundWorker = CType(GetType(FtpTransferAuto).GetProperty("_backgroundWorker", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), ComponentModel.BackgroundWorker)
+            FtpTransferAuto.Stop()
+            Assert.True(WaitFor(Function() Not worker.IsBusy, 10))
+        Finally
+            Support.SettingsModule.Settings.UseFTPTansfer = False
+        End Try
     End Sub
 
     ''' <summary>

@@ -132,18 +132,17 @@ Public Class FrmRapportScarifiage
         Return getOffTime
     End Function
     ''' <summary>
-    ''' Shifts the current moment by (x − today's DayOfWeek) days, then to hour y, keeping minutes
-    ''' and seconds. At Wednesday 14:37, x = 2 and y = 6 give Tuesday 06:37. y = 24 rolls to 00:37
-    ''' of the next day.
+    ''' Shifts today by (x − today's DayOfWeek) days, then to hour y on the hour. On a Wednesday,
+    ''' x = 2 and y = 6 give Tuesday 06:00. y = 24 rolls to 00:00 of the next day.
     ''' </summary>
     Private Function getdebut(ByVal x As Integer, ByVal y As Integer) As DateTime
         Dim datedebut As DateTime
         Try
-            datedebut = now
+            datedebut = Now.Date
 
             datedebut = datedebut.AddDays(x - Now.DayOfWeek)
 
-            datedebut = datedebut.AddHours(y - Now.Hour)
+            datedebut = datedebut.AddHours(y)
             getdebut = datedebut
 
         Catch ex As Exception

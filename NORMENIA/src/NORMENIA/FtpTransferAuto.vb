@@ -11,12 +11,13 @@ Public Class FtpTransferAuto
     Public Shared Sub Start()
         If (Not _backgroundWorker Is Nothing) Then Return
         _backgroundWorker = New BackgroundWorker()
+        _backgroundWorker.WorkerSupportsCancellation = True
         _backgroundWorker.RunWorkerAsync()
     End Sub
 
     Private Shared Sub _backgroundWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles _backgroundWorker.DoWork
         Dim bFtp As Boolean = False
-        While (Not e.Cancel) AndAlso Support.SettingsModule.Settings.UseFTPTansfer
+        While (Not CType(sender, BackgroundWorker).CancellationPending) AndAlso Support.SettingsModule.Settings.UseFTPTansfer
 
             Try
                 Dim dateInst As DateTime = Now
@@ -29,7 +30,7 @@ Public Class FtpTransferAuto
                 Dim pingStatus As System.Net.NetworkInformation.PingReply
                 pingStatus = ping.Send(Support.ResourceStrings.GetString(101217))
                 If pingStatus.Status = System.Net.NetworkInformation.IPStatus.Success Then
-                    If Not (_wasConnected) AndAlso (bFtp) Then
+                    If (bFtp) Then
                         If (Support.SettingsModule.Settings.FtpAuto) Then
                             If Ftp.SendArchiveFiles(True) Then
                                 If (Support.SettingsModule.Settings.MsfTransReusi) Then
