@@ -339,4 +339,34 @@ Public Class MapAndGpsTests
             main.Close()
         End Using
     End Sub
+
+    ''' <summary>
+    ''' A 100 x 100 raster north-west of the centre of a map turned half a turn is drawn
+    ''' south-east of it, in its own place.
+    ''' </summary>
+    <Fact>
+    Public Sub RasterIsDrawnInItsPlaceOnARotatedMap()
+        Dim tile As String = Path.Combine(NewFolder(), "tile.tif")
+        Using image As New Bitmap(100, 100)
+            Using g As Graphics = Graphics.FromImage(image)
+                g.Clear(Color.Red)
+            End Using
+            image.Save(tile, Imaging.ImageFormat.Tiff)
+        End Using
+        ' 1 m cells, the upper-left one centred on (1000.5, 1999.5).
+        File.WriteAllLines(Path.ChangeExtension(tile, ".ttw"), {"1", "0", "0", "-1", "1000.5", "1999.5"})
+        Using form As New Form With {.ClientSize = New Size(400, 400)}
+            Dim map As New Map With {.Dock = DockStyle.Fill}
+            form.Controls.Add(map)
+            form.Show()
+            map.Extent = New Envelope(900, 1800, 1300, 2200)
+            map.MapLayers.Add(New RasterLayer({tile}, Nothing))
+            map.RotationAngle = 180
+            Using shot As New Bitmap(400, 400)
+                map.DrawToBitmap(shot, New Rectangle(0, 0, 400, 400))
+                Assert.Equal(Color.Red.ToArgb(), shot.GetPixel(250, 150).ToArgb())
+                Assert.NotEqual(Color.Red.ToArgb(), shot.GetPixel(150, 250).ToArgb())
+            End Using
+        End Using
+    End Sub
 End Class

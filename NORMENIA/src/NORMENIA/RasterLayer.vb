@@ -506,16 +506,19 @@ Public Class RasterLayer
             Return False
         End If
 
-        ' the location and size of the partial bitmap on the client
-        Dim extentPartialBitmapRectangle As New Rectangle(checkSize.Left - extentRectangle.X, checkSize.Top - extentRectangle.Y, _
+        ' the location and size of the partial bitmap in the segment bitmap, whose origin is the
+        ' rotated extent's upper-left corner
+        Dim extentPartialBitmapRectangle As New Rectangle(checkSize.Left - clientRectangle.X, checkSize.Top - clientRectangle.Y, _
                                                          mapSurface.Map.ToClient(width * cellWidth), mapSurface.Map.ToClient(height * cellHeight))
 
         ' the location and size of the part of the partial bitmap to draw to the client
         Dim partialSourceRectangle As New System.Windows.Int32Rect(xStartIndex, yStartIndex, width, height)
 
-        Using partialBitmap As New Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        ' As in DrawTile, the GDI+ format has the source's bytes per pixel, as CopyPixels copies raw bytes.
+        Dim bitmapFormat As System.Drawing.Imaging.PixelFormat = If(imageSource.Format.BitsPerPixel = 32, System.Drawing.Imaging.PixelFormat.Format32bppArgb, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        Using partialBitmap As New Bitmap(width, height, bitmapFormat)
 
-            Dim partialData As System.Drawing.Imaging.BitmapData = partialBitmap.LockBits(New Rectangle(System.Drawing.Point.Empty, partialBitmap.Size), System.Drawing.Imaging.ImageLockMode.WriteOnly, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+            Dim partialData As System.Drawing.Imaging.BitmapData = partialBitmap.LockBits(New Rectangle(System.Drawing.Point.Empty, partialBitmap.Size), System.Drawing.Imaging.ImageLockMode.WriteOnly, bitmapFormat)
             imageSource.CopyPixels(partialSourceRectangle, partialData.Scan0, partialData.Height * partialData.Stride, partialData.Stride)
             partialBitmap.UnlockBits(partialData)
 
