@@ -807,16 +807,16 @@ Public Class FrmCopyDatatoProject
         ' files.
         DeleteOldMediaFiles(DesktopDirectoryPath)
 
-        ' The first .gpkg in the project folder is renamed to the imported file's base name, then
-        ' the folder itself. This keeps the PathProjet\name\name.gpkg layout that
-        ' _openedProjectFile assumes.
+        ' The first .gpkg in the project folder is renamed to the imported file's base name (when
+        ' the names differ), then the folder itself. This keeps the PathProjet\name\name.gpkg
+        ' layout that _openedProjectFile assumes.
         If ChkDontRename.Checked = False Then
 
             Dim NewProjectName As String = GetFileName(CheminProjet & "\" & CboMapToUpdate.Text)
             Dim OldFilename As String = System.IO.Path.Combine(CheminProjet & "\" & CboMapToUpdate.Text, NewProjectName & ".gpkg")
             Dim NewFileName As String = System.IO.Path.Combine(CheminProjet & "\" & CboMapToUpdate.Text, System.IO.Path.GetFileNameWithoutExtension(LabNewProjet.Text) & ".gpkg")
 
-            Rename(OldFilename, NewFileName)
+            If OldFilename <> NewFileName Then Rename(OldFilename, NewFileName)
 
             Dim initName As String = System.IO.Path.Combine(CheminProjet, CboMapToUpdate.Text)
             ' RenameDirectory takes only the new name, not a full path.
