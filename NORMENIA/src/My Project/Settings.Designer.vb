@@ -1779,6 +1779,16 @@ Namespace My
             End Set
         End Property
 
+        <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("gsf1gsf2")>
+        Public Property WifiNetworkKey() As String
+            Get
+                Return CType(Me("WifiNetworkKey"), String)
+            End Get
+            Set(value As String)
+                Me("WifiNetworkKey") = value
+            End Set
+        End Property
+
         <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("False")>
         Public Property WinUpdate() As Boolean
             Get

@@ -32,7 +32,7 @@ Public Class AdHocTransfer
             If err = 0 Then err = wifiMgr.SetConnectionSettings(cs)
 
             Dim bytes As New List(Of Byte)
-            bytes.AddRange(System.Text.Encoding.ASCII.GetBytes("gsf1gsf2"))
+            bytes.AddRange(System.Text.Encoding.ASCII.GetBytes(My.Settings.WifiNetworkKey))
             bytes.Add(0)
 
             'set key 
@@ -108,7 +108,7 @@ Public Class AdHocTransfer
 
                 If _wifiSoftAp.Active = False Then
                     Try
-                        _wifiSoftAp.Start("Gsf-" & My.Settings.IdMAchine, "gsf1gsf2")
+                        _wifiSoftAp.Start("Gsf-" & My.Settings.IdMAchine, My.Settings.WifiNetworkKey)
                     Catch ex2 As Exception
                         MsgBox(ex2.Message)
                     End Try
