@@ -416,8 +416,7 @@ Public Class FrmOperateur
         Catch ex As Exception
             data_adapt.Dispose()
             GC.Collect()
-            Dim code As SQLiteErrorCode = If(TypeOf ex Is SQLiteException, CType(ex, SQLiteException).ResultCode, SQLiteErrorCode.Ok)
-            If code = SQLiteErrorCode.NotADb OrElse code = SQLiteErrorCode.Corrupt Then File.Delete(nameBD)
+            If IsUnreadableDatabase(ex) Then File.Delete(nameBD)
             MsgBox(ex.Message & vbCrLf & "-- BadbaseFile" & vbCrLf & nameBD, MsgBoxStyle.Critical, "")
             Return Nothing
         Finally

@@ -126,8 +126,7 @@ Partial Public Class Frm_NORMENIA
             GC.Collect()
             ' Only a file that SQLite does not read as a database is deleted before the message is
             ' shown; any other query failure leaves the file and its data in place.
-            Dim code As SQLiteErrorCode = If(TypeOf ex Is SQLiteException, CType(ex, SQLiteException).ResultCode, SQLiteErrorCode.Ok)
-            If code = SQLiteErrorCode.NotADb OrElse code = SQLiteErrorCode.Corrupt Then System.IO.File.Delete(SqliteFile)
+            If IsUnreadableDatabase(ex) Then System.IO.File.Delete(SqliteFile)
             If Settings.UseFrench Then
                 Dim errAnswer As MsgBoxResult = MsgBox(ex.Message + "  Fichier Corrompu : " + SqliteFile, MsgBoxStyle.Critical, "")
             Else

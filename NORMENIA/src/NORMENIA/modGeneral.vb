@@ -1,3 +1,5 @@
+Imports System.Data.SQLite
+
 Namespace NORMENIA
     ''' <summary>
     ''' Names, formats and messages shared by the windows of the program.
@@ -79,6 +81,15 @@ Namespace NORMENIA
 
         ''' <summary>Operators' time-clock database in the projects folder (FrmOperateur).</summary>
         Public Const ConstNomBDPointage As String = "Pointage.sqlite"
+
+        ''' <summary>
+        ''' True when a query failed because SQLite does not read the file as a database (not one,
+        ''' or corrupt): the only failure after which FrmOperateur and QueryDataTable delete it.
+        ''' </summary>
+        Public Function IsUnreadableDatabase(ByVal ex As Exception) As Boolean
+            Dim code As SQLiteErrorCode = If(TypeOf ex Is SQLiteException, CType(ex, SQLiteException).ResultCode, SQLiteErrorCode.Ok)
+            Return code = SQLiteErrorCode.NotADb OrElse code = SQLiteErrorCode.Corrupt
+        End Function
 
         ' Statistics of the head data (FrmStatHData).
         Public Const c_EcritBase_oleDB As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source="
