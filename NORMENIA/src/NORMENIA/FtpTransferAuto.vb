@@ -6,8 +6,6 @@ Namespace NORMENIA
 Public Class FtpTransferAuto
     Private Shared WithEvents _backgroundWorker As BackgroundWorker
 
-    Private Shared _wasConnected As Boolean = False
-
     Public Shared Sub Start()
         If (Not _backgroundWorker Is Nothing) Then Return
         _backgroundWorker = New BackgroundWorker()
@@ -45,9 +43,7 @@ Public Class FtpTransferAuto
                             End If
                         End If
                     End If
-                    _wasConnected = True
                 Else
-                    _wasConnected = False
                     Continue While
                 End If
             Catch ex As Exception
