@@ -59,8 +59,6 @@ namespace System.Windows.Media.Imaging
         private byte[] _pixels;          // tightly packed rows, top-down
         private int _pixelWidth;
         private int _pixelHeight;
-        private double _dpiX = 96.0;
-        private double _dpiY = 96.0;
         private PixelFormat _format;
 
         public BitmapImage() { }
@@ -99,11 +97,11 @@ namespace System.Windows.Media.Imaging
             set { CheckWritable(); _cacheOption = value; }
         }
 
-        /// <summary>Width in device-independent units (1/96 inch): PixelWidth * 96 / DpiX.</summary>
-        public double Width { get { return _pixelWidth * 96.0 / _dpiX; } }
+        /// <summary>Width of the decoded image in pixels.</summary>
+        public int PixelWidth { get { return _pixelWidth; } }
 
-        /// <summary>Height in device-independent units (1/96 inch): PixelHeight * 96 / DpiY.</summary>
-        public double Height { get { return _pixelHeight * 96.0 / _dpiY; } }
+        /// <summary>Height of the decoded image in pixels.</summary>
+        public int PixelHeight { get { return _pixelHeight; } }
 
         public PixelFormat Format { get { return _format; } }
 
@@ -174,11 +172,6 @@ namespace System.Windows.Media.Imaging
                     ? System.Drawing.Imaging.PixelFormat.Format32bppArgb
                     : System.Drawing.Imaging.PixelFormat.Format24bppRgb;
                 _format = alpha ? PixelFormat.Bgra32 : PixelFormat.Bgr24;
-
-                // Files without a stored resolution count as 96 DPI.
-                bool realDpi = (image.Flags & (int)ImageFlags.HasRealDpi) != 0;
-                _dpiX = realDpi && image.HorizontalResolution > 0 ? image.HorizontalResolution : 96.0;
-                _dpiY = realDpi && image.VerticalResolution > 0 ? image.VerticalResolution : 96.0;
 
                 // Both decode sizes set: exactly that size. One set: the other follows the aspect ratio.
                 int width = image.Width, height = image.Height;

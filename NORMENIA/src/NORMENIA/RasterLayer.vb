@@ -353,10 +353,8 @@ Public Class RasterLayer
             imageSource.EndInit()
             imageSource.Freeze()
 
-            ' WPF reports Width in 1/96-inch units, which equal the pixel count only for 96-DPI
-            ' images.
-            xTileCount = CType(imageSource.Width, Int32)
-            yTileCount = CType(imageSource.Height, Int32)
+            xTileCount = imageSource.PixelWidth
+            yTileCount = imageSource.PixelHeight
 
         End If
 
@@ -478,8 +476,8 @@ Public Class RasterLayer
             imageSource.EndInit()
             imageSource.Freeze()
 
-            xTileCount = CType(imageSource.Width, Int32)
-            yTileCount = CType(imageSource.Height, Int32)
+            xTileCount = imageSource.PixelWidth
+            yTileCount = imageSource.PixelHeight
 
         End If
 
