@@ -69,6 +69,8 @@ Public Class PhotoTests
             Dim place As ESRI.ArcGIS.Mobile.Geometries.Coordinate = CType(waypoint.Geometry, ESRI.ArcGIS.Mobile.Geometries.Point).Coordinate
             Assert.Equal(fix.X, place.X, 3)
             Assert.Equal(fix.Y, place.Y, 3)
+            Assert.Equal(fix.Y, CDbl(waypoint("Lati")), 3)
+            Assert.Equal(fix.X, CDbl(waypoint("Longi")), 3)
         Finally
             main.Close()
             feed.Dispose()

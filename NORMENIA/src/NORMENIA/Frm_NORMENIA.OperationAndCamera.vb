@@ -381,6 +381,9 @@ Partial Public Class Frm_NORMENIA
             If newRow.FeatureSource.Columns.IndexOf("Lati") >= 0 Then
                 newRow("Lati") = Tab(4)
             End If
+            If newRow.FeatureSource.Columns.IndexOf("Longi") >= 0 Then
+                newRow("Longi") = Tab(5)
+            End If
             data.Rows.Add(newRow)
 
             Dim geomPoint As New ESRI.ArcGIS.Mobile.Geometries.Point
@@ -492,10 +495,10 @@ Partial Public Class Frm_NORMENIA
                     End If
                 End Using
 
-                ' Slots 1 to 4 are read by InsertFeatureRecord as refext, type, RaC and Lati, so
-                ' RaC receives Y and Lati receives X. Slots 0 and 5 are never read. The date has a
+                ' Slots 1 to 5 are read by InsertFeatureRecord as refext, type, RaC, Lati and Longi, so
+                ' Lati receives Y and Longi receives X. Slot 0 is never read. The date has a
                 ' four-digit year, then month and day, separated by hyphens.
-                Dim TabPhotos() As Object = {Nothing, messEnt, Date.Now.ToString("yyyy'-'MM'-'dd"), locPostGPS.Y, locPostGPS.X, Nothing}
+                Dim TabPhotos() As Object = {Nothing, messEnt, Date.Now.ToString("yyyy'-'MM'-'dd"), Nothing, locPostGPS.Y, locPostGPS.X}
                 InsertFeatureRecord(locPostGPS, TabPhotos)
             End If
         Catch ex As Exception
