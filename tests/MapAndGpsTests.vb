@@ -163,6 +163,34 @@ Public Class MapAndGpsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' With automatic rotation, a GPS change raised off the window's thread records the rotation
+    ''' point on the window's thread.
+    ''' </summary>
+    <Fact>
+    Public Sub GpsChangeFromAnotherThreadRecordsARotationPoint()
+        Dim project As String = NewProject()
+        Dim feed As New NmeaFeed(2.35, 48.85)
+        Using main As New Frm_NORMENIA
+            main.Show()
+            OpenWithGps(main, project)
+            feed.Dispose()
+            WaitFor(Function() False, 1.5)
+            Support.SettingsModule.Settings.RotationAuto = True
+            Support.SettingsModule.Settings.FreqRotation = 5
+            Try
+                Dim points As ArrayList = CType(GetType(Frm_NORMENIA).GetField("_rotationPoints", Flags).GetValue(main), ArrayList)
+                Dim count As Integer = points.Count
+                Dim raise As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub() GetType(ValvobexMobileMap).GetMethod("_mobileGPS_GpsChangedEvent", Flags).Invoke(main._valvobexMobileMap, Nothing))
+                WaitFor(Function() raise.IsCompleted)
+                Assert.Equal(count + 1, points.Count)
+            Finally
+                Support.SettingsModule.Settings.RotationAuto = False
+                main.Close()
+            End Try
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ZoomButtonsChangeTheScaleAndCentreGoesToTheGps()
         Dim project As String = NewProject()

@@ -44,7 +44,7 @@ Partial Public Class Frm_NORMENIA
         'Verify if there is an invokation nessesary
         Try
             If Me.InvokeRequired Then
-                Invoke(New ActionHandler(AddressOf RefreshWifiStatus))
+                Invoke(New ActionHandler(AddressOf RecordRotationPoint))
                 Exit Sub
             End If
             If SettingsModule.Settings.RotationAuto Then
