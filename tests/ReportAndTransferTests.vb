@@ -66,7 +66,10 @@ Public Class ReportAndTransferTests
         cache.Close()
     End Sub
 
-    ''' <summary>The automatic FTP transfer's worker ends when it is stopped.</summary>
+    ''' <summary>
+    ''' The automatic FTP transfer's worker ends when it is stopped, and so does the SFTP server's
+    ''' discovery worker, whose port is then free.
+    ''' </summary>
     <Fact>
     Public Sub AutomaticFtpTransferEndsWhenStopped()
         Support.SettingsModule.Settings.UseFTPTansfer = True
@@ -77,6 +80,17 @@ Public Class ReportAndTransferTests
             Dim worker As ComponentModel.BackgroundWorker = CType(GetType(FtpTransferAuto).GetProperty("_backgroundWorker", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), ComponentModel.BackgroundWorker)
             FtpTransferAuto.Stop()
             Assert.True(WaitFor(Function() Not worker.IsBusy, 10))
+
+            ' The server's start stops at its hidden key, after the discovery worker has started.
+            Try
+                FtpServer.Start()
+            Catch ex As FormatException
+            End Try
+            Dim discovery As ComponentModel.BackgroundWorker = CType(GetType(FtpServer).GetProperty("_backgroundWorker", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), ComponentModel.BackgroundWorker)
+            WaitFor(Function() False, 1)
+            FtpServer.Stop()
+            Assert.True(WaitFor(Function() Not discovery.IsBusy, 10))
+            Call New Net.Sockets.UdpClient(62313).Close()
         Finally
             Support.SettingsModule.Settings.UseFTPTansfer = False
         End Try

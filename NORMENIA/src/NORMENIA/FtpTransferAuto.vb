@@ -87,11 +87,11 @@ Public Class FtpServer
 
     Private Shared Sub _backgroundWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles _backgroundWorker.DoWork
 
-        While (Not e.Cancel)
+        While (Not CType(sender, BackgroundWorker).CancellationPending)
             Try
-                Dim endPoint As IPAddress = WaitForDiscoveryRequest(e)
+                Dim endPoint As IPAddress = WaitForDiscoveryRequest(CType(sender, BackgroundWorker))
                 If endPoint IsNot Nothing Then
-                    SendDiscoveryReply(endPoint, e)
+                    SendDiscoveryReply(endPoint, CType(sender, BackgroundWorker))
                 End If
 
             Catch ex As Exception
@@ -102,7 +102,7 @@ Public Class FtpServer
     End Sub
 
 
-    Private Shared Function WaitForDiscoveryRequest(ByVal e As DoWorkEventArgs) As IPAddress
+    Private Shared Function WaitForDiscoveryRequest(ByVal worker As BackgroundWorker) As IPAddress
 
         Dim endPoint As New IPEndPoint(IPAddress.Any, 62313)
         Using client = New System.Net.Sockets.UdpClient(endPoint)
@@ -111,7 +111,7 @@ Public Class FtpServer
 
             While Not result.IsCompleted
                 Threading.Thread.Sleep(500)
-                If e.Cancel Then
+                If worker.CancellationPending Then
                     client.Close()
                     Throw New OperationCanceledException
                 End If
@@ -126,10 +126,10 @@ Public Class FtpServer
         End Using
     End Function
 
-    Private Shared Sub SendDiscoveryReply(ByVal remoteAddress As IPAddress, ByVal e As DoWorkEventArgs)
+    Private Shared Sub SendDiscoveryReply(ByVal remoteAddress As IPAddress, ByVal worker As BackgroundWorker)
 
         For attempt = 0 To 50
-            If e.Cancel Then Throw New OperationCanceledException
+            If worker.CancellationPending Then Throw New OperationCanceledException
             Try
                 Using s = New System.Net.Sockets.Socket(System.Net.Sockets.AddressFamily.InterNetwork, System.Net.Sockets.SocketType.Stream, System.Net.Sockets.ProtocolType.Tcp)
                     s.Connect(remoteAddress, 62309)
