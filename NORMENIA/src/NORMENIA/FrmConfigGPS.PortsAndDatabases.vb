@@ -8,18 +8,21 @@ Partial Public Class FrmConfigGPS
 
     ''' <summary>
     ''' Queries a COM component through its ProgID with late binding, which needs Option Strict Off.
-    ''' Returns False only when the component answers False for all three installer instances. Any
-    ''' exception, including a missing ProgID, returns True, so callers then go ahead as if the
-    ''' service were installed.
+    ''' Returns False when the component can't be created or answers False for all three installer
+    ''' instances. Any other exception returns True, so callers then go ahead as if the service
+    ''' were installed.
     ''' </summary>
     Private Function CheckComponentsInstalled() As Boolean
         Try
-            Dim catype As Type = Type.GetTypeFromProgID("VTKNETWorksvc.PointsListSvc")
-            Dim obj As Object
-            obj = Activator.CreateInstance(catype)
-            Dim svcinstancer1 As Boolean = obj.IsInstallerService(1)
-            Dim svcinstancer2 As Boolean = obj.IsInstallerService(2)
-            Dim svcinstancer4 As Boolean = obj.IsInstallerService(4)
+            Dim obj As Object = Nothing
+            Try
+                Dim catype As Type = Type.GetTypeFromProgID("VTKNETWorksvc.PointsListSvc")
+                obj = Activator.CreateInstance(catype)
+            Catch ex As Exception
+            End Try
+            Dim svcinstancer1 As Boolean = obj IsNot Nothing AndAlso obj.IsInstallerService(1)
+            Dim svcinstancer2 As Boolean = obj IsNot Nothing AndAlso obj.IsInstallerService(2)
+            Dim svcinstancer4 As Boolean = obj IsNot Nothing AndAlso obj.IsInstallerService(4)
 
 
             ' The warning appears only when none of instances 1, 2 and 4 reports itself as
