@@ -126,6 +126,14 @@ Public Class OperatorAndActivityTests
                     Assert.Equal(names, listed(window.cboOperator))
                 End Using
             End Sub)
+        ' The first add left an empty entry before Alice, which the list leaves out.
+        Using window As New FrmOperateur
+            window.Show()
+            window.TabControl1.SelectedTab = window.TabPage2
+            window.cboOperateur.SelectedItem = "Bob"
+            AnswerDialogsDuring(Sub() window.ButDelOpe.PerformClick(), AddressOf ClickYes)
+        End Using
+        Assert.Equal("/Alice/Carol", Settings.Operateur)
     End Sub
 
     <Fact>

@@ -122,9 +122,12 @@ Public Module TestFolder
         Return texts
     End Function
 
-    ''' <summary>Answers Yes to a message box and closes any other window.</summary>
+    ''' <summary>
+    ''' Answers Yes to a message box (Mono's Yes button has no DialogResult of its own) and closes
+    ''' any other window.
+    ''' </summary>
     Public Sub ClickYes(form As Form)
-        Dim yes As Button = form.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes)
+        Dim yes As Button = form.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes OrElse b.Text = "Yes")
         If yes IsNot Nothing Then yes.PerformClick() Else form.Close()
     End Sub
 

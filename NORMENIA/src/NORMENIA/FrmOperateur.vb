@@ -360,9 +360,8 @@ Public Class FrmOperateur
             For Each v As String In tb
                 Dim i As Integer = listeOperateur.Add(v)
             Next
-            ' Assumes combo positions match the split list positions, which holds only when
-            ' Settings.Operateur has no empty entries.
-            listeOperateur.RemoveAt(Me.cboOperateur.SelectedIndex)
+            ' Removed by name, as the combo leaves out the empty entries of Settings.Operateur.
+            listeOperateur.Remove(Me.cboOperateur.Text)
             Me.cboOperateur.Items.Remove(Me.cboOperateur.Text)
             If Me.cboOperateur.Items.Count > 0 Then
                 Me.cboOperateur.SelectedIndex = 0
