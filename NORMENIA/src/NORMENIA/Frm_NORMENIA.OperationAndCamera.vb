@@ -243,7 +243,8 @@ Partial Public Class Frm_NORMENIA
     Private Sub OnGrowPanelClick(sender As System.Object, e As System.EventArgs) Handles ButPanCamOut.Click
         If SpCont.Panel1Collapsed = True Then SpCont.Panel1Collapsed = False
         If SpCont.SplitterDistance < SpCont.Width Then
-            SpCont.SplitterDistance += 50
+            ' The panel grows in 50-pixel steps up to the largest distance the control takes.
+            SpCont.SplitterDistance = System.Math.Min(SpCont.SplitterDistance + 50, SpCont.Width - SpCont.Panel2MinSize - SpCont.SplitterWidth)
         End If
     End Sub
     Private Sub OnCollapseRightPanel(sender As System.Object, e As System.EventArgs) Handles ButcloseCam.Click
