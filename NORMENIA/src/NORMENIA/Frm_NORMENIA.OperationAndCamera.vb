@@ -496,9 +496,9 @@ Partial Public Class Frm_NORMENIA
                     End If
                 End Using
 
-                ' Slots 1 to 5 are read by InsertFeatureRecord as refext, type, RaC, Lati and Longi, so
-                ' Lati receives Y and Longi receives X. Slot 0 is never read. The date has a
-                ' four-digit year, then month and day, separated by hyphens.
+                ' Slots 1 to 5 are read by InsertFeatureRecord as refext, type, RaC, Lati and
+                ' Longi, so Lati receives Y and Longi receives X. Slot 0 is never read. The date has
+                ' a four-digit year, then month and day, separated by hyphens.
                 Dim TabPhotos() As Object = {Nothing, messEnt, Date.Now.ToString("yyyy'-'MM'-'dd"), Nothing, locPostGPS.Y, locPostGPS.X}
                 InsertFeatureRecord(locPostGPS, TabPhotos)
             End If
