@@ -87,11 +87,12 @@ Public Class FtpServer
 
     Private Shared Sub _backgroundWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles _backgroundWorker.DoWork
 
-        While (Not CType(sender, BackgroundWorker).CancellationPending)
+        Dim worker As BackgroundWorker = CType(sender, BackgroundWorker)
+        While (Not worker.CancellationPending)
             Try
-                Dim endPoint As IPAddress = WaitForDiscoveryRequest(CType(sender, BackgroundWorker))
+                Dim endPoint As IPAddress = WaitForDiscoveryRequest(worker)
                 If endPoint IsNot Nothing Then
-                    SendDiscoveryReply(endPoint, CType(sender, BackgroundWorker))
+                    SendDiscoveryReply(endPoint, worker)
                 End If
 
             Catch ex As Exception
